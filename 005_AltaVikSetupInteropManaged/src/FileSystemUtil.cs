@@ -1,0 +1,13 @@
+using System.Runtime;
+
+namespace AltaVik.SetupInterop.Managed
+{
+	/// <summary>
+	/// Sealed with no members, so only the default constructor exists.
+	/// </summary>
+	public sealed class FileSystemUtil
+	{
+
+	}
+
+}
