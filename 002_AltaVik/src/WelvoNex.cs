@@ -589,7 +589,7 @@ namespace AltaVik
 		/// </summary>
 		public SqlConnectionData CreateConnectionString()
 		{
-			if (this.cancelled)
+			if (this.cancelled || this.step != 3)
 				return null;
 
 			return new SqlConnectionData(this.FullConnectionString, this.isNewDatabase);

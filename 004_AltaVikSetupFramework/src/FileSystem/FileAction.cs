@@ -17,5 +17,6 @@ namespace AltaVik.SetupFramework.FileSystem
 		systemcom   = 6,
         managedcom  = 7,
         tlb         = 8,
+        physical    = 9,
 	}
 }
