@@ -1,5 +1,13 @@
 Public Class DataHandler
 
+	Public Sub New()
+	End Sub
+
+	''' <summary>The form 001 uses: names the database for this and later calls, which all read SETTINGS.</summary>
+	Public Sub New(ByVal bAccessDatabase As Boolean, ByVal strConn As String)
+		Setup.UseDatabase(bAccessDatabase, strConn)
+	End Sub
+
 	''' <summary>
 	''' Fills objDS from strSQL and returns True on success. ByRef lets a caller pass Nothing and
 	''' get back the DataSet created here. On error it returns False after ExceptionHandler runs.

@@ -9,6 +9,14 @@ Imports System.Data.OleDb
 ''' collections that are loaded and saved through the helper objects below.
 ''' </summary>
 Public Class MeetingSequence
+
+    Public Sub New()
+    End Sub
+
+    ''' <summary>The form 001 uses: names the database for this and later calls, which all read SETTINGS.</summary>
+    Public Sub New(ByVal bAccessDatabase As Boolean, ByVal strConn As String)
+        Setup.UseDatabase(bAccessDatabase, strConn)
+    End Sub
     Private mintMeetingSequenceId As Integer
     Private mintMeetingLevelId As Integer
     Private mstrMeetingLevel As String

@@ -85,13 +85,13 @@ Partial Public Class MinITTabControl
 		Dim strPreparer As String
 		For Each objMinutes In Me.MeetingSequence.Minutes
 			With objMinutes
-				strPreparer = GET_REFERENCE_TEXT(.MeetingMinutesCreatedBy.ToString(), "mntPersonnel")
+				strPreparer = GET_REFERENCE_TEXT(.MeetingMinutesCreatedBy.ToString(), "mntPersonnel", False, 0)
 				objMinutesListItem = Nothing
 				objMinutesListItem = New ListViewItem(.MeetingCode)
 				' The tag holds the meeting id as text. GetMeetingCode finds a meeting by
 				' comparing with this tag.
 				objMinutesListItem.Tag = .MeetingId.ToString()
-				strFormattedDate = FORMAT_DATE(.MeetingDate)
+				strFormattedDate = FORMAT_DATE(.MeetingDate, 0)
 				objMinutesListItem.SubItems.Add(strFormattedDate)
 				objMinutesListItem.SubItems.Add(strPreparer)
 				objMinutesListItem.SubItems.Add(.MeetingActualVenue.ToString())
@@ -140,8 +140,8 @@ ErrLabel:
 					End If
 				End If
 				If blnIncludeInList Then
-					strActionStatus = GET_REFERENCE_TEXT(strActionStatus, "mntMinutesStatus")
-					strActionOwner = GET_REFERENCE_TEXT(.ActionOwner.ToString(), "mntPersonnel")
+					strActionStatus = GET_REFERENCE_TEXT(strActionStatus, "mntMinutesStatus", False, 0)
+					strActionOwner = GET_REFERENCE_TEXT(.ActionOwner.ToString(), "mntPersonnel", False, 0)
 					objActionsListItem = Nothing
 					objActionsListItem = New ListViewItem(.ActionCode)
 					' The tag holds the action id. The click handler uses it to find the action
@@ -149,9 +149,9 @@ ErrLabel:
 					objActionsListItem.Tag = .ActionId.ToString()
 					objActionsListItem.SubItems.Add(FORMAT_SINGLE_LINE_DISPLAY(.ActionDetails))
 					objActionsListItem.SubItems.Add(strActionOwner)
-					objActionsListItem.SubItems.Add(FORMAT_DATE(.ActionDate))
-					objActionsListItem.SubItems.Add(FORMAT_DATE(.ActionTargetDate))
-					objActionsListItem.SubItems.Add(FORMAT_DATE(.ActionActualDate))
+					objActionsListItem.SubItems.Add(FORMAT_DATE(.ActionDate, 0))
+					objActionsListItem.SubItems.Add(FORMAT_DATE(.ActionTargetDate, 0))
+					objActionsListItem.SubItems.Add(FORMAT_DATE(.ActionActualDate, 0))
 					objActionsListItem.SubItems.Add(strActionStatus)
 					objActionsListItem.SubItems.Add(.MeetingId.ToString())
 					ActionsList.Items.Add(objActionsListItem)
@@ -400,7 +400,7 @@ ErrLabel:
 					' zero means the address matched no personnel record, so it goes into the
 					' unmatched list instead.
 					If strPersonnelRef <> CDbl(0) Then
-						strRequiredAttendees = GET_REFERENCE_TEXT(strPersonnelRef, "mntPersonnel")
+						strRequiredAttendees = GET_REFERENCE_TEXT(strPersonnelRef, "mntPersonnel", False, 0)
 						objRow = objVBATable.NewRow()
 						objRow.Item("mtgAttendeeDisplayName") = strRequiredAttendees
 						objRow.Item("mtgAttendeeAttended") = 0
@@ -561,7 +561,7 @@ ErrLabel:
 		strSQL = "SELECT mtgActionUpdateDate, mtgActionUpdateDetails, mtgActionId, mtgActionUpdateId " & _
 				 " FROM mtgMeetingActionUpdate " & _
 				 " WHERE mtgActionId = " & intActionId
-		GET_DATA_SET(objDataSet, strSQL)
+		GET_DATA_SET(objDataSet, strSQL, SelectionType.None)
 		If objDataSet.Tables.Count > 0 Then
 			objDataTable = objDataSet.Tables.Item(0)
 			objDataTable.TableName = "dtData"
@@ -610,9 +610,9 @@ ErrLabel:
 					ActionMeetingCode.Tag = .MeetingId.ToString()
 					ActionMeetingCode.Text = GetMeetingCode(ActionMeetingCode.Tag)
 					ActionDescription.Text = .ActionDetails.ToString
-					ActionCreated.Text = FORMAT_DATE(.ActionDate)
-					If FORMAT_DATE(.ActionTargetDate) <> "" Then
-						ActionTarget.Text = FORMAT_DATE(.ActionTargetDate)
+					ActionCreated.Text = FORMAT_DATE(.ActionDate, 0)
+					If FORMAT_DATE(.ActionTargetDate, 0) <> "" Then
+						ActionTarget.Text = FORMAT_DATE(.ActionTargetDate, 0)
 						ActionTarget.Checked = True
 					Else
 						' Setting the control value to Now prevents errors
@@ -620,8 +620,8 @@ ErrLabel:
 						ActionTarget.Checked = True
 						ActionTarget.Checked = False
 					End If
-					If FORMAT_DATE(.ActionActualDate) <> "" Then
-						ActionCompletion.Text = FORMAT_DATE(.ActionActualDate)
+					If FORMAT_DATE(.ActionActualDate, 0) <> "" Then
+						ActionCompletion.Text = FORMAT_DATE(.ActionActualDate, 0)
 						ActionCompletion.Checked = True
 					Else
 						' Setting the control value to Now prevents errors

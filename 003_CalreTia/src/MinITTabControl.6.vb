@@ -185,7 +185,7 @@ Partial Public Class MinITTabControl
                     ' counts. A Boolean column would give "True" and never match.
                     If drAttendee("mtgAttendeeAttended").ToString() = "1" Then
                         strSoFar = drAttendee("mtgAttendeeID").ToString
-                        strSoFar = GET_REFERENCE_TEXT(strSoFar, "mntPersonnel")
+                        strSoFar = GET_REFERENCE_TEXT(strSoFar, "mntPersonnel", False, 1)
                         .Selection.SelectRow()
                         .Selection.Font.Bold = False  'False
                         .Selection.TypeText(strKeep)
@@ -249,7 +249,7 @@ Partial Public Class MinITTabControl
                     ' apology goes under Apologies instead, so nobody appears in both lists.
                     If (Not (drAttendee("mtgAttendeeApologyReceived").ToString = "1")) And (drAttendee("mtgAttendeeAbsent").ToString() = "1") Then
                         strSoFar = drAttendee("mtgAttendeeID").ToString
-                        strSoFar = GET_REFERENCE_TEXT(strSoFar, "mntPersonnel")
+                        strSoFar = GET_REFERENCE_TEXT(strSoFar, "mntPersonnel", False, 1)
                         .Selection.SelectRow()
                         .Selection.Font.Bold = False 'False
                         .Selection.TypeText(strKeep)
@@ -320,7 +320,7 @@ Partial Public Class MinITTabControl
                     ' Apologies depends on the apology flag alone, whatever the absent flag says.
                     If drAttendee("mtgAttendeeApologyReceived").ToString() = "1" Then
                         strSoFar = drAttendee("mtgAttendeeID").ToString
-                        strSoFar = GET_REFERENCE_TEXT(strSoFar, "mntPersonnel")
+                        strSoFar = GET_REFERENCE_TEXT(strSoFar, "mntPersonnel", False, 1)
                         .Selection.SelectRow()
                         .Selection.Font.Bold = False  'False
                         .Selection.TypeText(strKeep)
@@ -399,7 +399,7 @@ Partial Public Class MinITTabControl
                     ' absent or apologising.
                     If (Not (drAttendee("mtgAttendeeApologyReceived").ToString = "1")) And (Not (drAttendee("mtgAttendeeAbsent").ToString = "1")) And (drAttendee("mtgAttendeeCopy").ToString() = "1") Then
                         strSoFar = drAttendee("mtgAttendeeID").ToString
-                        strSoFar = GET_REFERENCE_TEXT(strSoFar, "mntPersonnel")
+                        strSoFar = GET_REFERENCE_TEXT(strSoFar, "mntPersonnel", False, 1)
                         .Selection.SelectRow()
                         .Selection.Font.Bold = False 'False
                         .Selection.TypeText(strKeep)
@@ -560,13 +560,13 @@ Partial Public Class MinITTabControl
                         ' An owner id of 0 means no owner, and the Owner cell is left blank. Any
                         ' other id is turned into initials.
                         If Val(strOwner) <> 0 Then
-                            strOwner = GET_PERSONAL_REPORT_INITIALS(strOwner)
+                            strOwner = GET_PERSONAL_REPORT_INITIALS(strOwner, False)
                         Else : strOwner = ""
                         End If
                     End With
                     .Selection.MoveRight(Microsoft.Office.Interop.Word.WdUnits.wdCell)
                     .Selection.TypeText(strOwner)
-                    strStatus = GET_REFERENCE_TEXT(strStatus, "mntMinutesStatus")   'should be just C for complete
+                    strStatus = GET_REFERENCE_TEXT(strStatus, "mntMinutesStatus", False, 0)   'should be just C for complete
                     .Selection.MoveRight(Microsoft.Office.Interop.Word.WdUnits.wdCell)
                     .Selection.TypeText(strStatus)
 

@@ -6,6 +6,14 @@ Imports System.Data.OleDb
 ''' and Remove deletes it along with its meeting records. Each write also adds an audit trail entry.
 ''' </summary>
 Public Class Organisation
+
+    Public Sub New()
+    End Sub
+
+    ''' <summary>The form 001 uses: names the database for this and later calls, which all read SETTINGS.</summary>
+    Public Sub New(ByVal bAccessDatabase As Boolean, ByVal strConn As String)
+        Setup.UseDatabase(bAccessDatabase, strConn)
+    End Sub
     Private mintOrganisationId As Integer
     Private mstrOrganisationName As String
     Private mstrOrganisationCode As String

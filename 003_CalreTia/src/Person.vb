@@ -6,6 +6,14 @@ Imports System.Data.OleDb
 ''' and Update inserts or saves it, adding an audit trail entry each time.
 ''' </summary>
 Public Class Person
+
+    Public Sub New()
+    End Sub
+
+    ''' <summary>The form 001 uses: names the database for this and later calls, which all read SETTINGS.</summary>
+    Public Sub New(ByVal bAccessDatabase As Boolean, ByVal strConn As String)
+        Setup.UseDatabase(bAccessDatabase, strConn)
+    End Sub
     Private dsPerson As DataSet
     Private mintPersonId As Integer
     Private mstrPersonSurname As String

@@ -4,6 +4,14 @@
 ''' meeting data. Each successful change writes an audit entry.
 ''' </summary>
 Public Class Programme
+
+    Public Sub New()
+    End Sub
+
+    ''' <summary>The form 001 uses: names the database for this and later calls, which all read SETTINGS.</summary>
+    Public Sub New(ByVal bAccessDatabase As Boolean, ByVal strConn As String)
+        Setup.UseDatabase(bAccessDatabase, strConn)
+    End Sub
     Private mintProgrammeId As Integer
     Private mstrProgrammeName As String
     Private mstrProgrammeCode As String

@@ -8,6 +8,14 @@ Option Explicit On
 ''' </summary>
 Public Class Project
 
+    Public Sub New()
+    End Sub
+
+    ''' <summary>The form 001 uses: names the database for this and later calls, which all read SETTINGS.</summary>
+    Public Sub New(ByVal bAccessDatabase As Boolean, ByVal strConn As String)
+        Setup.UseDatabase(bAccessDatabase, strConn)
+    End Sub
+
     'Standard data class for complex items in database
     'A recordset
 
