@@ -99,7 +99,7 @@ namespace AltaVik.SetupFramework.Crypto
 				cs = new CryptoStream(ms, desdecrypt, CryptoStreamMode.Read);
 				
 				_decrypted = new Byte[encrypt.Length];
-				cs.Read(_decrypted, 0, encrypt.Length);
+				Array.Resize(ref _decrypted, cs.Read(_decrypted, 0, encrypt.Length));
 			}
 			finally
 			{

@@ -36,7 +36,7 @@ namespace AltaVik.SetupFramework.FileSystem
 			}
 			catch{}// nothing to do here since it is expected to put every
 				   // single thing needed in exception handler!
-			return null;
+			return AppDomain.CurrentDomain.BaseDirectory;
 		}
 
 		/// <summary>

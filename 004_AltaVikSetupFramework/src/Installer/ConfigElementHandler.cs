@@ -43,7 +43,8 @@ namespace AltaVik.SetupFramework.Installer
 			}
 			finally
 			{
-				IISUtil.StartService();
+				if (application.ApplicationType.ToLower() == "web")
+					IISUtil.StartService();
 			}
 		}
 
@@ -53,7 +54,8 @@ namespace AltaVik.SetupFramework.Installer
 			
 			string installFolder = app.NewApplicationFolder;
 			
-			IISUtil.StopService();
+			if (app.ApplicationType.ToLower() == "web")
+				IISUtil.StopService();
 
 			if (Directory.Exists(app.NewApplicationFolder))
 			{
@@ -85,9 +87,9 @@ namespace AltaVik.SetupFramework.Installer
 				}
 			}
 
-			IISUtil.StartService();
 			if (app.ApplicationType.ToLower() == "web")
 			{
+				IISUtil.StartService();
 				if (app.WebLocation != null && app.WebLocation.Length > 0)
 				{
 					InstallLog.Write(string.Format("Trying to delete virtual directory {0}",app.WebLocation));
@@ -142,10 +144,9 @@ namespace AltaVik.SetupFramework.Installer
 						Directory.CreateDirectory(installFolder);
 					}
 
-					SetFolderRights(null, FSUtil.GetSystemTempFolder());
-
 					if (app.ApplicationType.ToLower().Trim() == "web")
 					{
+						SetFolderRights(null, FSUtil.GetSystemTempFolder());
 						SetFolderRights(tmpDir, installFolder);
 					}
 					
@@ -160,7 +161,8 @@ namespace AltaVik.SetupFramework.Installer
 			}
 				//======================================================================
 				// copying/handling files
-			IISUtil.StopService();
+			if (app.ApplicationType.ToLower() == "web")
+				IISUtil.StopService();
 			foreach (FileElement file in app.Files)
 			{
 				SetupConfigEventArgs args = new SetupConfigEventArgs();
@@ -182,7 +184,8 @@ namespace AltaVik.SetupFramework.Installer
 
 			StartAllApplicationServices(app);
 			
-			IISUtil.StartService();
+			if (app.ApplicationType.ToLower() == "web")
+				IISUtil.StartService();
 			InstallLog.Write(string.Format("Finished installing application {0}",app.ApplicationName));
 			InstallLog.Write("**************************************************");
 			InstallLog.Write(Environment.NewLine+Environment.NewLine);

@@ -15,7 +15,7 @@ namespace AltaVik.SetupFramework.Log
 		private static string GetFileName()
         {
             string location = Storage.AppRootPath;
-            location = Path.Combine(location, DIAG_LOG_PATH);
+            location = Path.Combine(location, DIAG_LOG_PATH.Replace('\\', Path.DirectorySeparatorChar));
             return(location);
         }
 

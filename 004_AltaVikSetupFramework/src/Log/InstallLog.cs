@@ -18,7 +18,7 @@ namespace AltaVik.SetupFramework.Log
 		public static string GetFileName()
         {
             string location = Storage.AppRootPath;
-            location = Path.Combine(location, INST_LOG_PATH);
+            location = Path.Combine(location, INST_LOG_PATH.Replace('\\', Path.DirectorySeparatorChar));
             return(location);
         }
 

@@ -193,7 +193,7 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig
 			{
 				// The tool is looked up in database\tool under the current location, named by the
 				// tool attribute.
-				string tool = System.IO.Path.Combine(FSUtil.GetCurrentLocation(),"database\\tool\\");
+				string tool = System.IO.Path.Combine(FSUtil.GetCurrentLocation(),"database" + Path.DirectorySeparatorChar + "tool" + Path.DirectorySeparatorChar);
 
                 tool = System.IO.Path.Combine(tool,Tool);
 

@@ -108,7 +108,7 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig
 			RaiseSetupEvent(this,args);
 
 			// builds the path of the script to execute
-			string script = System.IO.Path.Combine(FSUtil.GetCurrentLocation(),"database\\Versions");
+			string script = System.IO.Path.Combine(FSUtil.GetCurrentLocation(),"database" + Path.DirectorySeparatorChar + "Versions");
 			script = System.IO.Path.Combine(script,Name);
 
 			string dataTool = db.DatabaseTool;
@@ -121,7 +121,7 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig
 			
 			ProcessStartInfo originalPsi = new ProcessStartInfo(dataTool);
 			originalPsi.UseShellExecute = false;
-			originalPsi.RedirectStandardError = true;
+			originalPsi.RedirectStandardError = false;
 			originalPsi.RedirectStandardOutput = true;
 			originalPsi.CreateNoWindow = true;
 			originalPsi.WindowStyle = ProcessWindowStyle.Hidden;
@@ -205,7 +205,7 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig
 			RaiseSetupEvent(this,args);
 
 			// builds the path of the script to execute
-			string script = System.IO.Path.Combine(FSUtil.GetCurrentLocation(),"database\\Versions");
+			string script = System.IO.Path.Combine(FSUtil.GetCurrentLocation(),"database" + Path.DirectorySeparatorChar + "Versions");
 			script = System.IO.Path.Combine(script,Name);
 
 			string dataTool = scriptsDB.DatabaseTool;
@@ -216,7 +216,7 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig
 			
 			ProcessStartInfo originalPsi = new ProcessStartInfo(dataTool);
 			originalPsi.UseShellExecute = false;
-			originalPsi.RedirectStandardError = true;
+			originalPsi.RedirectStandardError = false;
 			originalPsi.RedirectStandardOutput = true;
 			originalPsi.CreateNoWindow = true;
 			originalPsi.WindowStyle = ProcessWindowStyle.Hidden;
