@@ -34,6 +34,16 @@ Module Velvidex
         Add = 2
     End Enum
     
+    Public Enum TaskType
+        MeetingAction = 19
+    End Enum
+
+    ''' <summary>FormatDate types: DisplayDate dd/MM/yyyy (M/d/yyyy in en-US), DatabaseDate yyyy/MM/dd.</summary>
+    Public Enum FormatDateType
+        DisplayDate = 0
+        DatabaseDate = 7
+    End Enum
+
     Public Enum RagStatus
         Amber = 0
         Green = 1

@@ -1648,9 +1648,12 @@ ErrorHandler:
 
         Dim objOrganisation As New Organisation(mbAccessDatabase, mstrConn)
 
-        If objOrganisation.Remove(CInt(Val(intOrgId))) Then
+        ' Remove is a Sub that throws when the delete fails.
+        Try
+            objOrganisation.Remove(CInt(Val(intOrgId)), CInt(Val(VelvidexUser.UserID)))
             OrganisationDelete = True
-        End If
+        Catch
+        End Try
 
     End Function
     Public Function RetrieveUserAccessLevels() As Boolean

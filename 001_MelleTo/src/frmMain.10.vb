@@ -570,10 +570,10 @@ ErrHandler:
     Private Sub PopulateTabStructure()
 
         'order of tabs on tabstrip
-        tabMinutesActions.TabPages(0) = tbpMinutes
-        tabMinutesActions.TabPages(1) = tbpActions
-        tabMinutesActions.TabPages(2) = tbpNotes
-        tabMinutesActions.TabPages(3) = tbpDocuments
+        tabMinutesActions.Controls.SetChildIndex(tbpMinutes, 0)
+        tabMinutesActions.Controls.SetChildIndex(tbpActions, 1)
+        tabMinutesActions.Controls.SetChildIndex(tbpNotes, 2)
+        tabMinutesActions.Controls.SetChildIndex(tbpDocuments, 3)
 
         tabMinutesActions.SelectedTab = tbpMinutes
         tabMinutesActions.Enabled = False      'greyed out
@@ -830,16 +830,16 @@ ErrHandler:
         txtMeetingNotes.Text = ""
         cboMeetingMinutesCreatedBy.SelectedValue = 0
         ' Blank the dates down
-        dtpMeetingDate.Text = Now
-        dtpMeetingExpectedStart.Text = VelvidexUtilities.FormatDate(Now(), 3)
-        dtpMeetingExpectedEnd.Text = VelvidexUtilities.FormatDate(Now(), 3)
+        dtpMeetingDate.Value = Now
+        dtpMeetingExpectedStart.Value = CDate(VelvidexUtilities.FormatDate(Now(), 3))
+        dtpMeetingExpectedEnd.Value = CDate(VelvidexUtilities.FormatDate(Now(), 3))
 
         ' Blank the start and end times down
-        dtpMeetingActualStart.Text = VelvidexUtilities.FormatDate(Now(), 3)
+        dtpMeetingActualStart.Value = CDate(VelvidexUtilities.FormatDate(Now(), 3))
         dtpMeetingActualStart.Checked = True
         ' Leaving the actual times unticked makes MeetingTimesValidating check the expected times.
         dtpMeetingActualStart.Checked = False
-        dtpMeetingActualEnd.Text = VelvidexUtilities.FormatDate(Now(), 3)
+        dtpMeetingActualEnd.Value = CDate(VelvidexUtilities.FormatDate(Now(), 3))
         dtpMeetingActualEnd.Checked = True
         dtpMeetingActualEnd.Checked = False
 

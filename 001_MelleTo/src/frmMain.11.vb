@@ -60,7 +60,7 @@ Partial Public Class frmMain
             ' start time text equals FormatDate(dtMeetingStart, 8). TimeSpan.ToString gives
             ' "hh:mm:ss", so the comparison holds only when format 8 yields text of the same
             ' shape.
-            If mail.Start.Date = dtMeeting And mail.Start.TimeOfDay.ToString = FormatDate(dtMeetingStart, 8) Then
+            If mail.Start.Date = dtMeeting.Date And mail.Start.TimeOfDay.ToString = FormatDate(dtMeetingStart, 8) Then
 
                 bMatchFound = True
                 dtAttendees = dtgMeetingAttendees.DataSource
@@ -321,7 +321,7 @@ ErrorHandler:
         ''' </summary>
         ''' --------------------------------------------------------
         '
-        Dim bOK As Boolean, intMaxMinuteId As Integer
+        Dim bOK As Boolean, intMaxMinuteId As Integer, bNodeFound As Boolean
         Dim intCurrentMinuteId As Integer
         Dim objListItem As ListViewItem
         '
@@ -392,7 +392,8 @@ ErrorHandler:
         'Enable the delete button as there will be at least one Minute from now on
         If btnMinutesRemove.Enabled = False Then btnMinutesRemove.Enabled = True
         '
-        tvwMainLeft.SelectedNode.Text = txtSequenceTitle.Text
+        FindTreeNode(tvwMainLeft, tnRootNode, "MS" & mintCurrentSequenceId.ToString, bNodeFound)
+        If bNodeFound Then tvwMainLeft.SelectedNode.Text = txtSequenceTitle.Text
         '
         Cursor.Current = System.Windows.Forms.Cursors.Default
         '
@@ -490,12 +491,14 @@ ErrorHandler:
             'Add treenode
             strLevel = MeetingSequence.MeetingLevel.ToString
             ' This maps level codes to tree key prefixes, and unknown levels fall back to "OR".
-            ' Unlike the selection keys in SequenceSearch, "INI" shares the "PJ" prefix here.
+            ' As in the selection keys in SequenceSearch, "INI" has the "PI" prefix here.
             Select Case strLevel
-                Case "PRG"
+                Case "PRG", "SPG"
                     strLevel = "PG"
-                Case "PRJ", "INI"
+                Case "PRJ", "SPJ"
                     strLevel = "PJ"
+                Case "INI"
+                    strLevel = "PI"
                 Case "ORG"
                     strLevel = "OR"
                 Case Else
@@ -710,10 +713,10 @@ ErrorHandler:
                     txtActionMeetingCode.Tag = .MeetingId.ToString
                     txtActionMeetingCode.Text = GetMeetingCode(txtActionMeetingCode.Tag)
                     txtActionDetails.Text = .ActionDetails.ToString
-                    dtpActionCreated.Text = FormatDate(.ActionDate, 0)
+                    dtpActionCreated.Value = CDate(FormatDate(.ActionDate, 0))
                     '
                     If Not FormatDate(.ActionTargetDate, 0) = "" Then
-                        dtpActionTarget.Text = FormatDate(.ActionTargetDate, 0)
+                        dtpActionTarget.Value = CDate(FormatDate(.ActionTargetDate, 0))
                         dtpActionTarget.Checked = True
                     Else
                         ' With no target date, the picker is left unchecked and its value set to
@@ -724,7 +727,7 @@ ErrorHandler:
                     End If
                     '
                     If Not FormatDate(.ActionActualDate, 0) = "" Then
-                        dtpActionCompletion.Text = FormatDate(.ActionActualDate, 0)
+                        dtpActionCompletion.Value = CDate(FormatDate(.ActionActualDate, 0))
                         dtpActionCompletion.Checked = True
                     Else
                         dtpActionCompletion.Value = Now

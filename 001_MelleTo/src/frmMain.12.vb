@@ -288,7 +288,7 @@ SaveActionErr:
                     ' lists below are repopulated.
                     mintCurrentMeetingId = .MeetingId
                     txtMeetingActualLocation.Text = .MeetingActualVenue.ToString
-                    dtpMeetingDate.Text = VelvidexUtilities.FormatDate(.MeetingDate, 0)
+                    dtpMeetingDate.Value = CDate(VelvidexUtilities.FormatDate(.MeetingDate, 0))
                     dtpMeetingExpectedStart.Value = .MeetingExpectedStart
                     dtpMeetingExpectedEnd.Value = .MeetingExpectedEnd
                     ' The zero date marks an actual start that was never recorded.

@@ -43,7 +43,7 @@ Partial Public Class frmMain
 
                         ' An empty FormatDate result is treated as no date.
                         If VelvidexUtilities.FormatDate(.DocumentDateAdded, 0) <> "" Then
-                            Me.dtpDocumentDateAdded.Text = VelvidexUtilities.FormatDate(.DocumentDateAdded, 0)
+                            Me.dtpDocumentDateAdded.Value = CDate(VelvidexUtilities.FormatDate(.DocumentDateAdded, 0))
                             Me.dtpDocumentDateAdded.Checked = True
                         Else
                             Me.dtpDocumentDateAdded.Value = Now
@@ -53,7 +53,7 @@ Partial Public Class frmMain
                             Me.dtpDocumentDateAdded.Checked = False
                         End If
                         If VelvidexUtilities.FormatDate(.DocumentDate, 0) <> "" Then
-                            Me.dtpDocumentDate.Text = VelvidexUtilities.FormatDate(.DocumentDate, 0)
+                            Me.dtpDocumentDate.Value = CDate(VelvidexUtilities.FormatDate(.DocumentDate, 0))
                             Me.dtpDocumentDate.Checked = True
                         Else
                             Me.dtpDocumentDate.Value = Now
@@ -234,7 +234,7 @@ lvwDocumentsClick_Error:
             ' Finds the last backslash. For "C:\Docs\a.doc" intEndPath is 8, so strPath is
             ' "C:\Docs\" (with its trailing backslash) and strFile is "a.doc".
             For intTemp = 1 To strFileName.Length
-                If Mid(strFileName, intTemp, 1) = "\" Then intEndPath = intTemp
+                If Mid(strFileName, intTemp, 1) = IO.Path.DirectorySeparatorChar Then intEndPath = intTemp
             Next
 
             ' A non-zero position counts as True; 0 means the name has no backslash.
@@ -286,7 +286,7 @@ lvwDocumentsClick_Error:
         ' Subitem 7 is the path and subitem 0 the file name; a separator is added when the path
         ' lacks a trailing backslash.
         strItem = objListViewItem.SubItems(7).Text
-        If strItem.EndsWith("\") = False Then strItem = strItem & "\"
+        If strItem.EndsWith(IO.Path.DirectorySeparatorChar) = False Then strItem = strItem & IO.Path.DirectorySeparatorChar
         strItem = strItem & objListViewItem.SubItems(0).Text
 
         objDocumentProcess = New System.Diagnostics.Process

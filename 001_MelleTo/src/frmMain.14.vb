@@ -123,8 +123,8 @@ Partial Public Class frmMain
             Dim strTempText As String
             ' Date line, then "(start to end)" built from the actual start and end pickers.
             strTempText = FormatDate(dtpMeetingDate.Value, 4)
-            strTempText = strTempText & " (" & FormatDate(dtpMeetingActualStart.Value, 5) _
-              & " to " & FormatDate(dtpMeetingActualEnd.Value, 5) & ") "
+            strTempText = strTempText & " (" & FormatDate(IIf(dtpMeetingActualStart.Checked, dtpMeetingActualStart.Value, dtpMeetingExpectedStart.Value), 5) _
+              & " to " & FormatDate(IIf(dtpMeetingActualEnd.Checked, dtpMeetingActualEnd.Value, dtpMeetingExpectedEnd.Value), 5) & ") "
             .Selection.TypeText(strTempText)
             .Selection.TypeParagraph()
 

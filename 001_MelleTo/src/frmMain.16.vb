@@ -403,7 +403,7 @@ ErrorHandler:
 	Private Sub lvwTasksCursorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwTasks.CursorChanged
 		Dim intColumn As Integer
 		' ensure hidden columns remain hidden
-		For intColumn = 5 To 12
+		For intColumn = 5 To 7
 			If lvwTasks.Columns(intColumn).Width <> 0 Then
 				lvwTasks.Columns(intColumn).Width = 0
 			End If
@@ -635,6 +635,7 @@ ErrorHandler:
 			' This toggles the completed flag. CompletedDate is set to today in both
 			' directions, including on re-open.
 			.TaskCompleted = Not (.TaskCompleted)
+			.TaskStatus = IIf(.TaskCompleted, 1, 0)
 			.CompletedDate = Today
 			.TaskModifiedBy = CInt(Velvidex.VelvidexUser.UserID)
 			.TaskModified = True
@@ -747,7 +748,9 @@ ErrorHandler:
 	End Sub
 
 	Private Sub mnuMainUserMaint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMainUserMaint.Click
-		Dim pstrApplication As String = "WelleRio User Maintenance.exe"
+		' The program sits beside this one: a bare name is looked up in the working directory
+		' under Mono, which need not be the program folder. Quoted for the blanks in the path.
+		Dim pstrApplication As String = """" & Velvidex.mstrApplicationPath & "WelleRio User Maintenance.exe" & """"
 		Dim pstrPassword As String
 		Dim pstrUserID As String = Velvidex.VelvidexUser.UserID
 		pstrPassword = Velvidex.VelvidexUser.UserPassword

@@ -642,13 +642,15 @@ LocalErr:
 				' Set the individual sequence values
 				strSequenceLevel = drRow("mtgMeetingLevel").ToString
 				Select Case strSequenceLevel
-					Case "PRG"
+					Case "PRG", "SPG"
 						strSequenceLevel = "PG"
-					' INI levels are looked up under the PJ prefix, the same as PRJ. An unknown
+					' INI levels are looked up under the PI prefix of initiative nodes. An unknown
 					' level gives an empty prefix, and since every node tag has a prefix, that
 					' sequence is not added.
-					Case "PRJ", "INI"
+					Case "PRJ", "SPJ"
 						strSequenceLevel = "PJ"
+					Case "INI"
+						strSequenceLevel = "PI"
 					Case "ORG"
 						strSequenceLevel = "OR"
 					Case Else
@@ -761,8 +763,8 @@ LocalErr:
 			' If the current tag EXISTS, refresh this
 			' Get the parent node details for the sub node.
 			strCurrentTaggedID = CStr(eventArgs.Node.Parent.Tag)
-			strCurrentTaggedSelectionType = VB.Left(strCurrentID, 2)
-			strCurrentTaggedIDString = Mid(strCurrentID, 3, Len(strCurrentID))
+			strCurrentTaggedSelectionType = VB.Left(strCurrentTaggedID, 2)
+			strCurrentTaggedIDString = Mid(strCurrentTaggedID, 3, Len(strCurrentTaggedID))
 			strCurrentTaggedSelectionName = eventArgs.Node.Parent.Text
 			
 			' CInt raises an error on a non-numeric id, unlike Val above. That error goes to

@@ -612,7 +612,7 @@ ErrorCatch:
 			' A failed retrieve with id 0 means a new sequence, tagged "NEW" and tied to the
 			' current selection level. With a non-zero id it exits, returning False and leaving
 			' the controls as they were.
-			If .Retrieve(mintCurrentSequenceId, True) = False Then
+			If mintCurrentSequenceId = 0 OrElse .Retrieve(mintCurrentSequenceId, True) = False Then
 				'No records found
 				If mintCurrentSequenceId = 0 Then
 					
@@ -643,9 +643,9 @@ ErrorCatch:
 			txtSequenceTitle.Text = .MeetingTitle
 			txtSequencePurpose.Text = .MeetingPurpose
 			txtSequenceDefaultLocation.Text = .MeetingDefaultVenue
-			' The OLE Automation zero date marks an unset initial date; the picker then keeps its
+			' Date.MinValue (Nothing) marks an unset initial date; the picker then keeps its
 			' current value.
-			If .MeetingInitialDate <> System.DateTime.FromOADate(0) Then
+			If .MeetingInitialDate <> Date.MinValue Then
 				dtpSequenceInitialDate.Value = .MeetingInitialDate
 			End If
 			' The same stored day goes to both combos; the frequency decides which one is shown.

@@ -44,6 +44,8 @@ Public Class frmPersonnelDetails
 			Me.txtNotes.Text = poPerson.PersonNotes.ToString
 			Me.chkManagement.Checked = poPerson.PersonManagement
 			Me.chkExternal.Checked = poPerson.PersonExternal
+			' Loaded although hidden, so that a save keeps a retired person retired.
+			Me.chkRetired.Checked = poPerson.PersonRetired
 			Me.txtDepartment.Text = poPerson.PersonDepartment.ToString
 			Me.txtCompany.Text = poPerson.PersonCompany.ToString
 			Me.txtContactOffice.Text = poPerson.PersonTelOffice.ToString

@@ -108,9 +108,9 @@ Public Class frmProgNew
 
         clsProgramme = Nothing
         clsProgramme = New CalreTia.Programme(mbAccessDatabase, mstrConn)
-        ' Loads the current programme into the object before its fields are overwritten and Add is
-        ' called.
-        Call clsProgramme.Retrieve(mintCurrentProgId, False)
+        ' Id 0 matches no row, so the new programme starts empty and inherits nothing from the
+        ' currently selected one (its parents, funding details).
+        Call clsProgramme.Retrieve(0, False)
 
         With clsProgramme
             .ProgrammeName = txtProgName.Text

@@ -179,10 +179,9 @@ Public Class frmProjectNew
         End If
         objProject = Nothing
         objProject = New Project(Velvidex.mbAccessDatabase, Velvidex.mstrConn)
-        ' The record is built on the object loaded for the current project, so any property not
-        ' assigned below keeps the value that object already holds. For example, when the
-        ' organisation option is used, ProjectParentProgID is not set here.
-        objProject.Retrieve(Velvidex.mintCurrentProjectId, False)
+        ' Id 0 matches no row, so the record starts empty: a property not assigned below keeps its
+        ' default (0 or empty) rather than the currently selected project's value.
+        objProject.Retrieve(0, False)
 
         With objProject
             .ProjectName = txtProjectName.Text

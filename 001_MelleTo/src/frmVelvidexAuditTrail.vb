@@ -49,11 +49,13 @@ Public Class frmVelvidexAuditTrail
 			 "# AND mntAuditDateTime <# " & _
 			 FormatDate(DateAdd(DateInterval.Day, 1, datAuditDate), 7) & "#"
 		Else
+			' The sortable form (ISO 8601, 2012-05-11T00:00:00) is read as year, month, day whatever
+			' the login's DATEFORMAT or the culture's date separator.
 			strSQLQuery = "SELECT * from mntAuditTrail" & " " & _
 			 "WHERE  mntAuditDateTime >=  '" & _
-			 FormatDate(datAuditDate, 7) & _
-			 "' AND mntAuditDateTime <' " & _
-			 FormatDate(DateAdd(DateInterval.Day, 1, datAuditDate), 7) & "'"
+			 Format(datAuditDate, "s") & _
+			 "' AND mntAuditDateTime <'" & _
+			 Format(DateAdd(DateInterval.Day, 1, datAuditDate), "s") & "'"
 		End If
 		' In the minutes module only meeting ('MTG') records are shown.
 		If aVelvidexModule = VelvidexModule.WelleRio Then

@@ -235,10 +235,10 @@ Public Class frmWelleRioReports
                             ' query loads only ORG, PRG and PRJ rows. Initiatives are project rows
                             ' with aInit set. Any other level leaves the name empty, so the cell
                             ' starts with the line break before the meeting title.
-                            If strLevel = "PRG" Then
+                            If strLevel = "PRG" Or strLevel = "SPG" Then
                                 '   Programme
                                 strReportName = "Programme: " & ReportsRetrieveName("PRG", strLevelId)
-                            ElseIf strLevel = "PRJ" Then
+                            ElseIf strLevel = "PRJ" Or strLevel = "SPJ" Then
                                 '   Project
                                 strReportName = "Project: " & ReportsRetrieveName("PRJ", strLevelId)
                             ElseIf strLevel = "INI" Then
@@ -309,9 +309,9 @@ Public Class frmWelleRioReports
                             strMeetingPurpose = drReportData.Item("mtgMeetingPurpose").ToString
 
                             strReportName = ""
-                            If strLevel = "PRG" Then
+                            If strLevel = "PRG" Or strLevel = "SPG" Then
                                 strReportName = "Programme: " & ReportsRetrieveName("PRG", strLevelID)
-                            ElseIf strLevel = "PRJ" Then
+                            ElseIf strLevel = "PRJ" Or strLevel = "SPJ" Then
                                 strReportName = "Project: " & ReportsRetrieveName("PRJ", strLevelID)
                             ElseIf strLevel = "INI" Then
                                 strReportName = "Initiative: " & ReportsRetrieveName("PRJ", strLevelID)
@@ -489,10 +489,10 @@ Public Class frmWelleRioReports
                             ' The level type label and the name lookup follow the same rule as
                             ' report 1. "INI" is looked up as "PRJ", and an unknown level leaves
                             ' both empty.
-                            If strLevel = "PRG" Then
+                            If strLevel = "PRG" Or strLevel = "SPG" Then
                                 strReportName = ReportsRetrieveName("PRG", strLevelID)
                                 strAttended = "Programme"
-                            ElseIf strLevel = "PRJ" Then
+                            ElseIf strLevel = "PRJ" Or strLevel = "SPJ" Then
                                 strReportName = ReportsRetrieveName("PRJ", strLevelID)
                                 strAttended = "Project"
                             ElseIf strLevel = "INI" Then
@@ -632,6 +632,7 @@ Public Class frmWelleRioReports
                     strSQL &= " AND '" & FormatDate(Date.Today, FormatDateType.DatabaseDate) & "' > mtgActionTargetDate "
                 End If
                 strSQL &= " ORDER BY tskAssociatedId"
+                dsReportSource = New DataSet
                 GetDataSet(dsReportSource, strSQL, SelectionType.None)
                 If Not dsReportSource Is Nothing Then
                     If dsReportSource.Tables.Count > 0 Then
@@ -669,10 +670,10 @@ Public Class frmWelleRioReports
 
                             '   Get Programme / project level name if required.
                             strReportName = ""
-                            If strLevel = "PRG" Then
+                            If strLevel = "PRG" Or strLevel = "SPG" Then
                                 '   Programme
                                 strReportName = "Programme: " & ReportsRetrieveName("PRG", strLevelId)
-                            ElseIf strLevel = "PRJ" Then
+                            ElseIf strLevel = "PRJ" Or strLevel = "SPJ" Then
                                 '   Project
                                 strReportName = "Project: " & ReportsRetrieveName("PRJ", strLevelId)
                             ElseIf strLevel = "INI" Then
@@ -754,9 +755,9 @@ Public Class frmWelleRioReports
 
                         '   Get Programme / project level name if required.
                         strReportName = ""
-                        If strLevel = "PRG" Then
+                        If strLevel = "PRG" Or strLevel = "SPG" Then
                             strReportName = "Programme: " & ReportsRetrieveName("PRG", strLevelId)
-                        ElseIf strLevel = "PRJ" Then
+                        ElseIf strLevel = "PRJ" Or strLevel = "SPJ" Then
                             strReportName = "Project: " & ReportsRetrieveName("PRJ", strLevelId)
                         ElseIf strLevel = "INI" Then
                             '   Initiative
@@ -1424,6 +1425,8 @@ ErrorHandler:
             '   Initiatives do not currently have parent organisations, which
             '   will be one ID further up the pecking order. 
             If strType = "INI" Then strType = "PRJ"
+            If strType = "SPG" Then strType = "PRG"
+            If strType = "SPJ" Then strType = "PRJ"
 
             '   Get the fall-back on which we need to default.
             strNoOrg = ReportsRetrieveName("ORG", "1")

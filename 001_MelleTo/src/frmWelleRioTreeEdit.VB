@@ -125,7 +125,7 @@ Partial Public Class frmWelleRioTreeEdit
                 mstrCode = VelvidexUtilities.GetProgrammeCode(mintID)
                 txtCode.Text = mstrCode
 
-            Case "PJ"
+            Case "PJ", "PI"
                 mstrCode = VelvidexUtilities.GetProjectCode(mintID)
                 txtCode.Text = mstrCode
 

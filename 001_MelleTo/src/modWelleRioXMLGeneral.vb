@@ -26,7 +26,7 @@ Module modWelleRioXMLGeneral
         Velvidex.mstrThousandSeparator = CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator.ToString
         Velvidex.mstrDecimalSeparator = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator.ToString
 
-        Velvidex.mstrApplicationPath = Application.StartupPath & "\"
+        Velvidex.mstrApplicationPath = Application.StartupPath & IO.Path.DirectorySeparatorChar
 
         Try
             ' The file is looked up beside the executable, so the working directory does not
@@ -126,6 +126,9 @@ Module modWelleRioXMLGeneral
 
         ' The preferences loader, as shown, always returns True, so the result hinges on the
         ' configuration file loading.
+        ' CalreTia reads its connection from these settings.
+        CalreTia.Setup.GeneralSettings = New CalreTia.GeneralSettings(Velvidex.mstrConn, Velvidex.mbAccessDatabase, Now, Velvidex.mstrMessageCaption)
+
         PopulateConfigParameters = PopulatePersonalPreferences()
 
     End Function

@@ -38,7 +38,7 @@ Partial Public Class MinITTabControl
 		AddHandler DocumentsList.ColumnClick, AddressOf lvwDocumentsColumnClick
 		AddHandler DocumentsList.SelectedIndexChanged, AddressOf lvwDocumentsSelectedIndexChanged
 		AddHandler DocumentsList.DoubleClick, AddressOf lvwDocumentsDoubleClick
-		AddHandler TabControl.TabIndexChanged, AddressOf tabMinutesActionsTabChanged
+		AddHandler TabControl.SelectedIndexChanged, AddressOf tabMinutesActionsTabChanged
 		AddHandler GenerateMinutesDocument.Click, AddressOf btnGenerateMinutesDocumentClick
 		AddHandler DistributeMinutes.Click, AddressOf btnDistributeMinutesClick
 		AddHandler SequenceDefaultLocation.TextChanged, AddressOf ModifiedSequenceTextFields
@@ -173,10 +173,11 @@ ErrLabel:
 		Dim strLevelDescription As String
 		Me.MeetingSequence = Nothing
 		Me.MeetingSequence = New MeetingSequence
-		Me.MeetingSequence.Retrieve(mintCurrentSequenceId, True)
 		' An id of 0 is a new sequence. It is tagged "NEW" and given the current selection's
 		' level, then returns before the lists are loaded.
-		If mintCurrentSequenceId = 0 Then
+		If Not Me.MeetingSequence.Retrieve(mintCurrentSequenceId, True) Then
+			' No record found: only id 0 is a new sequence; any other id returns False.
+			If mintCurrentSequenceId <> 0 Then GoTo ErrLabel
 			SequenceId.Text = mintCurrentSequenceId.ToString()
 			SequenceId.Tag = "NEW"
 			SelectionId.Text = mintCurrentSelectionID.ToString()
@@ -629,7 +630,7 @@ ErrLabel:
 						ActionCompletion.Checked = True
 						ActionCompletion.Checked = False
 					End If
-					ActionOwner.SelectedValue = .ActionOwner
+					ActionOwner.SelectedValue = .ActionOwner.ToString
 					ActionStatus.SelectedValue = .ActionStatus
 					ActionPriority.SelectedValue = .ActionPriority
 				End With

@@ -810,17 +810,17 @@ ErrorHandler:
         MeetingMinutesCreatedBy.SelectedValue = 0
 
         'default dates to today
-        MeetingDate.Text = Now
+        MeetingDate.Value = Now
         'default times to the current time
-        MeetingExpectedStart.Text = FORMAT_DATE.Invoke(Now, FORMAT_DATE_CONSTANTS.strDTMaskTimeDisplay)
-        MeetingExpectedEnd.Text = FORMAT_DATE.Invoke(Now, FORMAT_DATE_CONSTANTS.strDTMaskTimeDisplay)
+        MeetingExpectedStart.Value = CDate(FORMAT_DATE.Invoke(Now, FORMAT_DATE_CONSTANTS.strDTMaskTimeDisplay))
+        MeetingExpectedEnd.Value = CDate(FORMAT_DATE.Invoke(Now, FORMAT_DATE_CONSTANTS.strDTMaskTimeDisplay))
 
-        MeetingActualStart.Text = FORMAT_DATE.Invoke(Now, FORMAT_DATE_CONSTANTS.strDTMaskTimeDisplay)
+        MeetingActualStart.Value = CDate(FORMAT_DATE.Invoke(Now, FORMAT_DATE_CONSTANTS.strDTMaskTimeDisplay))
         MeetingActualStart.Checked = True
         ' The picker ends unchecked, so SaveMinutes stores Date.MinValue unless the user ticks it.
         MeetingActualStart.Checked = False
 
-        MeetingActualEnd.Text = FORMAT_DATE.Invoke(Now, FORMAT_DATE_CONSTANTS.strDTMaskTimeDisplay)
+        MeetingActualEnd.Value = CDate(FORMAT_DATE.Invoke(Now, FORMAT_DATE_CONSTANTS.strDTMaskTimeDisplay))
         MeetingActualEnd.Checked = True
         MeetingActualEnd.Checked = False
 

@@ -463,17 +463,17 @@ Partial Public Class MinITTabControl
                 .Range.Cells.Height = 20
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderLeft)
                     .LineStyle = Microsoft.Office.Interop.Word.WdLineStyle.wdLineStyleSingle
-                    .LineWidth = 150
+                    .LineWidth = Microsoft.Office.Interop.Word.WdLineWidth.wdLineWidth150pt
                     .Color = Microsoft.Office.Interop.Word.WdColor.wdColorGray25
                 End With
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderVertical)
                     .LineStyle = Microsoft.Office.Interop.Word.WdLineStyle.wdLineStyleSingle
-                    .LineWidth = 150
+                    .LineWidth = Microsoft.Office.Interop.Word.WdLineWidth.wdLineWidth150pt
                     .Color = Microsoft.Office.Interop.Word.WdColor.wdColorGray25
                 End With
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderHorizontal)
                     .LineStyle = Microsoft.Office.Interop.Word.WdLineStyle.wdLineStyleSingle
-                    .LineWidth = 150
+                    .LineWidth = Microsoft.Office.Interop.Word.WdLineWidth.wdLineWidth150pt
                     .Color = Microsoft.Office.Interop.Word.WdColor.wdColorGray25
                 End With
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderRight)
@@ -614,22 +614,22 @@ Partial Public Class MinITTabControl
                 .Range.Cells.Height = 60
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderLeft)
                     .LineStyle = Microsoft.Office.Interop.Word.WdLineStyle.wdLineStyleSingle
-                    .LineWidth = 150
+                    .LineWidth = Microsoft.Office.Interop.Word.WdLineWidth.wdLineWidth150pt
                     .Color = Microsoft.Office.Interop.Word.WdColor.wdColorGray25
                 End With
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderVertical)
                     .LineStyle = Microsoft.Office.Interop.Word.WdLineStyle.wdLineStyleSingle
-                    .LineWidth = 150
+                    .LineWidth = Microsoft.Office.Interop.Word.WdLineWidth.wdLineWidth150pt
                     .Color = Microsoft.Office.Interop.Word.WdColor.wdColorGray25
                 End With
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderHorizontal)
                     .LineStyle = Microsoft.Office.Interop.Word.WdLineStyle.wdLineStyleSingle
-                    .LineWidth = 150
+                    .LineWidth = Microsoft.Office.Interop.Word.WdLineWidth.wdLineWidth150pt
                     .Color = Microsoft.Office.Interop.Word.WdColor.wdColorGray25
                 End With
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderRight)
                     .LineStyle = Microsoft.Office.Interop.Word.WdLineStyle.wdLineStyleSingle
-                    .LineWidth = 150
+                    .LineWidth = Microsoft.Office.Interop.Word.WdLineWidth.wdLineWidth150pt
                     .Color = Microsoft.Office.Interop.Word.WdColor.wdColorGray25
                 End With
             End With
@@ -654,17 +654,17 @@ Partial Public Class MinITTabControl
                 .Range.Cells.Height = 20
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderLeft)
                     .LineStyle = Microsoft.Office.Interop.Word.WdLineStyle.wdLineStyleSingle
-                    .LineWidth = 150
+                    .LineWidth = Microsoft.Office.Interop.Word.WdLineWidth.wdLineWidth150pt
                     .Color = Microsoft.Office.Interop.Word.WdColor.wdColorGray25
                 End With
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderVertical)
                     .LineStyle = Microsoft.Office.Interop.Word.WdLineStyle.wdLineStyleSingle
-                    .LineWidth = 150
+                    .LineWidth = Microsoft.Office.Interop.Word.WdLineWidth.wdLineWidth150pt
                     .Color = Microsoft.Office.Interop.Word.WdColor.wdColorGray25
                 End With
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderHorizontal)
                     .LineStyle = Microsoft.Office.Interop.Word.WdLineStyle.wdLineStyleSingle
-                    .LineWidth = 150
+                    .LineWidth = Microsoft.Office.Interop.Word.WdLineWidth.wdLineWidth150pt
                     .Color = Microsoft.Office.Interop.Word.WdColor.wdColorGray25
                 End With
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderVertical)
@@ -673,7 +673,7 @@ Partial Public Class MinITTabControl
                 End With
                 With .Borders(Microsoft.Office.Interop.Word.WdBorderType.wdBorderRight)
                     .LineStyle = Microsoft.Office.Interop.Word.WdLineStyle.wdLineStyleSingle
-                    .LineWidth = 150
+                    .LineWidth = Microsoft.Office.Interop.Word.WdLineWidth.wdLineWidth150pt
                     .Color = Microsoft.Office.Interop.Word.WdColor.wdColorGray25
                 End With
             End With

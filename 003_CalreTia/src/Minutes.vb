@@ -339,6 +339,7 @@ ErrorLabel:
                     sqlAdapter.Update(ds)
                 Catch Exp As Exception
                     Dim exp_Message As String = Exp.Message
+                    Return False
                 End Try
 
                 sqlConn.Close()

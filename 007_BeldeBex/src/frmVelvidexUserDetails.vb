@@ -44,7 +44,7 @@ Public Class frmVelvidexUserDetails
                 btnViewPerson.Visible = False
                 chkRestricted.Checked = False
                 chkDisabled.Checked = False
-                cboAccessLevel.SelectedValue = 1
+                cboAccessLevel.SelectedValue = "1"
                 txtPassword.Enabled = True
                 txtPassword.PasswordChar = Chr(0)
             Else
@@ -63,7 +63,7 @@ Public Class frmVelvidexUserDetails
                 txtForenames.Text = .PersonForenames.ToString
                 chkRestricted.Checked = IIf(.UserLevel = 1, True, False) 'Velvidex doesn't implement the restricted access at present
                 chkDisabled.Checked = .UserDisabled
-                cboAccessLevel.SelectedValue = .UserAccess
+                cboAccessLevel.SelectedValue = .UserAccess.ToString
                 txtPassword.Enabled = False
                 txtPassword.PasswordChar = "*"
 

@@ -72,7 +72,7 @@ Module modCryptography
 
   End Function
 
-  Public Function GetLicenceStart(ByVal strLicenceKey As String) As Date
+  Public Function GetLicenceStart(ByVal strLicenceKey As String) As String
 
     Dim strDate As String
     Dim strLicenceDetails As String
@@ -87,7 +87,7 @@ Module modCryptography
       If strDate <> "XX/XX/XX" Then
         strDate = "20" & strDate
       End If
-      Return CType(strDate, Date)
+      Return strDate
     End If
 
   End Function

@@ -227,7 +227,7 @@ CheckUserExit:
         Dim bLicenceDetails As Boolean = False
         Dim strSecurity As String = ""
 
-        mstrApplicationPath = Application.StartupPath & "\"
+        mstrApplicationPath = Application.StartupPath & IO.Path.DirectorySeparatorChar
 
         Try
             xmlConfig = New Xml.XmlTextReader(mstrApplicationPath & "VelvidexConfiguration.xml")
