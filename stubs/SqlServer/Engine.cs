@@ -431,8 +431,8 @@ namespace SqlServerStandIn
 
         static void Infer(Col c, List<object> v)
         {
-            if (v.Count == 0) c.Type = "int";
-            else if (v.Any(x => x is long) && v.All(x => x is long || x is string s && long.TryParse(s, out _)))
+            if (v.Count == 0) return; // no rows to tell by: text (the default), which also holds what later rows bring
+            if (v.Any(x => x is long) && v.All(x => x is long || x is string s && long.TryParse(s, out _)))
                 c.Type = v.All(x => Convert.ToInt64(x, Inv) is >= int.MinValue and <= int.MaxValue) ? "int" : "bigint";
             else if (v.All(x => x is long || x is double)) c.Type = "float";
             else if (v.All(x => x is string s && DtRe.IsMatch(s))) c.Type = "datetime";
