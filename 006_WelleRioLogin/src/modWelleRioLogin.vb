@@ -75,7 +75,7 @@ Module modWelleRioLogin
 
 		'User has been authenticated so proceed to launch the application
 
-		mstrApplication = mstrApplication & ".exe"
+		mstrApplication = mstrApplicationPath & mstrApplication & ".exe"
 
 		Try
 			Shell(mstrApplication & " " & "/user=" & mstrUserId & " /pwd=" & mstrPassword, vbNormalFocus)
@@ -251,11 +251,11 @@ Module modWelleRioLogin
 		Dim bFirstWrite As Boolean = False
 		bDatabaseParams = False
 
-		mstrApplicationPath = Application.StartupPath & "\"
+		mstrApplicationPath = Application.StartupPath & IO.Path.DirectorySeparatorChar
 		'Either open welleRioConfiguration.xml or show the Database wizard
 
 		Try
-			objXmlTextReader = New XmlTextReader(mstrApplicationPath & "welleRioConfiguration.xml")
+			objXmlTextReader = New XmlTextReader(mstrApplicationPath & "WelleRioConfiguration.xml")
 			objXmlTextReader.Read()
 		Catch
 			MsgBox("Could not load the welleRio configuration file." & vbCrLf & "Unable to proceed with the application.", MsgBoxStyle.Exclamation, mstrMessageCaption)
@@ -510,7 +510,7 @@ GetDataSet_ERR:
 		bUserParams = False
 
 		Try
-			objXmlTextReader = New XmlTextReader(mstrApplicationPath & "welleRioPreferences.xml")
+			objXmlTextReader = New XmlTextReader(mstrApplicationPath & "WelleRioPreferences.xml")
 			objXmlTextReader.Read()
 		Catch
 			Exit Function

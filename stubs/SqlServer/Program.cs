@@ -12,9 +12,9 @@ namespace SqlServerStandIn
 {
     static class Program
     {
-        public static string DataDir = Path.Combine(Path.GetTempPath(), "wellerio-sql"), Instance = "WELLERIO", Login = "sa", Password = "WelleRio#1";
+        public static string DataDir = Path.Combine(Path.GetTempPath(), "wellerio-sql"), Instance = "WELLERIO", Login = "sa", Password = "WelleRio#1", Host = "localhost";
         public static int Port = 14333;
-        public static string Server => Environment.MachineName + "\\" + Instance;
+        public static string Server => Host + "\\" + Instance;
 
         static void Main(string[] a)
         {
@@ -26,6 +26,7 @@ namespace SqlServerStandIn
                     case "--data": DataDir = Path.GetFullPath(a[i + 1]); break;
                     case "--login": Login = a[i + 1]; break;
                     case "--password": Password = a[i + 1]; break;
+                    case "--host": Host = a[i + 1]; break; // the server name the SQL Browser reports: one the clients reach
                 }
             Directory.CreateDirectory(DataDir);
             Encoding.RegisterProvider(CodePagesEncodingProvider.Instance);
@@ -53,7 +54,7 @@ namespace SqlServerStandIn
                     if (req.Length == 0 || req[0] < 2 || req[0] > 4) continue;
                     string inst = Encoding.ASCII.GetString(req, 1, req.Length - 1).TrimEnd('\0');
                     if (req[0] == 4 && !inst.Equals(Instance, StringComparison.OrdinalIgnoreCase)) continue;
-                    var b = Encoding.ASCII.GetBytes($"ServerName;{Environment.MachineName};InstanceName;{Instance};IsClustered;No;Version;15.0.2000.5;tcp;{Port};;");
+                    var b = Encoding.ASCII.GetBytes($"ServerName;{Host};InstanceName;{Instance};IsClustered;No;Version;15.0.2000.5;tcp;{Port};;");
                     var r = new byte[3 + b.Length];
                     r[0] = 5; r[1] = (byte)b.Length; r[2] = (byte)(b.Length >> 8);
                     b.CopyTo(r, 3);

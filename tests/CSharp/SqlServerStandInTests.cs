@@ -18,7 +18,7 @@ namespace WelleRio.Tests.CSharp
 		public void TheWizardFindsTheServerAndCreatesAndListsADatabase()
 		{
 			ArrayList servers = SqlServerUtil.GetSqlServerNames();
-			Assert.Contains(Environment.MachineName + "\\WELLERIO", (string[])servers.ToArray(typeof(string)), StringComparer.OrdinalIgnoreCase);
+			Assert.Contains("localhost\\WELLERIO", (string[])servers.ToArray(typeof(string)), StringComparer.OrdinalIgnoreCase);
 
 			string name = "StandIn" + Guid.NewGuid().ToString("N").Substring(0, 8);
 			Assert.False(SqlServerUtil.CheckIfDataBaseExists(Master, name));
