@@ -735,7 +735,7 @@ ErrorHandler:
                         dtpActionCompletion.Checked = False
                     End If
                     '
-                    cboActionOwner.SelectedValue = .ActionOwner
+                    cboActionOwner.SelectedValue = .ActionOwner.ToString
                     cboActionStatus.SelectedValue = .ActionStatus
                     cboActionPriority.SelectedValue = .ActionPriority
                     '

@@ -311,7 +311,7 @@ SaveActionErr:
                         dtpMeetingActualEnd.Checked = False
                     End If
 
-                    cboMeetingMinutesCreatedBy.SelectedValue = .MeetingMinutesCreatedBy
+                    cboMeetingMinutesCreatedBy.SelectedValue = .MeetingMinutesCreatedBy.ToString
 
                 End With
 

@@ -62,7 +62,7 @@ Partial Public Class frmMain
                             ' an unchecked picker is saved as Date.MinValue.
                             Me.dtpDocumentDate.Checked = False
                         End If
-                        Me.cboDocumentAuthor.SelectedValue = .DocumentAuthor
+                        Me.cboDocumentAuthor.SelectedValue = .DocumentAuthor.ToString
                         Me.txtDocumentVersion.Text = .DocumentVersion.ToString
                     End With
                 End If

@@ -649,8 +649,8 @@ ErrorCatch:
 				dtpSequenceInitialDate.Value = .MeetingInitialDate
 			End If
 			' The same stored day goes to both combos; the frequency decides which one is shown.
-			cboSequenceDay.SelectedValue = .MeetingDay
-			cboSequenceWeekDay.SelectedValue = .MeetingDay
+			cboSequenceDay.SelectedValue = .MeetingDay.ToString
+			cboSequenceWeekDay.SelectedValue = .MeetingDay.ToString
 			cboSequenceFrequency.SelectedValue = .MeetingFrequency
 			txtSequenceDateText.Text = .MeetingDateDesc
 			' This is called directly because SelectionChangeCommitted fires only on a user
