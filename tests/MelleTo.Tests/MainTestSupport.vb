@@ -26,31 +26,49 @@ Public Class MainDb
         End Using
         ConnectionString = Server & ";Database=" & name
         Execute(IO.File.ReadAllText(IO.Path.Combine(root, "006_WelleRioLogin", "src", "script.sql")))
-        ' The reader skips element names on line 2, as in the files the program writes itself.
+    End Sub
+
+    ''' <summary>
+    ''' frmMain, shown, as its Load leaves it. Load's handler is taken off (its start reads the
+    ''' test host's own command line and would End the process) and its steps run here: the start
+    ''' as CheckSoftwareConfiguration runs it, with the values the command line /user= /pwd= gives
+    ''' and the licence check cleared as the code does for an unlimited licence, then the rest of
+    ''' Load. Returns Nothing where the start ends the program.
+    ''' </summary>
+    Public Function StartMain(Optional userId As String = "1", Optional password As String = "changeme") As frmMain
+        ' The file sits beside the test host, which all test classes share: written for this
+        ' database just before the start reads it. The reader skips element names on line 2, as in
+        ' the files the program writes itself.
         IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "WelleRioConfiguration.xml"),
             "<?xml version=""1.0"" standalone=""yes""?>" & vbLf & "<NewDataSet xmlns=""WelleRioConfiguration"">" & vbLf &
             "  <DatabaseParameters>" & vbLf & "    <DatabaseType>SQL</DatabaseType>" & vbLf &
             "    <DatabaseConnection>" & Security.SecurityElement.Escape(ConnectionString) & "</DatabaseConnection>" & vbLf &
             "  </DatabaseParameters>" & vbLf & "</NewDataSet>" & vbLf)
-    End Sub
-
-    ''' <summary>
-    ''' frmMain's start as CheckSoftwareConfiguration runs it, from the values the command line
-    ''' /user= /pwd= gives (GetCommandLineDetails reads the process's own command line), with the
-    ''' licence check cleared as the code does for an unlimited licence. Returns Nothing where the
-    ''' start ends the program.
-    ''' </summary>
-    Public Function StartMain(Optional userId As String = "1", Optional password As String = "changeme") As frmMain
         Execute("UPDATE mntConfiguration SET mntLicenceKey = @p0", "TESTKEY")
         Velvidex.mbAccessDatabase = False
         Velvidex.mbLicenceCheckOn = False
         Velvidex.mbLicenceFailure = False
+        ' As in a new process: no node selected yet (node tags repeat between the classes' databases).
+        Velvidex.mstrCurrentTagID = Nothing
+        Velvidex.aVelvidexModule = Velvidex.VelvidexModule.WelleRio
         Velvidex.VelvidexUser = New Velvidex.User With {.UserID = userId, .UserPassword = password}
         If Not (modWelleRioXMLGeneral.PopulateConfigParameters() AndAlso VelvidexUtilities.GetDatabaseParameters() AndAlso
-                VelvidexUtilities.GetUsersDatabaseDetails() AndAlso VelvidexUtilities.RetrieveUserAccessLevels()) Then Return Nothing
-        VelvidexUtilities.PopulateReferenceData()
+                VelvidexUtilities.GetUsersDatabaseDetails() AndAlso
+                (Not Velvidex.mbUserAccessTable OrElse VelvidexUtilities.RetrieveUserAccessLevels())) Then Return Nothing
         Dim frm As New frmMain
+        GetType(Form).GetEvent("Load").RemoveEventHandler(frm, [Delegate].CreateDelegate(GetType(EventHandler), frm,
+            GetType(frmMain).GetMethod("frmMainLoad", BindingFlags.NonPublic Or BindingFlags.Instance)))
+        frm.Show()
+        VelvidexUtilities.PopulateReferenceData()
         Assert.True(frm.PopulateTreeView())
+        frm.sbrMain.Panels(0).Text = Velvidex.VelvidexUser.UserName
+        frm.sbrMain.Panels(2).Text = If(Velvidex.mbReadOnly, "Read Only", "")
+        For Each name As String In {"InitialiseMenus", "PopulateComboBoxes", "PopulateTabStructure", "InitialiseAttendeeDataGrid", "InitialiseActionUpdatesDataGrid"}
+            Handler(frm, name)
+        Next
+        For Each flag As String In {"mbMinutesModified", "mbSequenceModified", "mbActionsModified"}
+            GetType(frmMain).GetField(flag, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, False)
+        Next
         Return frm
     End Function
 
@@ -161,3 +179,37 @@ Public Class Answerer
         Return a.Messages
     End Function
 End Class
+
+''' <summary>What the main window's tests reach in frmMain: its tree nodes, its own handlers, its file dialogs.</summary>
+Public Module MainWindow
+    Public Function FindNode(nodes As TreeNodeCollection, tag As String) As TreeNode
+        For Each n As TreeNode In nodes
+            If CStr(n.Tag) = tag Then Return n
+            Dim found As TreeNode = FindNode(n.Nodes, tag)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Calls one of frmMain's own (private) members, as its event or Load would.</summary>
+    Public Function Handler(frm As frmMain, name As String, ParamArray args() As Object) As Object
+        Return GetType(frmMain).GetMethod(name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
+    End Function
+
+    ''' <summary>Answers the next file dialog (Mono's dialog form in Application.OpenForms) with a file.</summary>
+    Public Sub AnswerFileDialog(path As String)
+        Dim t As New Windows.Forms.Timer With {.Interval = 100}
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If f.Visible AndAlso f.GetType().Name = "DialogForm" Then
+                                       t.Stop()
+                                       Dim dlg As Object = f.GetType().GetField("owner", flags).GetValue(f)
+                                       DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = path
+                                       f.BeginInvoke(New MethodInvoker(Sub() DirectCast(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()))
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+    End Sub
+End Module

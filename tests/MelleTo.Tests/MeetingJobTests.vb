@@ -13,59 +13,6 @@ Public Class MeetingJobTests
         mDb = db
     End Sub
 
-    ''' <summary>
-    ''' frmMain as its Load leaves it. StartMain has run the start; the Load handler is taken off
-    ''' before the form is shown (it would run the start again from the test host's command line
-    ''' and End the process), and the rest of the load (combos, tabs, grids, modified flags cleared) runs here.
-    ''' </summary>
-    Private Function ShowMain() As frmMain
-        ' The code reads and writes dates in the regional format (en-US, else day/month/year).
-        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.GetCultureInfo("en-GB")
-        Dim frm As frmMain = mDb.StartMain()
-        Dim load As MethodInfo = GetType(frmMain).GetMethod("frmMainLoad", BindingFlags.NonPublic Or BindingFlags.Instance)
-        GetType(Form).GetEvent("Load").RemoveEventHandler(frm, [Delegate].CreateDelegate(GetType(EventHandler), frm, load))
-        frm.Show()
-        frm.PopulateComboBoxes()
-        For Each name As String In {"PopulateTabStructure", "InitialiseAttendeeDataGrid", "InitialiseActionUpdatesDataGrid"}
-            Handler(frm, name)
-        Next
-        For Each flag As String In {"mbMinutesModified", "mbSequenceModified", "mbActionsModified"}
-            GetType(frmMain).GetField(flag, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, False)
-        Next
-        Return frm
-    End Function
-
-    ''' <summary>Calls one of frmMain's own (private) handlers, as its event would.</summary>
-    Private Shared Function Handler(frm As frmMain, name As String, ParamArray args() As Object) As Object
-        Return GetType(frmMain).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
-    End Function
-
-    Private Shared Function FindNode(nodes As TreeNodeCollection, tag As String) As TreeNode
-        For Each n As TreeNode In nodes
-            If CStr(n.Tag) = tag Then Return n
-            Dim found As TreeNode = FindNode(n.Nodes, tag)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
-    ''' <summary>Answers the next file dialog (Mono's dialog form in Application.OpenForms) with a file.</summary>
-    Private Shared Sub AnswerFileDialog(path As String)
-        Dim t As New Windows.Forms.Timer With {.Interval = 100}
-        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If f.Visible AndAlso f.GetType().Name = "DialogForm" Then
-                                       t.Stop()
-                                       Dim dlg As Object = f.GetType().GetField("owner", flags).GetValue(f)
-                                       DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = path
-                                       f.BeginInvoke(New MethodInvoker(Sub() DirectCast(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()))
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-    End Sub
-
     Private Function NewProgramme(name As String) As Integer
         Return CInt(mDb.Execute("INSERT INTO prgProgramme (prgProgrammeName, prgProgrammeCode, prgProgParentOrgID, prgProgSubProgramme, prgProgParentProgID, prgProgDisabled) VALUES (@p0, 'PG', 1, 0, 0, 0); SELECT @@IDENTITY", name))
     End Function
@@ -111,7 +58,7 @@ Public Class MeetingJobTests
         Dim parentTag As String = Nothing, nodeText As String = Nothing
         Dim messages = Answerer.Run(Sub(a) AnswerNewSequenceSearch(a, prg),
                                     Sub()
-                                        Using frm As frmMain = ShowMain()
+                                        Using frm As frmMain = mDb.StartMain()
                                             frm.btnSequenceSearch.PerformClick()
                                             frm.txtSequenceTitle.Text = "Harbour Board"
                                             frm.cboSequenceFrequency.SelectedValue = "M"
@@ -137,7 +84,7 @@ Public Class MeetingJobTests
         Answerer.Run(Sub(a)
                      End Sub,
                      Sub()
-                         Using frm As frmMain = ShowMain()
+                         Using frm As frmMain = mDb.StartMain()
                              parentTag = CStr(FindNode(frm.tvwMainLeft.Nodes, "MS" & seq).Parent.Tag)
                          End Using
                      End Sub)
@@ -163,7 +110,7 @@ Public Class MeetingJobTests
                                                                    End Sub)
                                     End Sub,
                                     Sub()
-                                        Using frm As frmMain = ShowMain()
+                                        Using frm As frmMain = mDb.StartMain()
                                             frm.btnSequenceSearch.PerformClick()
                                             frm.txtSequenceTitle.Text = "Slipway Board"
                                             frm.btnSave.PerformClick()
@@ -180,7 +127,7 @@ Public Class MeetingJobTests
         Dim prg As Integer = NewProgramme("Canal Programme")
         Dim messages = Answerer.Run(Sub(a) AnswerNewSequenceSearch(a, prg),
                                     Sub()
-                                        Using frm As frmMain = ShowMain()
+                                        Using frm As frmMain = mDb.StartMain()
                                             frm.btnSequenceSearch.PerformClick()
                                             frm.txtSequencePurpose.Text = "Locks"
                                             frm.btnSave.PerformClick()
@@ -199,7 +146,7 @@ Public Class MeetingJobTests
         Dim messages = Answerer.Run(Sub(a)
                                     End Sub,
                                     Sub()
-                                        Using frm As frmMain = ShowMain()
+                                        Using frm As frmMain = mDb.StartMain()
                                             frm.tvwMainLeft.SelectedNode = FindNode(frm.tvwMainLeft.Nodes, "MS" & seq)
                                             frm.btnMinutesNew.PerformClick()
                                             frm.txtMeetingCode.Text = "QB-1"
@@ -238,7 +185,7 @@ Public Class MeetingJobTests
         Dim messages = Answerer.Run(Sub(a)
                                     End Sub,
                                     Sub()
-                                        Using frm As frmMain = ShowMain()
+                                        Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
                                             frm.cboMinutesAttendees.SelectedValue = person.ToString
                                             frm.btnMinutesAttendeesAdd.PerformClick()
@@ -256,7 +203,7 @@ Public Class MeetingJobTests
         Dim messages = Answerer.Run(Sub(a)
                                     End Sub,
                                     Sub()
-                                        Using frm As frmMain = ShowMain()
+                                        Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
                                             frm.dtpMeetingExpectedStart.Value = #3/2/2026 10:30:00 AM#
                                             frm.dtpMeetingExpectedEnd.Value = #3/2/2026 10:00:00 AM#
@@ -276,7 +223,7 @@ Public Class MeetingJobTests
         Dim messages = Answerer.Run(Sub(a)
                                     End Sub,
                                     Sub()
-                                        Using frm As frmMain = ShowMain()
+                                        Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
                                             frm.tabMinutesActions.SelectedTab = frm.tbpActions
                                             frm.btnActionNew.PerformClick()
@@ -315,7 +262,7 @@ Public Class MeetingJobTests
         Dim messages = Answerer.Run(Sub(a)
                                     End Sub,
                                     Sub()
-                                        Using frm As frmMain = ShowMain()
+                                        Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
                                             frm.tabMinutesActions.SelectedTab = frm.tbpDocuments
                                             AnswerFileDialog(file)
@@ -342,7 +289,7 @@ Public Class MeetingJobTests
         Dim messages = Answerer.Run(Sub(a)
                                     End Sub,
                                     Sub()
-                                        Using frm As frmMain = ShowMain()
+                                        Using frm As frmMain = mDb.StartMain()
                                             frm.mnuMainTasksPersonnel.PerformClick()
                                             Dim item As ListViewItem = frm.lvwTasks.Items.Cast(Of ListViewItem).First(Function(i) CStr(i.Tag) = task.ToString)
                                             item.Selected = True
