@@ -18,24 +18,24 @@ Public Class UserMaintenanceTests
     <Fact>
     Public Sub NewUserLinkedToPersonIsSavedWithThatPersonsId()
         Dim personId As Integer = mDb.AddPerson("Linkwell", "Anna")
-        FormDriver.Run(Sub(d)
-                           d.OnForm(Of frmVelvidexUserDetails)(Sub(f)
-                                                                   f.txtUsername.Text = "annalink"
-                                                                   f.txtPassword.Text = "secret1"
-                                                                   FormDriver.Click(f, "btnPersonnelLinkClick")
-                                                                   FormDriver.Click(f, "btnOKClick")
-                                                               End Sub)
-                           d.OnForm(Of frmPersonnelSelect)(Sub(f)
-                                                               Item(f.lvwPersonnelSelect, personId).Selected = True
-                                                               FormDriver.Click(f, "btnOKClick")
-                                                           End Sub)
-                       End Sub,
-                       Sub()
-                           Using main As New frmVelvidexUserMaintenance
-                               FormDriver.Click(main, "btnUserNewClick")
-                               Assert.Equal("annalink", Item(main.lvwUserSelect, personId).Text)
-                           End Using
-                       End Sub)
+        Answerer.Run(Sub(d)
+                         d.OnForm(Of frmVelvidexUserDetails)(Sub(f)
+                                                                 f.txtUsername.Text = "annalink"
+                                                                 f.txtPassword.Text = "secret1"
+                                                                 Click(f, "btnPersonnelLinkClick")
+                                                                 Click(f, "btnOKClick")
+                                                             End Sub)
+                         d.OnForm(Of frmPersonnelSelect)(Sub(f)
+                                                             Item(f.lvwPersonnelSelect, personId).Selected = True
+                                                             Click(f, "btnOKClick")
+                                                         End Sub)
+                     End Sub,
+                     Sub()
+                         Using main As New frmVelvidexUserMaintenance
+                             Click(main, "btnUserNewClick")
+                             Assert.Equal("annalink", Item(main.lvwUserSelect, personId).Text)
+                         End Using
+                     End Sub)
         Dim rows As DataTable = mDb.Query("SELECT * FROM mntUser WHERE mntUserName = @p0", "annalink")
         Assert.Equal(1, rows.Rows.Count)
         Assert.Equal(personId, CInt(rows.Rows(0)("mntUserId")))
@@ -48,24 +48,24 @@ Public Class UserMaintenanceTests
         Dim personId As Integer = mDb.AddPerson("Editson", "Ed")
         mDb.AddUser(personId, "ededit", "secret2", 1)
         Dim shown As String = ""
-        FormDriver.Run(Sub(d)
-                           d.OnForm(Of frmVelvidexUserDetails)(Sub(f)
-                                                                   f.cboAccessLevel.SelectedValue = "2"
-                                                                   f.chkDisabled.Checked = True
-                                                                   FormDriver.Click(f, "btnOKClick")
-                                                               End Sub)
-                           d.OnForm(Of frmVelvidexUserMaintenance)(Sub(f)
-                                                                       Item(f.lvwUserSelect, personId).Selected = True
-                                                                       FormDriver.Click(f, "btnUserEditClick")
-                                                                       shown = Item(f.lvwUserSelect, personId).SubItems(3).Text & "/" & Item(f.lvwUserSelect, personId).SubItems(5).Text
-                                                                       f.Close()
-                                                                   End Sub)
-                       End Sub,
-                       Sub()
-                           Using main As New frmVelvidexUserMaintenance
-                               main.ShowDialog()
-                           End Using
-                       End Sub)
+        Answerer.Run(Sub(d)
+                         d.OnForm(Of frmVelvidexUserDetails)(Sub(f)
+                                                                 f.cboAccessLevel.SelectedValue = "2"
+                                                                 f.chkDisabled.Checked = True
+                                                                 Click(f, "btnOKClick")
+                                                             End Sub)
+                         d.OnForm(Of frmVelvidexUserMaintenance)(Sub(f)
+                                                                     Item(f.lvwUserSelect, personId).Selected = True
+                                                                     Click(f, "btnUserEditClick")
+                                                                     shown = Item(f.lvwUserSelect, personId).SubItems(3).Text & "/" & Item(f.lvwUserSelect, personId).SubItems(5).Text
+                                                                     f.Close()
+                                                                 End Sub)
+                     End Sub,
+                     Sub()
+                         Using main As New frmVelvidexUserMaintenance
+                             main.ShowDialog()
+                         End Using
+                     End Sub)
         Assert.Equal("Read Only/Yes", shown)
         Dim row As DataRow = mDb.Query("SELECT * FROM mntUser WHERE mntUserId = @p0", personId).Rows(0)
         Assert.Equal("2", row("mntUserAccess").ToString())
@@ -75,21 +75,21 @@ Public Class UserMaintenanceTests
     <Fact>
     Public Sub PersonIsAdded()
         Dim newId As String = ""
-        FormDriver.Run(Sub(d)
-                           d.OnForm(Of frmPersonnelDetails)(Sub(f)
-                                                                f.txtSurname.Text = "Addams"
-                                                                f.txtForenames.Text = "Mo"
-                                                                f.txtContactEmail.Text = "mo.addams@example.com"
-                                                                f.ntxStandardRate.Text = "45.50"
-                                                                FormDriver.Click(f, "btnOKClick")
-                                                            End Sub)
-                       End Sub,
-                       Sub()
-                           Using sel As New frmPersonnelSelect
-                               FormDriver.Click(sel, "btnPersonnelAddClick")
-                               newId = CStr(sel.lvwPersonnelSelect.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Addams, Mo").Tag)
-                           End Using
-                       End Sub)
+        Answerer.Run(Sub(d)
+                         d.OnForm(Of frmPersonnelDetails)(Sub(f)
+                                                              f.txtSurname.Text = "Addams"
+                                                              f.txtForenames.Text = "Mo"
+                                                              f.txtContactEmail.Text = "mo.addams@example.com"
+                                                              f.ntxStandardRate.Text = "45.50"
+                                                              Click(f, "btnOKClick")
+                                                          End Sub)
+                     End Sub,
+                     Sub()
+                         Using sel As New frmPersonnelSelect
+                             Click(sel, "btnPersonnelAddClick")
+                             newId = CStr(sel.lvwPersonnelSelect.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Addams, Mo").Tag)
+                         End Using
+                     End Sub)
         Dim row As DataRow = mDb.Query("SELECT * FROM mntPersonnel WHERE mntPersonEmail = @p0", "mo.addams@example.com").Rows(0)
         Assert.Equal(newId, row("mntPersonId").ToString())
         Assert.Equal("Addams", row("mntPersonSurname").ToString())
@@ -102,20 +102,20 @@ Public Class UserMaintenanceTests
             String.Join(vbTab, "Olive", "Outlook", "Ms", "Acme", "Sales", "Manager", "olive@example.com", "0101", "0102", "1 High St", "0701"),
             String.Join(vbTab, "Oscar", "Import", "Mr", "Acme", "IT", "Engineer", "oscar@example.com", "0201", "0202", "2 High St", "0702")})
         mDb.Apply(licenceUsers:=5)
-        Dim messages = FormDriver.Run(Sub(d)
-                                          d.OnForm(Of frmVelvidexUserOutlookImport)(Sub(f)
-                                                                                        For Each i As ListViewItem In f.lvwContactsSelect.Items
-                                                                                            i.Checked = True
-                                                                                        Next
-                                                                                        FormDriver.Click(f, "btnImportSelectedClick")
-                                                                                    End Sub)
-                                      End Sub,
-                                      Sub()
-                                          Using main As New frmVelvidexUserMaintenance
-                                              FormDriver.Click(main, "mnuImportClick")
-                                              Assert.Contains(main.lvwUserSelect.Items.Cast(Of ListViewItem), Function(i) i.Text = "OliveOutlook")
-                                          End Using
-                                      End Sub)
+        Dim messages = Answerer.Run(Sub(d)
+                                        d.OnForm(Of frmVelvidexUserOutlookImport)(Sub(f)
+                                                                                      For Each i As ListViewItem In f.lvwContactsSelect.Items
+                                                                                          i.Checked = True
+                                                                                      Next
+                                                                                      Click(f, "btnImportSelectedClick")
+                                                                                  End Sub)
+                                    End Sub,
+                                    Sub()
+                                        Using main As New frmVelvidexUserMaintenance
+                                            Click(main, "mnuImportClick")
+                                            Assert.Contains(main.lvwUserSelect.Items.Cast(Of ListViewItem), Function(i) i.Text = "OliveOutlook")
+                                        End Using
+                                    End Sub)
         Assert.Equal({"2 Outlook contacts successfully imported into welleRio."}, messages.ToArray())
         For Each email As String In {"olive@example.com", "oscar@example.com"}
             Dim person As DataRow = mDb.Query("SELECT * FROM mntPersonnel WHERE mntPersonEmail = @p0", email).Rows(0)
@@ -134,25 +134,25 @@ Public Class UserMaintenanceTests
         mDb.Execute("INSERT INTO prjProject (prjProjectName, prjProjectCode, prjProjectParentProgId, prjProjectParentOrgId, prjProjectParentProjectID, prjProjectSubProject, prjProjectDisabled, prjProjectInitiative) VALUES (@p0, @p1, @p2, 1, 0, 0, 0, 0)", "Project A", "JA", prgId)
         Dim prjId As Integer = CInt(mDb.Query("SELECT prjProjectId FROM prjProject WHERE prjProjectName = @p0", "Project A").Rows(0)(0))
         Dim ticked As New List(Of String)
-        FormDriver.Run(Sub(d)
-                           d.OnForm(Of frmVelvidexUserAccess)(Sub(f)
-                                                                  Dim found As Boolean
-                                                                  f.FindTreeNode(f.tvwStructure, f.tvwStructure.Nodes(0), "PG" & prgId, found)
-                                                                  f.tvwStructure.SelectedNode.Checked = True
-                                                                  found = False
-                                                                  f.FindTreeNode(f.tvwStructure, f.tvwStructure.Nodes(0), "PJ" & prjId, found)
-                                                                  f.tvwStructure.SelectedNode.Checked = True
-                                                                  FormDriver.Click(f, "btnOKClick")
-                                                              End Sub)
-                       End Sub,
-                       Sub()
-                           Using f As New frmVelvidexUserAccess(personId)
-                               f.ShowDialog()
-                           End Using
-                           Using f As New frmVelvidexUserAccess(personId)
-                               ticked.AddRange(AllNodes(f.tvwStructure.Nodes).Where(Function(n) n.Checked).Select(Function(n) CStr(n.Tag)))
-                           End Using
-                       End Sub)
+        Answerer.Run(Sub(d)
+                         d.OnForm(Of frmVelvidexUserAccess)(Sub(f)
+                                                                Dim found As Boolean
+                                                                f.FindTreeNode(f.tvwStructure, f.tvwStructure.Nodes(0), "PG" & prgId, found)
+                                                                f.tvwStructure.SelectedNode.Checked = True
+                                                                found = False
+                                                                f.FindTreeNode(f.tvwStructure, f.tvwStructure.Nodes(0), "PJ" & prjId, found)
+                                                                f.tvwStructure.SelectedNode.Checked = True
+                                                                Click(f, "btnOKClick")
+                                                            End Sub)
+                     End Sub,
+                     Sub()
+                         Using f As New frmVelvidexUserAccess(personId)
+                             f.ShowDialog()
+                         End Using
+                         Using f As New frmVelvidexUserAccess(personId)
+                             ticked.AddRange(AllNodes(f.tvwStructure.Nodes).Where(Function(n) n.Checked).Select(Function(n) CStr(n.Tag)))
+                         End Using
+                     End Sub)
         Dim saved = mDb.Query("SELECT * FROM mntUserAccess WHERE mntUserId = @p0", personId).Rows.Cast(Of DataRow).Select(Function(r) r("mntUserAccessType").ToString() & r("mntUserAccessItemId").ToString()).ToList()
         Assert.Equal({"ORG1", "PRG" & prgId, "PRJ" & prjId}, saved.OrderBy(Function(s) s).ToArray())
         Assert.Contains("PG" & prgId, ticked)
@@ -178,9 +178,7 @@ Public Class UserMaintenanceTests
         mstrCurrentUserId = personId.ToString()
         mstrCurrentPassword = "secret4"
         Dim result As Boolean = True
-        Dim messages = FormDriver.Run(Sub(d)
-                                      End Sub,
-                                      Sub() result = GetType(modVelvidexUserMaintenance).GetMethod("CheckUserTable", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing))
+        Dim messages = Answerer.Run(Sub() result = GetType(modVelvidexUserMaintenance).GetMethod("CheckUserTable", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing))
         Assert.False(result)
         Assert.Equal({"User must have welleRio administrator privileges to access the User Maintenance module."}, messages.ToArray())
     End Sub
@@ -188,19 +186,19 @@ Public Class UserMaintenanceTests
     <Fact>
     Public Sub FiveCharacterPasswordIsRefusedAndNothingSaved()
         Dim before As Integer = mDb.Query("SELECT * FROM mntUser").Rows.Count
-        Dim messages = FormDriver.Run(Sub(d)
-                                          d.OnForm(Of frmVelvidexUserDetails)(Sub(f)
-                                                                                  f.txtUsername.Text = "shortpw"
-                                                                                  f.txtPassword.Text = "abc12"
-                                                                                  FormDriver.Click(f, "btnOKClick")
-                                                                                  f.Close()
-                                                                              End Sub)
-                                      End Sub,
-                                      Sub()
-                                          Using main As New frmVelvidexUserMaintenance
-                                              FormDriver.Click(main, "btnUserNewClick")
-                                          End Using
-                                      End Sub)
+        Dim messages = Answerer.Run(Sub(d)
+                                        d.OnForm(Of frmVelvidexUserDetails)(Sub(f)
+                                                                                f.txtUsername.Text = "shortpw"
+                                                                                f.txtPassword.Text = "abc12"
+                                                                                Click(f, "btnOKClick")
+                                                                                f.Close()
+                                                                            End Sub)
+                                    End Sub,
+                                    Sub()
+                                        Using main As New frmVelvidexUserMaintenance
+                                            Click(main, "btnUserNewClick")
+                                        End Using
+                                    End Sub)
         Assert.Equal({"Please enter a password of at least six characters."}, messages.ToArray())
         Assert.Equal(before, mDb.Query("SELECT * FROM mntUser").Rows.Count)
         Assert.Equal(0, mDb.Query("SELECT * FROM mntUser WHERE mntUserName = @p0", "shortpw").Rows.Count)
@@ -211,19 +209,19 @@ Public Class UserMaintenanceTests
         Dim personId As Integer = mDb.AddPerson("Taken", "Tom")
         mDb.AddUser(personId, "tomtaken", "secret5", 1)
         Dim changed As Boolean = True
-        Dim messages = FormDriver.Run(Sub(d)
-                                          d.OnForm(Of frmPersonnelSelect)(Sub(f)
-                                                                              Item(f.lvwPersonnelSelect, personId).Selected = True
-                                                                              FormDriver.Click(f, "btnOKClick")
-                                                                              changed = f.ChangePersonnel
-                                                                              f.Close()
-                                                                          End Sub)
-                                      End Sub,
-                                      Sub()
-                                          Using sel As New frmPersonnelSelect
-                                              sel.ShowDialog()
-                                          End Using
-                                      End Sub)
+        Dim messages = Answerer.Run(Sub(d)
+                                        d.OnForm(Of frmPersonnelSelect)(Sub(f)
+                                                                            Item(f.lvwPersonnelSelect, personId).Selected = True
+                                                                            Click(f, "btnOKClick")
+                                                                            changed = f.ChangePersonnel
+                                                                            f.Close()
+                                                                        End Sub)
+                                    End Sub,
+                                    Sub()
+                                        Using sel As New frmPersonnelSelect
+                                            sel.ShowDialog()
+                                        End Using
+                                    End Sub)
         Assert.Equal({"A user account has already been configured for this personnel record."}, messages.ToArray())
         Assert.False(changed)
     End Sub

@@ -77,9 +77,7 @@ Public Class TabControlTests
         Dim attendees As DataTable = Nothing
         Dim minutes As New List(Of String)
         Dim cost As String = ""
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
+        Dim messages = Answerer.Run(Sub()
                                         Using frm = Open()
                                             AddMinute(frm)
                                             AddAttendee(frm, mPersonId)
@@ -106,9 +104,7 @@ Public Class TabControlTests
     <Fact>
     Public Sub SaveFollowsTheSelectedTab()
         Dim states As New List(Of Boolean)
-        Answerer.Run(Sub(a)
-                     End Sub,
-                     Sub()
+        Answerer.Run(Sub()
                          Using frm = Open()
                              frm.MinIT.TabControl.SelectedIndex = 1
                              states.Add(frm.btnSave.Enabled)
@@ -122,9 +118,7 @@ Public Class TabControlTests
     <Fact>
     Public Sub ActionWithAnUpdateIsSaved()
         Dim intActionId As Integer
-        Answerer.Run(Sub(a)
-                     End Sub,
-                     Sub()
+        Answerer.Run(Sub()
                          Using frm = Open()
                              AddMinute(frm)
                              intActionId = AddActionWithUpdate(frm, mPersonId)
@@ -141,9 +135,7 @@ Public Class TabControlTests
 
     <Fact>
     Public Sub MinutesDocumentHoldsTheMinutesActions()
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
+        Dim messages = Answerer.Run(Sub()
                                         Using frm = Open()
                                             AddMinute(frm)
                                             AddActionWithUpdate(frm, mPersonId)
@@ -161,9 +153,7 @@ Public Class TabControlTests
     <Fact>
     Public Sub AssignedTaskRowExists()
         Dim intActionId As Integer
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
+        Dim messages = Answerer.Run(Sub()
                                         Using frm = Open()
                                             AddMinute(frm)
                                             intActionId = AddActionWithUpdate(frm, mPersonId)

@@ -8,7 +8,7 @@ Public Class LoginTests
 
     Public Sub New(db As LoginDb)
         mDb = db
-        mDb.Scalar("update mntParams set mntParamValue='1' where mntParamName='Activated'")
+        mDb.Execute("update mntParams set mntParamValue='1' where mntParamName='Activated'")
         mDb.WriteConfig()
         PlaceHolder()
         Started()
@@ -44,7 +44,7 @@ Public Class LoginTests
 
     <Fact>
     Public Sub DisabledUser_IsRefused()
-        mDb.Scalar("INSERT INTO mntUser (mntUserId, mntUserName, mntUserPassword, mntUserAccess, mntUserLevel, mntUserDisabled) VALUES (@p0, @p1, @p2, 1, 0, 1)", 2, "jbloggs", "secret1")
+        mDb.Execute("INSERT INTO mntUser (mntUserId, mntUserName, mntUserPassword, mntUserAccess, mntUserLevel, mntUserDisabled) VALUES (@p0, @p1, @p2, 1, 0, 1)", 2, "jbloggs", "secret1")
 
         Dim result As List(Of String) = Scenario.Run("login", "jbloggs", "secret1")
 
@@ -59,7 +59,7 @@ Public Class FirstStartTests
 
     <Fact>
     Public Sub Wizard_CreatesDatabaseFromScript_AndConfigurationHoldsConnection()
-        Dim name As String = LoginDb.NewName()
+        Dim name As String = LoginDb.NewName("LoginTests")
         IO.File.Copy(LoginDb.RepoFile("006_WelleRioLogin", "src", "WelleRioConfiguration.xml"), LoginDb.AppFile("WelleRioConfiguration.xml"), True)
         LoginDb.EnsureServer()
 
@@ -97,6 +97,6 @@ Public Class ActivationTests
         Assert.Equal({"MSG Invalid activation key entered."}, result.Where(Function(l) l.StartsWith("MSG ")))
         Assert.Contains("ACTIVATED 0", result)
         Assert.DoesNotContain("SHOWN frmWelleRioLogin", result)
-        Assert.Equal("0", mDb.Scalar("SELECT mntParamValue FROM mntParams WHERE mntParamName = 'Activated'"))
+        Assert.Equal("0", mDb.Execute("SELECT mntParamValue FROM mntParams WHERE mntParamName = 'Activated'"))
     End Sub
 End Class

@@ -9,33 +9,15 @@ Option Strict Off
 ''' the test output folder (Scenario), as a user starts it from the program folder.
 ''' </summary>
 Public Class LoginDb
-    Public Const Server As String = "127.0.0.1,14333"
-    Public Const Master As String = "Data Source=" & Server & ";User ID=sa;Password=WelleRio#1;Database=master"
-    Private Shared mServer As Process
-    Public ReadOnly Name As String
-    Public ReadOnly ConnectionString As String
+    Inherits StandInDatabase
 
     Public Sub New()
-        EnsureServer()
-        Name = NewName()
-        Using cn As New SqlClient.SqlConnection(Master)
-            cn.Open()
-            Call New SqlClient.SqlCommand("CREATE DATABASE [" & Name & "]", cn).ExecuteNonQuery()
-        End Using
-        ConnectionString = "Data Source=" & Server & ";User ID=sa;Password=WelleRio#1;Database=" & Name & ";"
-        Using cn As New SqlClient.SqlConnection(ConnectionString)
-            cn.Open()
-            Call New SqlClient.SqlCommand(IO.File.ReadAllText(AppFile("script.sql")), cn).ExecuteNonQuery()
-        End Using
+        MyBase.New("LoginTests")
         'mntParams as the login itself creates and seeds it (Activated 0)
         ResetLogin()
         mstrConn = ConnectionString
         PopulateMailSettings()
     End Sub
-
-    Public Shared Function NewName() As String
-        Return "LoginTests" & Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
 
     ''' <summary>A file beside the login program (the test output folder).</summary>
     Public Shared Function AppFile(name As String) As String
@@ -56,51 +38,6 @@ Public Class LoginDb
         mstrConn = ConnectionString
         SaveNewConfigParameters()
         ResetLogin()
-    End Sub
-
-    Public Function Scalar(sql As String, ParamArray values() As Object) As Object
-        Using cn As New SqlClient.SqlConnection(ConnectionString)
-            cn.Open()
-            Dim cmd As New SqlClient.SqlCommand(sql, cn)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
-
-    Private Shared Function Listening() As Boolean
-        Try
-            Using c As New Net.Sockets.TcpClient()
-                c.Connect("127.0.0.1", 14333)
-                Return True
-            End Using
-        Catch
-            Return False
-        End Try
-    End Function
-
-    ''' <summary>A path in the repository the test runs from.</summary>
-    Public Shared Function RepoFile(ParamArray parts() As String) As String
-        Dim dir As String = AppFile("")
-        Do While dir IsNot Nothing AndAlso Not IO.Directory.Exists(IO.Path.Combine(dir, "006_WelleRioLogin"))
-            dir = IO.Path.GetDirectoryName(dir)
-        Loop
-        Return IO.Path.Combine({dir}.Concat(parts).ToArray())
-    End Function
-
-    Public Shared Sub EnsureServer()
-        If Listening() Then Exit Sub
-        Dim dll As String = IO.Directory.GetFiles(RepoFile("stubs", "SqlServer", "bin"), "*.dll", IO.SearchOption.AllDirectories).First(Function(f) IO.Path.GetFileName(f) = "SqlServerStandIn.dll" OrElse IO.Path.GetFileName(f) = "SqlServer.dll")
-        Dim data As String = IO.Path.Combine(IO.Path.GetTempPath(), "login-sql-" & Guid.NewGuid().ToString("N").Substring(0, 8))
-        IO.Directory.CreateDirectory(data)
-        mServer = Process.Start(New ProcessStartInfo("dotnet", """" & dll & """ --port 14333 --instance WELLERIO --data """ & data & """") With {.UseShellExecute = False})
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not mServer.HasExited Then mServer.Kill()
-        For i As Integer = 1 To 100
-            If Listening() Then Exit Sub
-            Threading.Thread.Sleep(200)
-        Next
-        Throw New Exception("SQL Server stand-in did not start")
     End Sub
 End Class
 
@@ -146,74 +83,9 @@ Public Module MainProgram
 End Module
 
 ''' <summary>
-''' Answers the forms a job opens: a WinForms timer on the job's thread acts once on each awaited form
-''' (posted, so the timer keeps running in nested dialogs) and closes every message box, keeping its text.
-''' </summary>
-Public Class FormDriver
-    Private ReadOnly mTimer As New Windows.Forms.Timer With {.Interval = 100}
-    Private ReadOnly mActions As New Dictionary(Of Type, Action(Of Form))
-    Private ReadOnly mSeen As New HashSet(Of Form)
-    Public ReadOnly Messages As New List(Of String)
-    Public ReadOnly Shown As New List(Of Type)
-
-    Public Sub New()
-        AddHandler mTimer.Tick, AddressOf OnTick
-        mTimer.Start()
-    End Sub
-
-    Public Sub OnForm(Of T As Form)(act As Action(Of T))
-        mActions(GetType(T)) = Sub(f) act(DirectCast(f, T))
-    End Sub
-
-    Private Sub OnTick(sender As Object, e As EventArgs)
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Visible OrElse mSeen.Contains(f) Then Continue For
-            If f.GetType().FullName = "System.Windows.Forms.MessageBox+MessageBoxForm" Then
-                mSeen.Add(f)
-                Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                Console.WriteLine("MSG " & Messages.Last().Replace(vbCrLf, " ").Replace(vbLf, " "))
-                f.DialogResult = DialogResult.OK
-            Else
-                mSeen.Add(f)
-                Shown.Add(f.GetType())
-                Console.WriteLine("SHOWN " & f.GetType().Name)
-                If mActions.ContainsKey(f.GetType()) Then
-                    Dim act As Action(Of Form) = mActions(f.GetType())
-                    f.BeginInvoke(New MethodInvoker(Sub() act(f)))
-                Else
-                    f.Close()
-                End If
-            End If
-        Next
-    End Sub
-
-    ''' <summary>Runs a job on its own UI thread with a driver, failing if it has not ended in time.</summary>
-    Public Shared Function Run(setup As Action(Of FormDriver), job As Action) As FormDriver
-        Dim err As Exception = Nothing
-        Dim d As FormDriver = Nothing
-        Dim t As New Threading.Thread(Sub()
-                                          d = New FormDriver
-                                          Try
-                                              setup(d)
-                                              job()
-                                          Catch ex As Exception
-                                              err = ex
-                                          Finally
-                                              d.mTimer.Stop()
-                                          End Try
-                                      End Sub)
-        t.SetApartmentState(Threading.ApartmentState.STA)
-        t.Start()
-        If Not t.Join(TimeSpan.FromSeconds(90)) Then Throw New TimeoutException("job did not end; messages: " & String.Join(" | ", d.Messages))
-        If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
-        Return d
-    End Function
-End Class
-
-''' <summary>
 ''' The login in a process of its own from the test output folder (the test assembly is also an exe), so that
-''' Application.StartupPath is that folder. The process runs the login's Sub Main with a FormDriver answering
-''' the forms, then reports the message boxes, the forms shown and the login's state, one per line.
+''' Application.StartupPath is that folder. The process runs the login's Sub Main with an Answerer answering
+''' the forms (and closing the others), then reports the message boxes, the forms shown and the login's state, one per line.
 ''' </summary>
 Public Module Scenario
     ''' <summary>Runs a scenario: "login" user password | "wizard" server-user password database | "activate" key.</summary>
@@ -233,8 +105,11 @@ Public Module Scenario
 
     Public Sub Main(args() As String)
         Console.SetOut(New IO.StreamWriter(Environment.GetEnvironmentVariable("LOGIN_SCENARIO_OUT")) With {.AutoFlush = True})
-        Dim d As FormDriver = FormDriver.Run(
+        Dim shown As List(Of Type) = Nothing
+        Dim messages As List(Of String) = Answerer.Run(
             Sub(drv)
+                shown = drv.Shown
+                drv.Others = Sub(f) f.Close()
                 Select Case args(0)
                     Case "login"
                         drv.OnForm(Of frmWelleRioLogin)(Sub(f)
@@ -255,6 +130,12 @@ Public Module Scenario
                 End Select
             End Sub,
             Sub() modWelleRioLogin.Main())
+        For Each m As String In messages
+            Console.WriteLine("MSG " & m.Replace(vbCrLf, " ").Replace(vbLf, " "))
+        Next
+        For Each t As Type In shown
+            Console.WriteLine("SHOWN " & t.Name)
+        Next
         Console.WriteLine("USERID " & mstrUserId)
         Console.WriteLine("ACTIVATED " & mnActivated)
     End Sub

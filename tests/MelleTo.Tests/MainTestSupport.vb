@@ -7,25 +7,10 @@ Option Strict Off
 ''' shipped script.sql, and the WelleRioConfiguration.xml beside the running program pointing at it.
 ''' </summary>
 Public Class MainDb
-    Implements IDisposable
-
-    Public Const Server As String = "Data Source=127.0.0.1,14333;User ID=sa;Password=WelleRio#1"
-    Private Shared mServer As Process
-    Public ReadOnly ConnectionString As String
+    Inherits StandInDatabase
 
     Public Sub New()
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.Directory.Exists(IO.Path.Combine(root, "001_MelleTo"))
-            root = IO.Path.GetDirectoryName(root.TrimEnd(IO.Path.DirectorySeparatorChar))
-        Loop
-        EnsureServer(root)
-        Dim name As String = "MelleToTests" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        Using cn As New SqlClient.SqlConnection(Server & ";Database=master")
-            cn.Open()
-            Call New SqlClient.SqlCommand("CREATE DATABASE [" & name & "]", cn).ExecuteNonQuery()
-        End Using
-        ConnectionString = Server & ";Database=" & name
-        Execute(IO.File.ReadAllText(IO.Path.Combine(root, "006_WelleRioLogin", "src", "script.sql")))
+        MyBase.New("MelleToTests")
     End Sub
 
     ''' <summary>
@@ -45,6 +30,9 @@ Public Class MainDb
             "    <DatabaseConnection>" & Security.SecurityElement.Escape(ConnectionString) & "</DatabaseConnection>" & vbLf &
             "  </DatabaseParameters>" & vbLf & "</NewDataSet>" & vbLf)
         Execute("UPDATE mntConfiguration SET mntLicenceKey = @p0", "TESTKEY")
+        ' A job thread takes the machine's invariant culture, whose dates CDate reads month first while
+        ' the program (any culture but en-US) writes them day first: run as a British user.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
         Velvidex.mbAccessDatabase = False
         Velvidex.mbLicenceCheckOn = False
         Velvidex.mbLicenceFailure = False
@@ -72,111 +60,13 @@ Public Class MainDb
         Return frm
     End Function
 
-    Public Function Query(sql As String, ParamArray values() As Object) As DataTable
-        Dim dt As New DataTable
-        Using cn As New SqlClient.SqlConnection(ConnectionString)
-            Call New SqlClient.SqlDataAdapter(Command(sql, cn, values)).Fill(dt)
-        End Using
-        Return dt
-    End Function
-
-    ''' <summary>Runs a statement; with "SELECT @@IDENTITY" appended, returns the new row's id.</summary>
-    Public Function Execute(sql As String, ParamArray values() As Object) As Object
-        Using cn As New SqlClient.SqlConnection(ConnectionString)
-            cn.Open()
-            Return Command(sql, cn, values).ExecuteScalar()
-        End Using
-    End Function
-
-    Private Shared Function Command(sql As String, cn As SqlClient.SqlConnection, values() As Object) As SqlClient.SqlCommand
-        Dim cmd As New SqlClient.SqlCommand(sql, cn)
-        For i As Integer = 0 To values.Length - 1
-            cmd.Parameters.AddWithValue("@p" & i, values(i))
-        Next
-        Return cmd
-    End Function
-
-    Private Shared Function Listening() As Boolean
-        Try
-            Using c As New Net.Sockets.TcpClient("127.0.0.1", 14333)
-                Return True
-            End Using
-        Catch
-            Return False
-        End Try
-    End Function
-
-    Private Shared Sub EnsureServer(root As String)
-        If Listening() Then Exit Sub
-        Dim dll As String = IO.Directory.GetFiles(IO.Path.Combine(root, "stubs", "SqlServer", "bin"), "SqlServerStandIn.dll", IO.SearchOption.AllDirectories).First()
-        Dim data As String = IO.Path.Combine(IO.Path.GetTempPath(), "mellento-sql-" & Guid.NewGuid().ToString("N").Substring(0, 8))
-        IO.Directory.CreateDirectory(data)
-        mServer = Process.Start(New ProcessStartInfo("dotnet", """" & dll & """ --port 14333 --instance WELLERIO --data """ & data & """") With {.UseShellExecute = False})
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not mServer.HasExited Then mServer.Kill()
-        For i As Integer = 1 To 100
-            If Listening() Then Exit Sub
-            Threading.Thread.Sleep(200)
-        Next
-        Throw New Exception("SQL Server stand-in did not start")
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-    End Sub
-End Class
-
-''' <summary>
-''' Answers what a job opens: a WinForms timer on the job's own thread closes every message box
-''' (keeping its text) and acts once on each awaited form, posting the action so that nested
-''' dialogs keep being answered.
-''' </summary>
-Public Class Answerer
-    Private ReadOnly mTimer As New Windows.Forms.Timer With {.Interval = 100}
-    Private ReadOnly mActions As New Dictionary(Of Type, Action(Of Form))
-    Private ReadOnly mSeen As New HashSet(Of Form)
-    Public ReadOnly Messages As New List(Of String)
-
-    Public Sub OnForm(Of T As Form)(act As Action(Of T))
-        mActions(GetType(T)) = Sub(f) act(DirectCast(f, T))
-    End Sub
-
-    Private Sub OnTick(sender As Object, e As EventArgs)
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Visible OrElse mSeen.Contains(f) Then Continue For
-            If f.GetType().Name = "MessageBoxForm" Then
-                mSeen.Add(f)
-                Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                f.DialogResult = DialogResult.OK
-            ElseIf mActions.ContainsKey(f.GetType()) Then
-                mSeen.Add(f)
-                Dim act As Action(Of Form) = mActions(f.GetType())
-                mActions.Remove(f.GetType())
-                f.BeginInvoke(New MethodInvoker(Sub() act(f)))
-            End If
-        Next
-    End Sub
-
-    ''' <summary>Runs a job on a thread of its own with an answerer; returns the message boxes' texts.</summary>
-    Public Shared Function Run(setup As Action(Of Answerer), job As Action) As List(Of String)
-        Dim err As Exception = Nothing
-        Dim a As Answerer = Nothing
-        Dim t As New Threading.Thread(Sub()
-                                          a = New Answerer
-                                          AddHandler a.mTimer.Tick, AddressOf a.OnTick
-                                          a.mTimer.Start()
-                                          Try
-                                              setup(a)
-                                              job()
-                                          Catch ex As Exception
-                                              err = ex
-                                          Finally
-                                              a.mTimer.Stop()
-                                          End Try
-                                      End Sub)
-        t.SetApartmentState(Threading.ApartmentState.STA)
-        t.Start()
-        If Not t.Join(TimeSpan.FromSeconds(90)) Then Throw New TimeoutException("job did not end; messages: " & String.Join(" | ", a.Messages))
-        If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
-        Return a.Messages
+    ''' <summary>A sequence at a level with one minute on 2 March 2026, expected 09:00 to 10:30; returns the sequence and minute ids.</summary>
+    Public Function NewMinute(title As String, Optional level As String = "PRG", Optional subProgramme As Integer = 0) As Integer()
+        Dim prg As Integer = CInt(Execute("INSERT INTO prgProgramme (prgProgrammeName, prgProgrammeCode, prgProgParentOrgID, prgProgSubProgramme, prgProgParentProgID, prgProgDisabled) VALUES (@p0, 'PG', 1, @p1, 0, 0); SELECT @@IDENTITY", title & " Programme", subProgramme))
+        Dim seq As Integer = CInt(Execute("INSERT INTO mtgMeetingSequence (mtgMeetingLevel, mtgMeetingLevelId, mtgMeetingTitle, mtgMeetingFrequency, mtgMeetingDay, mtgSequenceDisabled) VALUES (@p0, @p1, @p2, 'M', 0, 0); SELECT @@IDENTITY", level, prg, title))
+        Dim mtg As Integer = CInt(Execute("INSERT INTO mtgMeetingMinutes (mtgMeetingSequenceId, mtgMeetingCode, mtgMeetingMinutesCreatedBy, mtgMeetingActualVenue, mtgMeetingNotes, mtgMeetingDate, mtgMeetingExpectedStart, mtgMeetingExpectedEnd) VALUES (@p0, @p1, 1, 'Room 1', '', @p2, @p3, @p4); SELECT @@IDENTITY",
+                                          seq, title.Substring(0, 3) & "-1", #3/2/2026#, #3/2/2026 9:00:00 AM#, #3/2/2026 10:30:00 AM#))
+        Return {seq, mtg}
     End Function
 End Class
 
@@ -190,6 +80,13 @@ Public Module MainWindow
         Next
         Return Nothing
     End Function
+
+    ''' <summary>Opens the sequence from the tree and selects its first minute.</summary>
+    Public Sub OpenMinute(frm As frmMain, seq As Integer)
+        frm.tvwMainLeft.SelectedNode = FindNode(frm.tvwMainLeft.Nodes, "MS" & seq)
+        frm.lvwMinutesList.Items(0).Selected = True
+        Handler(frm, "lvwMinutesListClick", frm.lvwMinutesList, EventArgs.Empty)
+    End Sub
 
     ''' <summary>Calls one of frmMain's own (private) members, as its event or Load would.</summary>
     Public Function Handler(frm As frmMain, name As String, ParamArray args() As Object) As Object

@@ -21,27 +21,14 @@ Public Class MeetingJobTests
         Return CInt(mDb.Execute("INSERT INTO mntPersonnel (mntPersonSurname, mntPersonForenames, mntPersonReportInitials, mntPersonExternal, mntPersonManagement, mntPersonRetired, mntPersonInternalRate) VALUES (@p0, 'Ann', 'AN', 0, 0, 0, @p1); SELECT @@IDENTITY", surname, rate))
     End Function
 
-    ''' <summary>A programme with a monthly meeting sequence and one minute (09:00 to 10:30); returns the sequence and minute ids.</summary>
-    Private Function NewSequenceWithMinute(title As String) As Integer()
-        Dim prg As Integer = NewProgramme(title & " Programme")
-        Dim seq As Integer = CInt(mDb.Execute("INSERT INTO mtgMeetingSequence (mtgMeetingLevel, mtgMeetingLevelId, mtgMeetingTitle, mtgMeetingFrequency, mtgMeetingDay, mtgSequenceDisabled) VALUES ('PRG', @p0, @p1, 'M', 0, 0); SELECT @@IDENTITY", prg, title))
-        Dim mtg As Integer = CInt(mDb.Execute("INSERT INTO mtgMeetingMinutes (mtgMeetingSequenceId, mtgMeetingCode, mtgMeetingMinutesCreatedBy, mtgMeetingActualVenue, mtgMeetingNotes, mtgMeetingDate, mtgMeetingExpectedStart, mtgMeetingExpectedEnd) VALUES (@p0, @p1, 1, 'Room 1', '', @p2, @p3, @p4); SELECT @@IDENTITY",
-                                              seq, title.Substring(0, 3) & "-1", #3/2/2026#, #3/2/2026 9:00:00 AM#, #3/2/2026 10:30:00 AM#))
-        Return {seq, mtg}
-    End Function
-
-    ''' <summary>Opens the sequence from the tree and selects its first minute.</summary>
-    Private Shared Sub OpenMinute(frm As frmMain, seq As Integer)
-        frm.tvwMainLeft.SelectedNode = FindNode(frm.tvwMainLeft.Nodes, "MS" & seq)
-        frm.lvwMinutesList.Items(0).Selected = True
-        Handler(frm, "lvwMinutesListClick", frm.lvwMinutesList, EventArgs.Empty)
-    End Sub
-
-    ''' <summary>Search / New, then the programme and the "create a new sequence" row of the search dialog.</summary>
-    Private Shared Sub AnswerNewSequenceSearch(a As Answerer, prg As Integer)
+    ''' <summary>
+    ''' Search, then the programme and in the search dialog its first sequence or (by default) the
+    ''' "create a new sequence" row.
+    ''' </summary>
+    Private Shared Sub AnswerSequenceSearch(a As Answerer, prg As Integer, Optional newSequence As Boolean = True)
         a.OnForm(Of frmWelleRioSelect)(Sub(f)
                                            f.rdoSelectProgramme.Checked = True
-                                           f.lvwScheduleSelect.Items(f.lvwScheduleSelect.Items.Count - 1).Selected = True
+                                           f.lvwScheduleSelect.Items(If(newSequence, f.lvwScheduleSelect.Items.Count - 1, 0)).Selected = True
                                            f.btnOK.PerformClick()
                                        End Sub)
         a.OnForm(Of frmProgSelect)(Sub(f)
@@ -56,7 +43,7 @@ Public Class MeetingJobTests
     Public Sub NewSequenceForAProgrammeIsSavedUnderItInTheTree()
         Dim prg As Integer = NewProgramme("Harbour Programme")
         Dim parentTag As String = Nothing, nodeText As String = Nothing
-        Dim messages = Answerer.Run(Sub(a) AnswerNewSequenceSearch(a, prg),
+        Dim messages = Answerer.Run(Sub(a) AnswerSequenceSearch(a, prg),
                                     Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             frm.btnSequenceSearch.PerformClick()
@@ -81,9 +68,7 @@ Public Class MeetingJobTests
         Dim ini As Integer = CInt(mDb.Execute("INSERT INTO prjProject (prjProjectName, prjProjectCode, prjProjectParentProgID, prjProjectParentOrgID, prjProjectParentProjectID, prjProjectSubProject, prjProjectInitiative, prjProjectDisabled) VALUES (@p0, 'IN', 0, 1, 0, 0, 1, 0); SELECT @@IDENTITY", "Green Berths"))
         Dim seq As Integer = CInt(mDb.Execute("INSERT INTO mtgMeetingSequence (mtgMeetingLevel, mtgMeetingLevelId, mtgMeetingTitle, mtgMeetingFrequency, mtgMeetingDay, mtgSequenceDisabled) VALUES ('INI', @p0, 'Berth Group', 'M', 0, 0); SELECT @@IDENTITY", ini))
         Dim parentTag As String = Nothing
-        Answerer.Run(Sub(a)
-                     End Sub,
-                     Sub()
+        Answerer.Run(Sub()
                          Using frm As frmMain = mDb.StartMain()
                              parentTag = CStr(FindNode(frm.tvwMainLeft.Nodes, "MS" & seq).Parent.Tag)
                          End Using
@@ -93,22 +78,10 @@ Public Class MeetingJobTests
 
     <Fact>
     Public Sub SavingASequenceOpenedBySearchRenamesOnlyItsOwnNode()
-        Dim ids As Integer() = NewSequenceWithMinute("Slip Board")
+        Dim ids As Integer() = mDb.NewMinute("Slip Board")
         Dim prg As Integer = CInt(mDb.Query("SELECT mtgMeetingLevelId FROM mtgMeetingSequence WHERE mtgMeetingSequenceId = @p0", ids(0)).Rows(0)(0))
         Dim texts As String = Nothing
-        Dim messages = Answerer.Run(Sub(a)
-                                        a.OnForm(Of frmWelleRioSelect)(Sub(f)
-                                                                           f.rdoSelectProgramme.Checked = True
-                                                                           f.lvwScheduleSelect.Items(0).Selected = True
-                                                                           f.btnOK.PerformClick()
-                                                                       End Sub)
-                                        a.OnForm(Of frmProgSelect)(Sub(f)
-                                                                       For Each itm As ListViewItem In f.lvwProgSelect.Items
-                                                                           itm.Selected = (CStr(itm.Tag) = prg.ToString)
-                                                                       Next
-                                                                       f.btnOK.PerformClick()
-                                                                   End Sub)
-                                    End Sub,
+        Dim messages = Answerer.Run(Sub(a) AnswerSequenceSearch(a, prg, newSequence:=False),
                                     Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             frm.btnSequenceSearch.PerformClick()
@@ -125,7 +98,7 @@ Public Class MeetingJobTests
     <Fact>
     Public Sub SequenceWithoutTitleIsRefused()
         Dim prg As Integer = NewProgramme("Canal Programme")
-        Dim messages = Answerer.Run(Sub(a) AnswerNewSequenceSearch(a, prg),
+        Dim messages = Answerer.Run(Sub(a) AnswerSequenceSearch(a, prg),
                                     Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             frm.btnSequenceSearch.PerformClick()
@@ -143,9 +116,7 @@ Public Class MeetingJobTests
         Dim seq As Integer = CInt(mDb.Execute("INSERT INTO mtgMeetingSequence (mtgMeetingLevel, mtgMeetingLevelId, mtgMeetingTitle, mtgMeetingFrequency, mtgMeetingDay, mtgSequenceDisabled) VALUES ('PRG', @p0, 'Quay Board', 'M', 0, 0); SELECT @@IDENTITY", prg))
         Dim people As Integer() = {NewPerson("Moss", 40D), NewPerson("Reed", 60D)}
         Dim cost As String = Nothing
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
+        Dim messages = Answerer.Run(Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             frm.tvwMainLeft.SelectedNode = FindNode(frm.tvwMainLeft.Nodes, "MS" & seq)
                                             frm.btnMinutesNew.PerformClick()
@@ -178,13 +149,11 @@ Public Class MeetingJobTests
 
     <Fact>
     Public Sub AttendeeAlreadyListedIsRefused()
-        Dim ids As Integer() = NewSequenceWithMinute("Dock Board")
+        Dim ids As Integer() = mDb.NewMinute("Dock Board")
         Dim person As Integer = NewPerson("Hale", 50D)
         mDb.Execute("INSERT INTO mtgMeetingAttendee (mtgMeetingId, mtgAttendeeId, mtgAttendeeAttended, mtgAttendeeApologyReceived, mtgAttendeeAbsent, mtgAttendeeCopy) VALUES (@p0, @p1, 1, 0, 0, 0)", ids(1), person)
         Dim rows As Integer
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
+        Dim messages = Answerer.Run(Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
                                             frm.cboMinutesAttendees.SelectedValue = person.ToString
@@ -198,11 +167,9 @@ Public Class MeetingJobTests
 
     <Fact>
     Public Sub EndBeforeStartIsMovedToTheStart()
-        Dim ids As Integer() = NewSequenceWithMinute("Pier Board")
+        Dim ids As Integer() = mDb.NewMinute("Pier Board")
         Dim start As Date, finish As Date
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
+        Dim messages = Answerer.Run(Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
                                             frm.dtpMeetingExpectedStart.Value = #3/2/2026 10:30:00 AM#
@@ -218,11 +185,9 @@ Public Class MeetingJobTests
 
     <Fact>
     Public Sub ActionWithOneUpdateIsSavedAndListed()
-        Dim ids As Integer() = NewSequenceWithMinute("Lock Board")
+        Dim ids As Integer() = mDb.NewMinute("Lock Board")
         Dim listed As String = Nothing, updates As Integer
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
+        Dim messages = Answerer.Run(Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
                                             frm.tabMinutesActions.SelectedTab = frm.tbpActions
@@ -253,15 +218,13 @@ Public Class MeetingJobTests
 
     <Fact>
     Public Sub DocumentIsLinkedAndListed()
-        Dim ids As Integer() = NewSequenceWithMinute("Weir Board")
+        Dim ids As Integer() = mDb.NewMinute("Weir Board")
         Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "mellento-doc-" & Guid.NewGuid().ToString("N").Substring(0, 8))
         IO.Directory.CreateDirectory(folder)
         Dim file As String = IO.Path.Combine(folder, "Weir survey.doc")
         IO.File.WriteAllText(file, "survey")
         Dim listed As String = Nothing
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
+        Dim messages = Answerer.Run(Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
                                             frm.tabMinutesActions.SelectedTab = frm.tbpDocuments
@@ -286,9 +249,7 @@ Public Class MeetingJobTests
                                                #3/2/2026#, #3/20/2026#, "Ref: T1 (Harbour): Check the moorings"))
         Dim afterClose As String = Nothing, afterReload As String = Nothing, withClosed As String = Nothing
         Dim status As Func(Of frmMain, String) = Function(f) String.Join("|", f.lvwTasks.Items.Cast(Of ListViewItem).Where(Function(i) CStr(i.Tag) = task.ToString).Select(Function(i) i.SubItems(4).Text))
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
+        Dim messages = Answerer.Run(Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             frm.mnuMainTasksPersonnel.PerformClick()
                                             Dim item As ListViewItem = frm.lvwTasks.Items.Cast(Of ListViewItem).First(Function(i) CStr(i.Tag) = task.ToString)

@@ -24,60 +24,8 @@ Public Class OfficeJobTests
         Return IO.Directory.GetFiles(mOut, prefix & "-*.txt").OrderBy(Function(f) f.Length).ThenBy(Function(f) f).Select(Function(f) IO.File.ReadAllText(f)).ToArray()
     End Function
 
-    ''' <summary>frmMain as its Load leaves it (as in MeetingJobTests: the Load handler would rerun the start).</summary>
-    Private Function ShowMain() As frmMain
-        ' The configuration file sits beside the test host, which other test runs share: write it
-        ' again for this database just before the start reads it.
-        IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "WelleRioConfiguration.xml"),
-            "<?xml version=""1.0"" standalone=""yes""?>" & vbLf & "<NewDataSet xmlns=""WelleRioConfiguration"">" & vbLf &
-            "  <DatabaseParameters>" & vbLf & "    <DatabaseType>SQL</DatabaseType>" & vbLf &
-            "    <DatabaseConnection>" & Security.SecurityElement.Escape(mDb.ConnectionString) & "</DatabaseConnection>" & vbLf &
-            "  </DatabaseParameters>" & vbLf & "</NewDataSet>" & vbLf)
-        ' The job thread takes the machine's invariant culture, whose dates CDate reads month first while
-        ' the program (any culture but en-US) writes them day first: run as a British user.
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
-        Dim frm As frmMain = mDb.StartMain()
-        Dim load As MethodInfo = GetType(frmMain).GetMethod("frmMainLoad", BindingFlags.NonPublic Or BindingFlags.Instance)
-        GetType(Form).GetEvent("Load").RemoveEventHandler(frm, [Delegate].CreateDelegate(GetType(EventHandler), frm, load))
-        frm.Show()
-        frm.PopulateComboBoxes()
-        For Each name As String In {"PopulateTabStructure", "InitialiseAttendeeDataGrid", "InitialiseActionUpdatesDataGrid"}
-            GetType(frmMain).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)
-        Next
-        ' The load ends by clearing the modified flags.
-        For Each name As String In {"mbMinutesModified", "mbSequenceModified", "mbActionsModified"}
-            GetType(frmMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, False)
-        Next
-        Return frm
-    End Function
-
-    Private Shared Function FindNode(nodes As TreeNodeCollection, tag As String) As TreeNode
-        For Each n As TreeNode In nodes
-            If CStr(n.Tag) = tag Then Return n
-            Dim found As TreeNode = FindNode(n.Nodes, tag)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
-    ''' <summary>Opens the sequence from the tree and selects its first minute.</summary>
-    Private Shared Sub OpenMinute(frm As frmMain, seq As Integer)
-        frm.tvwMainLeft.SelectedNode = FindNode(frm.tvwMainLeft.Nodes, "MS" & seq)
-        frm.lvwMinutesList.Items(0).Selected = True
-        GetType(frmMain).GetMethod("lvwMinutesListClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm.lvwMinutesList, EventArgs.Empty})
-    End Sub
-
     Private Function NewPerson(surname As String, email As String) As Integer
         Return CInt(mDb.Execute("INSERT INTO mntPersonnel (mntPersonSurname, mntPersonForenames, mntPersonReportInitials, mntPersonEmail, mntPersonExternal, mntPersonManagement, mntPersonRetired, mntPersonInternalRate) VALUES (@p0, 'Ann', @p1, @p2, 0, 0, 0, 50); SELECT @@IDENTITY", surname, surname.Substring(0, 2).ToUpper(), email))
-    End Function
-
-    ''' <summary>A sequence at a level with one minute on 2 March 2026, expected 09:00 to 10:30; returns the sequence and minute ids.</summary>
-    Private Function NewMinute(title As String, Optional level As String = "PRG", Optional subProgramme As Integer = 0) As Integer()
-        Dim prg As Integer = CInt(mDb.Execute("INSERT INTO prgProgramme (prgProgrammeName, prgProgrammeCode, prgProgParentOrgID, prgProgSubProgramme, prgProgParentProgID, prgProgDisabled) VALUES (@p0, 'PG', 1, @p1, 0, 0); SELECT @@IDENTITY", title & " Programme", subProgramme))
-        Dim seq As Integer = CInt(mDb.Execute("INSERT INTO mtgMeetingSequence (mtgMeetingLevel, mtgMeetingLevelId, mtgMeetingTitle, mtgMeetingFrequency, mtgMeetingDay, mtgSequenceDisabled) VALUES (@p0, @p1, @p2, 'M', 0, 0); SELECT @@IDENTITY", level, prg, title))
-        Dim mtg As Integer = CInt(mDb.Execute("INSERT INTO mtgMeetingMinutes (mtgMeetingSequenceId, mtgMeetingCode, mtgMeetingMinutesCreatedBy, mtgMeetingActualVenue, mtgMeetingNotes, mtgMeetingDate, mtgMeetingExpectedStart, mtgMeetingExpectedEnd) VALUES (@p0, @p1, 1, 'Room 1', '', @p2, @p3, @p4); SELECT @@IDENTITY",
-                                              seq, title.Substring(0, 3) & "-1", #3/2/2026#, #3/2/2026 9:00:00 AM#, #3/2/2026 10:30:00 AM#))
-        Return {seq, mtg}
     End Function
 
     Private Sub NewAttendee(mtg As Integer, person As Integer, attended As Integer, copy As Integer)
@@ -94,35 +42,16 @@ Public Class OfficeJobTests
                     ids(0), ids(1), action, #3/2/2026#, target, details)
     End Sub
 
-    ''' <summary>Answers the next file dialog (Mono's dialog form in Application.OpenForms) with a file.</summary>
-    Private Shared Sub AnswerFileDialog(path As String)
-        Dim t As New Windows.Forms.Timer With {.Interval = 100}
-        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If f.Visible AndAlso f.GetType().Name = "DialogForm" Then
-                                       t.Stop()
-                                       Dim dlg As Object = f.GetType().GetField("owner", flags).GetValue(f)
-                                       DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = path
-                                       f.BeginInvoke(New MethodInvoker(Sub() DirectCast(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()))
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-    End Sub
-
     <Fact>
     Public Sub MinutesDocumentHoldsTitleAttendeesAndActions()
-        Dim ids As Integer() = NewMinute("Ferry Board")
+        Dim ids As Integer() = mDb.NewMinute("Ferry Board")
         Dim moss As Integer = NewPerson("Moss", "moss@example.org")
         NewAttendee(ids(1), moss, 1, 0)
         Dim f1 As Integer = NewAction(ids, "F1", "Paint the hull", moss, #4/1/2026#)
         NewAction(ids, "F2", "Check the ramp", 1, #4/2/2026#)
         mDb.Execute("INSERT INTO mtgMeetingActionUpdate (mtgActionId, mtgMeetingId, mtgMeetingSequenceId, mtgActionUpdateDate, mtgActionUpdateDetails) VALUES (@p0, 0, @p1, @p2, 'Paint ordered')", f1, ids(0), #3/9/2026#)
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
-                                        Using frm As frmMain = ShowMain()
+        Dim messages = Answerer.Run(Sub()
+                                        Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
                                             frm.tabMinutesActions.SelectedTab = frm.tbpActions
                                             frm.btnGenerateMinutesDocument.PerformClick()
@@ -138,24 +67,27 @@ Public Class OfficeJobTests
         Assert.Contains("F2" & vbTab & "Check the ramp", doc)
     End Sub
 
+    ''' <summary>Distribute on the sequence's first minute, answering the file dialog with a file written there.</summary>
+    Private Function Distribute(seq As Integer, file As String) As List(Of String)
+        IO.File.WriteAllText(file, "minutes")
+        Return Answerer.Run(Sub()
+                                Using frm As frmMain = mDb.StartMain()
+                                    OpenMinute(frm, seq)
+                                    frm.tabMinutesActions.SelectedTab = frm.tbpActions
+                                    AnswerFileDialog(file)
+                                    frm.btnDistributeMinutes.PerformClick()
+                                End Using
+                            End Sub)
+    End Function
+
     <Fact>
     Public Sub DistributionMailGoesToTheFlaggedAttendeesWithTheFile()
-        Dim ids As Integer() = NewMinute("Tug Board")
+        Dim ids As Integer() = mDb.NewMinute("Tug Board")
         NewAttendee(ids(1), NewPerson("Lowe", "lowe@example.org"), 1, 0)
         NewAttendee(ids(1), NewPerson("Hart", "hart@example.org"), 0, 1)
         NewAttendee(ids(1), NewPerson("Kemp", "kemp@example.org"), 0, 0)
         Dim file As String = IO.Path.Combine(mOut, "Tug minutes.doc")
-        IO.File.WriteAllText(file, "minutes")
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
-                                        Using frm As frmMain = ShowMain()
-                                            OpenMinute(frm, ids(0))
-                                            frm.tabMinutesActions.SelectedTab = frm.tbpActions
-                                            AnswerFileDialog(file)
-                                            frm.btnDistributeMinutes.PerformClick()
-                                        End Using
-                                    End Sub)
+        Dim messages = Distribute(ids(0), file)
         Assert.Empty(messages)
         Dim mail As String() = Assert.Single(Written("mail")).Split(ChrW(10))
         Assert.Equal({"Action: Display", "To: hart@example.org; lowe@example.org", "Subject: Meeting Minutes 2nd March 2026 (Tug-1) Tug Board", "Attachment: " & file}, mail.Take(4))
@@ -163,36 +95,24 @@ Public Class OfficeJobTests
 
     <Fact>
     Public Sub DistributingWithNoAttendeeFlaggedIsRefused()
-        Dim ids As Integer() = NewMinute("Tow Board")
+        Dim ids As Integer() = mDb.NewMinute("Tow Board")
         NewAttendee(ids(1), NewPerson("Ince", "ince@example.org"), 0, 0)
         Dim file As String = IO.Path.Combine(mOut, "Tow minutes.doc")
-        IO.File.WriteAllText(file, "minutes")
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
-                                        Using frm As frmMain = ShowMain()
-                                            OpenMinute(frm, ids(0))
-                                            frm.tabMinutesActions.SelectedTab = frm.tbpActions
-                                            AnswerFileDialog(file)
-                                            frm.btnDistributeMinutes.PerformClick()
-                                        End Using
-                                    End Sub)
+        Dim messages = Distribute(ids(0), file)
         Assert.Equal({"No attendee recipients selected for distribution list."}, messages)
     End Sub
 
     <Fact>
     Public Sub AssignedActionBecomesATaskAndIsMailedToItsOwner()
-        Dim ids As Integer() = NewMinute("Buoy Board")
+        Dim ids As Integer() = mDb.NewMinute("Buoy Board")
         Dim owner As Integer = NewPerson("Reed", "reed@example.org")
         Dim action As Integer = NewAction(ids, "B1", "Relight the buoys", owner, #4/10/2026#)
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
-                                        Using frm As frmMain = ShowMain()
+        Dim messages = Answerer.Run(Sub()
+                                        Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
                                             frm.tabMinutesActions.SelectedTab = frm.tbpActions
                                             frm.lvwActionsList.Items(0).Selected = True
-                                            GetType(frmMain).GetMethod("lvwActionsListClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm.lvwActionsList, EventArgs.Empty})
+                                            Handler(frm, "lvwActionsListClick", frm.lvwActionsList, EventArgs.Empty)
                                             frm.btnAssignActionTask.PerformClick()
                                         End Using
                                     End Sub)
@@ -208,7 +128,7 @@ Public Class OfficeJobTests
 
     <Fact>
     Public Sub CalendarEntryAttendeesBecomeTheMinutesAttendees()
-        Dim ids As Integer() = NewMinute("Quay Board")
+        Dim ids As Integer() = mDb.NewMinute("Quay Board")
         Dim lowe As Integer = NewPerson("Pike", "pike@example.org")
         Dim hart As Integer = NewPerson("Cole", "cole@example.org")
         NewAttendee(ids(1), NewPerson("Dunn", "dunn@example.org"), 1, 0)
@@ -216,10 +136,8 @@ Public Class OfficeJobTests
                              "2026-03-02 10:00" & vbTab & "Other meeting" & vbTab & "" & vbTab & "" & vbTab & "dunn@example.org" & vbLf &
                              "2026-03-02 09:00" & vbTab & "Quay Board" & vbTab & "Pike; Cole" & vbTab & "" & vbTab & "pike@example.org;cole@example.org;guest@example.org" & vbLf)
         Dim attendees As String() = Nothing
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
-                                        Using frm As frmMain = ShowMain()
+        Dim messages = Answerer.Run(Sub()
+                                        Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
                                             ' A date picked in the box keeps the picker's time of day.
                                             frm.dtpMeetingDate.Value = #3/2/2026 11:15:00 AM#
@@ -233,12 +151,10 @@ Public Class OfficeJobTests
 
     <Fact>
     Public Sub CheckOutlookWithNoCalendarEntryIsRefused()
-        Dim ids As Integer() = NewMinute("Slip Board")
+        Dim ids As Integer() = mDb.NewMinute("Slip Board")
         IO.File.WriteAllText(IO.Path.Combine(mOut, "calendar.txt"), "2026-03-03 09:00" & vbTab & "Slip Board" & vbTab & "" & vbTab & "" & vbTab & "admin@example.org" & vbLf)
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
-                                        Using frm As frmMain = ShowMain()
+        Dim messages = Answerer.Run(Sub()
+                                        Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
                                             frm.btnCheckOutlook.PerformClick()
                                         End Using
@@ -246,38 +162,33 @@ Public Class OfficeJobTests
         Assert.Equal({"Could not retrieve Outlook details for this meeting."}, messages)
     End Sub
 
-    <Fact>
-    Public Sub TaskListReportListsTheUsersOpenTasks()
-        Dim ids As Integer() = NewMinute("Crane Board")
-        NewTask(ids, NewAction(ids, "C1", "Grease the jib", 1, #4/1/2026#), "Ref: C1: Grease the jib", #4/1/2026#)
-        NewTask(ids, NewAction(ids, "C2", "Test the brake", 1, Date.Today.AddDays(20)), "Ref: C2: Test the brake", Date.Today.AddDays(20))
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
-                                        Using frm As frmMain = ShowMain()
-                                            frm.mnuPrintTasks.PerformClick()
+    ''' <summary>The one Word document a report menu builds, with no message on the way.</summary>
+    Private Function Report(menu As Func(Of frmMain, MenuItem)) As String
+        Dim messages = Answerer.Run(Sub()
+                                        Using frm As frmMain = mDb.StartMain()
+                                            menu(frm).PerformClick()
                                         End Using
                                     End Sub)
         Assert.Empty(messages)
-        Dim doc As String = Assert.Single(Written("word"))
+        Return Assert.Single(Written("word"))
+    End Function
+
+    <Fact>
+    Public Sub TaskListReportListsTheUsersOpenTasks()
+        Dim ids As Integer() = mDb.NewMinute("Crane Board")
+        NewTask(ids, NewAction(ids, "C1", "Grease the jib", 1, #4/1/2026#), "Ref: C1: Grease the jib", #4/1/2026#)
+        NewTask(ids, NewAction(ids, "C2", "Test the brake", 1, Date.Today.AddDays(20)), "Ref: C2: Test the brake", Date.Today.AddDays(20))
+        Dim doc As String = Report(Function(f) f.mnuPrintTasks)
         Assert.Contains("Ref: C1: Grease the jib", doc)
         Assert.Contains("Ref: C2: Test the brake", doc)
     End Sub
 
     <Fact>
     Public Sub OverdueReportListsOnlyTasksPastTheirTargetDate()
-        Dim ids As Integer() = NewMinute("Sluice Board")
+        Dim ids As Integer() = mDb.NewMinute("Sluice Board")
         NewTask(ids, NewAction(ids, "S1", "Clear the sluice", 1, Date.Today.AddDays(-3)), "Ref: S1", Date.Today.AddDays(-3))
         NewTask(ids, NewAction(ids, "S2", "Paint the gate", 1, Date.Today.AddDays(5)), "Ref: S2", Date.Today.AddDays(5))
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
-                                        Using frm As frmMain = ShowMain()
-                                            frm.mnuMainReportsMeetingTasks.PerformClick()
-                                        End Using
-                                    End Sub)
-        Assert.Empty(messages)
-        Dim doc As String = Assert.Single(Written("word"))
+        Dim doc As String = Report(Function(f) f.mnuMainReportsMeetingTasks)
         Assert.Contains("Clear the sluice", doc)
         Assert.Contains("Sluice Board" & vbTab & "S1" & vbTab & "Clear the sluice", doc)
         Assert.DoesNotContain("Paint the gate", doc)
@@ -285,10 +196,8 @@ Public Class OfficeJobTests
 
     ''' <summary>Reports 1 and 2 open the modeless date-range form; Generate builds the report for that range.</summary>
     Private Function MeetingOverview(menu As Func(Of frmMain, MenuItem)) As String()
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
-                                        Using frm As frmMain = ShowMain()
+        Dim messages = Answerer.Run(Sub()
+                                        Using frm As frmMain = mDb.StartMain()
                                             menu(frm).PerformClick()
                                             Using f As frmWelleRioReports = Application.OpenForms.OfType(Of frmWelleRioReports).Single()
                                                 f.dtpStartDate.Value = #3/1/2026#
@@ -303,7 +212,7 @@ Public Class OfficeJobTests
 
     <Fact>
     Public Sub ProgrammeMeetingOverviewListsTheMeetingsInTheRange()
-        Dim ids As Integer() = NewMinute("Pontoon Board")
+        Dim ids As Integer() = mDb.NewMinute("Pontoon Board")
         NewAttendee(ids(1), NewPerson("Vale", "vale@example.org"), 1, 0)
         mDb.Execute("UPDATE mtgMeetingMinutes SET mtgMeetingActualStart = @p0, mtgMeetingActualEnd = @p1 WHERE mtgMeetingId = @p2", #3/2/2026 9:00:00 AM#, #3/2/2026 10:30:00 AM#, ids(1))
         Dim doc As String = Assert.Single(MeetingOverview(Function(f) f.mnuMainReportsMeetingList1))
@@ -314,7 +223,7 @@ Public Class OfficeJobTests
 
     <Fact>
     Public Sub OrganisationMeetingOverviewListsTheMeetingsAndOverdueTasks()
-        Dim ids As Integer() = NewMinute("Jetty Board", "SPG", 1)
+        Dim ids As Integer() = mDb.NewMinute("Jetty Board", "SPG", 1)
         NewTask(ids, NewAction(ids, "J1", "Replace the planks", 1, Date.Today.AddDays(-2)), "Ref: J1", Date.Today.AddDays(-2))
         Dim doc As String = Assert.Single(MeetingOverview(Function(f) f.mnuMainReportsMeetingList2))
         ' The sub-programme's meeting is named by its programme row, both in the list and on its overdue task.

@@ -188,9 +188,7 @@ Public Class PortfolioJobTests
     Public Sub DeletedLevelAndItsMeetingsAreGone()
         Dim org As Integer = NewOrg("Old Depot", 1)
         Dim kept As Integer = NewOrg("New Depot", 1)
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
+        Dim messages = Answerer.Run(Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             ' Meetings recorded after the tree was built, so the level shows no children.
                                             For Each level As Integer In {org, kept}
@@ -219,9 +217,7 @@ Public Class PortfolioJobTests
         Dim org As Integer = NewOrg("Busy Yard", 1)
         NewOrg("Busy Yard Stores", org)
         Dim offered As New List(Of Boolean)
-        Answerer.Run(Sub(a)
-                     End Sub,
-                     Sub()
+        Answerer.Run(Sub()
                          Using frm As frmMain = mDb.StartMain()
                              For Each tag As String In {"OR" & org, "OR1"}
                                  PointAt(frm, tag)
@@ -288,9 +284,7 @@ Public Class PortfolioJobTests
     Public Sub UserMaintenanceStartsWithTheUsersCredentials()
         Dim started As Process = Nothing
         Dim folder As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
+        Dim messages = Answerer.Run(Sub()
                                         Using frm As frmMain = mDb.StartMain("1", "changeme")
                                             ' The program folder: here the test's own, where the build copied user maintenance.
                                             Velvidex.mstrApplicationPath = folder

@@ -26,9 +26,7 @@ Public Class StartTests
         mDb.Execute("INSERT INTO prjProject (prjProjectName, prjProjectCode, prjProjectParentProgID, prjProjectParentOrgID, prjProjectParentProjectID, prjProjectSubProject, prjProjectInitiative, prjProjectDisabled) VALUES (@p0, 'PJ1', @p1, @p2, 0, 0, 0, 0)", "Quay Project", prg, org)
         mDb.Execute("INSERT INTO mtgMeetingSequence (mtgMeetingLevel, mtgMeetingLevelId, mtgMeetingTitle, mtgSequenceDisabled) VALUES ('PRG', @p0, @p1, 0)", prg, "Harbour Board")
         Dim tree As List(Of String) = Nothing
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub()
+        Dim messages = Answerer.Run(Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             tree = Texts(frm.tvwMainLeft.Nodes)
                                         End Using
@@ -41,9 +39,7 @@ Public Class StartTests
     <Fact>
     Public Sub WrongPasswordIsRefused()
         Dim frm As frmMain = Nothing
-        Dim messages = Answerer.Run(Sub(a)
-                                    End Sub,
-                                    Sub() frm = mDb.StartMain("1", "wrong"))
+        Dim messages = Answerer.Run(Sub() frm = mDb.StartMain("1", "wrong"))
         Assert.Null(frm)
         Assert.Equal({"User details not recognised."}, messages)
     End Sub
