@@ -612,7 +612,7 @@ ErrorCatch:
 			' A failed retrieve with id 0 means a new sequence, tagged "NEW" and tied to the
 			' current selection level. With a non-zero id it exits, returning False and leaving
 			' the controls as they were.
-			If mintCurrentSequenceId = 0 OrElse .Retrieve(mintCurrentSequenceId, True) = False Then
+			If .Retrieve(mintCurrentSequenceId, True) = False Then
 				'No records found
 				If mintCurrentSequenceId = 0 Then
 					

@@ -232,8 +232,9 @@ Public Class MeetingSequence
 
     ''' <summary>
     ''' Loads the row with the given id, and with bRetrieveChildren also loads its minutes, actions
-    ''' and documents. Returns True once the query has run, even if no row matched; the fields then
-    ''' keep their previous values. Errors go to ExceptionHandler and return False.
+    ''' and documents. Returns True when the row was found; when no row matched (a new sequence) it
+    ''' returns False and the fields keep their previous values. Errors go to ExceptionHandler and
+    ''' return False.
     ''' </summary>
     Function Retrieve(ByVal intReferenceId As Integer, Optional ByVal bRetrieveChildren As Boolean = False) As Boolean
         Dim dsRnd As New DataSet
@@ -251,6 +252,7 @@ Public Class MeetingSequence
 
         If dsRnd.Tables.Count > 0 Then
             If dsRnd.Tables(0).Rows.Count > 0 Then
+                Retrieve = True
                 dRow = dsRnd.Tables(0).Rows(0)
 
                 mintMeetingSequenceId = dRow("mtgMeetingSequenceId")
@@ -279,8 +281,6 @@ Public Class MeetingSequence
             End If
         End If
         dsRnd.Dispose()
-
-        Retrieve = True
 
         ' Children are loaded after the parent row and are keyed on the requested id.
         If bRetrieveChildren Then
