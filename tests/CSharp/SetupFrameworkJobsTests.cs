@@ -2,7 +2,6 @@ using System;
 using System.Data.SqlClient;
 using System.Diagnostics;
 using System.IO;
-using System.Net.Sockets;
 using System.Text;
 using AltaVik.SetupFramework.Crypto;
 using AltaVik.SetupFramework.FileSystem;
@@ -49,28 +48,10 @@ namespace WelleRio.Tests.CSharp
 			return dir;
 		}
 
-		// Starts the SQL Server stand-in when nothing listens on its port yet.
+		// Starts the SQL Server stand-in when nothing listens on its port yet (as .ci/run does).
 		private static void EnsureSqlServer()
 		{
-			if (Listening())
-				return;
-			string[] dlls = Directory.GetFiles(Path.Combine(Repo, "stubs", "SqlServer", "bin"), "SqlServerStandIn.dll", SearchOption.AllDirectories);
-			Process.Start(new ProcessStartInfo("dotnet", "\"" + dlls[0] + "\" --port 14333 --instance WELLERIO --data \"" + Path.Combine(Path.GetTempPath(), "welleRio-sql-tests") + "\"") { UseShellExecute = false });
-			for (int i = 0; i < 100 && !Listening(); i++)
-				System.Threading.Thread.Sleep(200);
-		}
-
-		private static bool Listening()
-		{
-			try
-			{
-				using (TcpClient c = new TcpClient("127.0.0.1", 14333))
-					return true;
-			}
-			catch (SocketException)
-			{
-				return false;
-			}
+			Process.Start(new ProcessStartInfo("bash", "\"" + Path.Combine(Repo, "stubs", "SqlServer", "start.sh") + "\"") { UseShellExecute = false }).WaitForExit();
 		}
 
 		private SetupConfiguration LoadConfig(string dbName, string scripts, bool withVersions = true)
