@@ -203,8 +203,8 @@ ErrLabel:
 				If .MeetingInitialDate <> #12:00:00 AM# Then
 					SequenceInitialDate.Value = .MeetingInitialDate
 				End If
-				SequenceDay.SelectedValue = .MeetingDay
-				SequenceWeekDay.SelectedValue = .MeetingDay
+				SequenceDay.SelectedValue = .MeetingDay.ToString
+				SequenceWeekDay.SelectedValue = .MeetingDay.ToString
 				SequenceFrequency.SelectedValue = .MeetingFrequency
 				SequenceDateText.Text = .MeetingDateDesc
 				' Runs the frequency handler by hand because setting SelectedValue in code does

@@ -730,7 +730,7 @@ ErrorHandler:
                         MeetingActualEnd.Checked = True
                         MeetingActualEnd.Checked = False
                     End If
-                    MeetingMinutesCreatedBy.SelectedValue = CInt(.MeetingMinutesCreatedBy)
+                    MeetingMinutesCreatedBy.SelectedValue = .MeetingMinutesCreatedBy.ToString
                 End With
 
                 PopulateAttendees()

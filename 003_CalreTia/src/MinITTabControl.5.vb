@@ -260,7 +260,7 @@ CatchAllErrors:
 
                     End If
 
-                    DocumentAuthor.SelectedValue = .DocumentAuthor
+                    DocumentAuthor.SelectedValue = .DocumentAuthor.ToString
                     DocumentVersion.Text = .DocumentVersion.ToString
 
                 End With
