@@ -196,6 +196,7 @@ ErrorHandler:
         objDataRow(6) = cboMinutesAttendees.SelectedValue
         objDataTable.Rows.Add(objDataRow)
         intRow = objDataTable.Rows.Count
+        dtgMeetingAttendees.DataSource = Nothing
         dtgMeetingAttendees.DataSource = objDataTable
         '
         objDataCell = dtgMeetingAttendees.CurrentCell

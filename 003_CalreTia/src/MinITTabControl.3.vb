@@ -481,6 +481,7 @@ ErrLabel:
 		objRow.Item(6) = MinutesAttendees.SelectedValue
 		objDataTable.Rows.Add(objRow)
 		intRowCount = objDataTable.Rows.Count
+		MeetingAttendees.DataSource = Nothing
 		MeetingAttendees.DataSource = objDataTable
 		objCurrentCell = MeetingAttendees.CurrentCell
 		objCurrentCell.RowNumber = intRowCount

@@ -148,6 +148,25 @@ Public Class MeetingJobTests
     End Sub
 
     <Fact>
+    Public Sub FirstAttendeeAddedCanBeClickedInTheGrid()
+        Dim ids As Integer() = mDb.NewMinute("Jetty Board")
+        Dim person As Integer = NewPerson("Cole", 50D)
+        Dim shown As String = Nothing
+        Dim messages = Answerer.Run(Sub()
+                                        Using frm As frmMain = mDb.StartMain()
+                                            OpenMinute(frm, ids(0))
+                                            frm.cboMinutesAttendees.SelectedValue = person.ToString
+                                            frm.btnMinutesAttendeesAdd.PerformClick()
+                                            ' A click focuses the grid, whose Enter starts editing its current cell.
+                                            frm.dtgMeetingAttendees.Focus()
+                                            shown = CStr(frm.dtgMeetingAttendees(0, 0))
+                                        End Using
+                                    End Sub)
+        Assert.Empty(messages)
+        Assert.Contains("Cole", shown)
+    End Sub
+
+    <Fact>
     Public Sub AttendeeAlreadyListedIsRefused()
         Dim ids As Integer() = mDb.NewMinute("Dock Board")
         Dim person As Integer = NewPerson("Hale", 50D)
