@@ -116,8 +116,8 @@ Partial Public Class MinITTabControl
             .Selection.TypeParagraph()
             ' strTargetDate is borrowed here for the date and time line. It is cleared again
             ' before each action's target date.
-            strTargetDate = FORMAT_DATE(MeetingDate.Value, DateFormatType.ddmmmyyyy) & " (" & FORMAT_DATE(MeetingActualStart.Value, DateFormatType.time) & _
-                               " to " & FORMAT_DATE(MeetingActualEnd.Value, DateFormatType.time) & ") "
+            strTargetDate = FORMAT_DATE(MeetingDate.Value, DateFormatType.ddmmmyyyy) & " (" & FORMAT_DATE(IIf(MeetingActualStart.Checked, MeetingActualStart.Value, MeetingExpectedStart.Value), DateFormatType.time) & _
+                               " to " & FORMAT_DATE(IIf(MeetingActualEnd.Checked, MeetingActualEnd.Value, MeetingExpectedEnd.Value), DateFormatType.time) & ") "
             .Selection.TypeText(strTargetDate)
 
             .Selection.ParagraphFormat.LineSpacing = 13.8

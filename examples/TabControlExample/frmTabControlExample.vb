@@ -111,9 +111,8 @@ Public Class frmTabControlExample
     End Sub
 
     Private Function GetUser() As CalreTia.User
-        With Velvidex.VelvidexUser
-            Return New CalreTia.User With {.UserName = .UserName, .UserID = .UserID, .UserPassword = .UserPassword, .UserLevel = .UserLevel,
-                                           .UserAccess = .UserAccess, .UserOrganisations = .UserOrganisations, .UserProgrammes = .UserProgrammes, .UserProjects = .UserProjects}
-        End With
+        Dim objUser = Velvidex.VelvidexUser
+        Return New CalreTia.User With {.UserName = objUser.UserName, .UserID = objUser.UserID, .UserPassword = objUser.UserPassword, .UserLevel = objUser.UserLevel,
+                                       .UserAccess = objUser.UserAccess, .UserOrganisations = objUser.UserOrganisations, .UserProgrammes = objUser.UserProgrammes, .UserProjects = objUser.UserProjects}
     End Function
 End Class

@@ -49,6 +49,8 @@ Public Class TabControlTests
         With frm.MinIT
             .MinutesAttendees.SelectedValue = intPersonId.ToString
             .MinutesAttendeesAdd.PerformClick()
+            ' A click focuses the grid, whose Enter starts editing its current cell.
+            .MeetingAttendees.Focus()
             CType(.MeetingAttendees.DataSource, DataTable).Rows(0)("mtgAttendeeAttended") = 1
             frm.btnSave.PerformClick()
         End With
@@ -145,6 +147,7 @@ Public Class TabControlTests
         Assert.DoesNotContain("An error has occurred creating the set of minutes document.", messages)
         Dim text As String = IO.File.ReadAllText(IO.Directory.GetFiles(mOfficeOut, "word-*.txt").Single())
         Assert.Contains("Harbour Board - M1", text)
+        Assert.Contains("(10:00am to 11:30am)", text)
         Assert.Contains("A/1", text)
         Assert.Contains("Order the quay survey", text)
         Assert.Contains("Survey quote received", text)
@@ -166,6 +169,7 @@ Public Class TabControlTests
         Assert.Equal(19, CInt(task("tskTaskType")))
         Assert.Equal("MTG", task("tskAssociatedType"))
         Assert.Equal(mSequenceId, CInt(task("tskAssociatedId")))
+        Assert.Equal(1, CInt(task("tskAssignedBy")))
         Dim mail As String = IO.File.ReadAllText(IO.Directory.GetFiles(mOfficeOut, "mail-*.txt").Single())
         Assert.Contains("anna.baker@example.org", mail)
         Assert.Contains("Action reference: A/1", mail)
