@@ -125,6 +125,8 @@ Module modWelleRioLogin
 				ExecuteSqlScript("Create table mntParams (mntId int  Identity (1,1) PRIMARY KEY , mntParamName varchar(500),mntParamValue varchar(500) ) ")
 			End If
 			ExecuteSqlScript("Insert into mntParams ( mntParamName, mntParamValue ) values ('MailTo', 'support@wellerio.example') ")
+			ExecuteSqlScript("Insert into mntParams ( mntParamName, mntParamValue ) values ('MailServer', 'localhost') ")
+			ExecuteSqlScript("Insert into mntParams ( mntParamName, mntParamValue ) values ('MailUser', 'wellerio@localhost') ")
 			ExecuteSqlScript("Insert into mntParams ( mntParamName, mntParamValue ) values ('Activated', '0') ")
 
 		End If

@@ -79,7 +79,7 @@ Public Class FirstStartTests
     End Sub
 End Class
 
-''' <summary>In front of activation: Activated 0 shows the activation dialog, which refuses an invalid key.</summary>
+''' <summary>In front of activation: Activated 0 shows the activation dialog, which refuses an invalid key and mails a request.</summary>
 Public Class ActivationTests
     Implements IClassFixture(Of LoginDb)
 
@@ -98,5 +98,29 @@ Public Class ActivationTests
         Assert.Contains("ACTIVATED 0", result)
         Assert.DoesNotContain("SHOWN frmWelleRioLogin", result)
         Assert.Equal("0", mDb.Execute("SELECT mntParamValue FROM mntParams WHERE mntParamName = 'Activated'"))
+    End Sub
+
+    <Fact>
+    Public Sub SendRequest_MailsTheRequestThroughTheMailServer_AndActivatesNothing()
+        Process.Start(New ProcessStartInfo("bash", """" & LoginDb.RepoFile("stubs", "Smtp", "start.sh") & """") With {.UseShellExecute = False}).WaitForExit()
+        Dim folder As String = Environment.GetEnvironmentVariable("WELLERIO_OFFICE_OUT")
+        If String.IsNullOrEmpty(folder) Then folder = IO.Path.Combine(IO.Path.GetTempPath(), "office-out")
+        IO.Directory.CreateDirectory(folder)
+        Dim mails() As String = IO.Directory.GetFiles(folder, "smtp-*.eml")
+        Dim params As Func(Of String) = Function() String.Join(";", mDb.Query("SELECT * FROM mntParams ORDER BY mntId").Rows.Cast(Of DataRow).Select(Function(r) String.Join("=", r.ItemArray)))
+        Dim paramsBefore As String = params()
+
+        Dim result As List(Of String) = Scenario.Run("request", "Acme Ltd", "jane@acme.example")
+
+        Assert.Equal({"MSG Activation request sent."}, result.Where(Function(l) l.StartsWith("MSG ")))
+        Assert.Contains("ACTIVATED 0", result)
+        Assert.DoesNotContain("SHOWN frmWelleRioLogin", result)
+        Assert.Equal(paramsBefore, params())
+        Dim mail As String = IO.File.ReadAllText(IO.Directory.GetFiles(folder, "smtp-*.eml").Except(mails).Single())
+        Assert.Contains("From: wellerio@localhost", mail)
+        Assert.Contains("To: support@wellerio.example", mail)
+        Assert.Contains("Subject: welleRio activation request", mail)
+        Assert.Contains("Company: Acme Ltd", mail)
+        Assert.Contains("Email: jane@acme.example", mail)
     End Sub
 End Class

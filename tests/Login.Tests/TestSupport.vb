@@ -88,7 +88,7 @@ End Module
 ''' the forms (and closing the others), then reports the message boxes, the forms shown and the login's state, one per line.
 ''' </summary>
 Public Module Scenario
-    ''' <summary>Runs a scenario: "login" user password | "wizard" server-user password database | "activate" key.</summary>
+    ''' <summary>Runs a scenario: "login" user password | "wizard" server-user password database | "activate" key | "request" company e-mail.</summary>
     Public Function Run(ParamArray args() As String) As List(Of String)
         Dim exe As String = LoginDb.AppFile("Login.Tests.exe")
         Dim output As String = LoginDb.AppFile("scenario.txt")
@@ -121,6 +121,13 @@ Public Module Scenario
                     Case "wizard"
                         drv.OnForm(Of AltaVik.WelvoNex)(Sub(w) DriveWizard(w, args(1), args(2), args(3)))
                         drv.OnForm(Of frmMinITActivate)(Sub(f) f.btnCancel.PerformClick())
+                    Case "request"
+                        drv.OnForm(Of frmMinITActivate)(Sub(f)
+                                                            f.txtCompany.Text = args(1)
+                                                            f.txtEmail.Text = args(2)
+                                                            f.btnSendRequest.PerformClick()
+                                                            f.btnCancel.PerformClick()
+                                                        End Sub)
                     Case "activate"
                         drv.OnForm(Of frmMinITActivate)(Sub(f)
                                                             f.txtActivationKey.Text = args(1)
