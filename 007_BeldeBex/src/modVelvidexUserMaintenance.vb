@@ -90,6 +90,7 @@ Module modVelvidexUserMaintenance
         Else
             'User details retrieved okay !
             mstrCurrentUserId = strUserName
+            VelvidexUser.UserID = strUserName
             mstrCurrentPassword = strPassword
             GetCommandLineDetails = True
         End If

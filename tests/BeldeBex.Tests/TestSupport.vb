@@ -57,3 +57,28 @@ Public Module FormHandlers
         target.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, New Object() {Nothing, EventArgs.Empty})
     End Sub
 End Module
+
+''' <summary>
+''' User maintenance's start reads the signed-in user from its own command line, so this process (the test
+''' assembly is also an exe) is started with /user= /pwd=: the start's GetCommandLineDetails, the database
+''' named by BELDEBEX_SCENARIO_CONN, then a person (surname args(2)) added through the personnel forms.
+''' </summary>
+Public Module Scenario
+    Public Sub Main(args() As String)
+        If Not GetCommandLineDetails() Then Exit Sub
+        mbAccessDatabase = False
+        mstrConn = Environment.GetEnvironmentVariable("BELDEBEX_SCENARIO_CONN")
+        Answerer.Run(Sub(d)
+                         d.OnForm(Of frmPersonnelDetails)(Sub(f)
+                                                              f.txtSurname.Text = args(2)
+                                                              f.ntxStandardRate.Text = "30"
+                                                              Click(f, "btnOKClick")
+                                                          End Sub)
+                     End Sub,
+                     Sub()
+                         Using sel As New frmPersonnelSelect
+                             Click(sel, "btnPersonnelAddClick")
+                         End Using
+                     End Sub)
+    End Sub
+End Module

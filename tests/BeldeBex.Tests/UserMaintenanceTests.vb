@@ -97,6 +97,17 @@ Public Class UserMaintenanceTests
     End Sub
 
     <Fact>
+    Public Sub PersonAddedIsRecordedAsMadeByTheUserOnTheCommandLine()
+        Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BeldeBex.Tests.exe") & """ /user=1 /pwd=changeme Startley") With {.UseShellExecute = False}
+        psi.EnvironmentVariables("BELDEBEX_SCENARIO_CONN") = mDb.ConnectionString
+        Using p As Process = Process.Start(psi)
+            If Not p.WaitForExit(90000) Then p.Kill()
+        End Using
+        Dim row As DataRow = mDb.Query("SELECT * FROM mntPersonnel WHERE mntPersonSurname = @p0", "Startley").Rows(0)
+        Assert.Equal("1", row("mntPersonModifiedBy").ToString())
+    End Sub
+
+    <Fact>
     Public Sub TwoOutlookContactsBecomeTwoPeopleAndTwoUsers()
         IO.File.WriteAllLines(IO.Path.Combine(mDb.OfficeFolder, "contacts.txt"), {
             String.Join(vbTab, "Olive", "Outlook", "Ms", "Acme", "Sales", "Manager", "olive@example.com", "0101", "0102", "1 High St", "0701"),
