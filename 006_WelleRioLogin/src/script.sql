@@ -354,7 +354,7 @@ CREATE TABLE tskTaskList (
 -- then asks for a licence key).  mntDatabaseVersion = the programs'
 -- AssemblyVersion Major.Minor (1.0.0.0 -> '1.0').
 INSERT INTO mntConfiguration (mntLicenceKey, mntLicenceCompany, mntDatabaseVersion, mntSubProgProjects)
-VALUES ('NONE', NULL, '1.0', 0);
+VALUES ('NONE', NULL, '1.0', 1);
 
 -- Person 1 (fresh identity => id 1) for the administrator user 1.
 INSERT INTO mntPersonnel (mntPersonSurname, mntPersonForenames, mntPersonReportInitials,

@@ -78,7 +78,7 @@ Public Class PortfolioJobTests
         Dim org As Integer = NewOrg("Harbour Division", 1)
         ' The programme selected before: a sub-programme, whose parents a new programme must not take.
         Dim other As Integer = CInt(mDb.Execute("INSERT INTO prgProgramme (prgProgrammeName, prgProgrammeCode, prgProgParentOrgID, prgProgSubProgramme, prgProgParentProgID, prgProgDisabled, prgProgFundingDetails) VALUES ('Old', 'O', 0, 1, 999, 0, 'Old funds'); SELECT @@IDENTITY"))
-        Dim progTree As TreeNode = Nothing
+        Dim progTree As TreeNode = Nothing, reloaded As TreeNode = Nothing
         Dim ans As Answerer = Nothing
         Dim messages = Answerer.Run(Sub(a) ans = a,
                                     Sub()
@@ -97,6 +97,10 @@ Public Class PortfolioJobTests
                                             frm.mnuMainNewSubProg.PerformClick()
                                             progTree = FindNode(frm.tvwMainLeft.Nodes, "OR" & org)
                                         End Using
+                                        ' After a restart the tree is loaded from the database.
+                                        Using frm As frmMain = mDb.StartMain()
+                                            reloaded = FindNode(frm.tvwMainLeft.Nodes, "OR" & org)
+                                        End Using
                                     End Sub)
         Dim prog As DataRow = mDb.Query("SELECT * FROM prgProgramme WHERE prgProgrammeName = 'Quay Programme'").Rows(0)
         Dim subProg As DataRow = mDb.Query("SELECT * FROM prgProgramme WHERE prgProgrammeName = 'Quay Works'").Rows(0)
@@ -104,9 +108,10 @@ Public Class PortfolioJobTests
         Assert.True(IsDBNull(prog("prgProgFundingDetails")) OrElse CStr(prog("prgProgFundingDetails")) = "")
         Assert.Equal({0, CInt(prog("prgProgrammeId")), 1}, {CInt(subProg("prgProgParentOrgID")), CInt(subProg("prgProgParentProgID")), CInt(subProg("prgProgSubProgramme"))})
         Assert.Equal("C-Quay Works", subProg("prgProgrammeCode"))
-        Dim progNode As TreeNode = progTree.Nodes(0)
-        Assert.Equal({"PG" & prog("prgProgrammeId").ToString, "Quay Programme"}, {CStr(progNode.Tag), progNode.Text})
-        Assert.Equal({"PG" & subProg("prgProgrammeId").ToString, "Quay Works"}, {CStr(progNode.Nodes(0).Tag), progNode.Nodes(0).Text})
+        For Each progNode As TreeNode In {progTree.Nodes(0), reloaded.Nodes(0)}
+            Assert.Equal({"PG" & prog("prgProgrammeId").ToString, "Quay Programme"}, {CStr(progNode.Tag), progNode.Text})
+            Assert.Equal({"PG" & subProg("prgProgrammeId").ToString, "Quay Works"}, {CStr(progNode.Nodes(0).Tag), progNode.Nodes(0).Text})
+        Next
         Assert.Equal({"New Programme : 'Quay Programme' has been initialised.", "New Programme : 'Quay Works' has been initialised."}, messages)
     End Sub
 
