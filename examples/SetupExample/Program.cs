@@ -15,7 +15,22 @@ namespace SetupExample
 {
 	class Program
 	{
-		static void Main(string[] args)
+		// The framework logs a failure and throws it to its caller: this is that caller.
+		static int Main(string[] args)
+		{
+			try
+			{
+				Run(args);
+				return 0;
+			}
+			catch (Exception e)
+			{
+				Console.Error.WriteLine("Setup failed: " + e.Message);
+				return 1;
+			}
+		}
+
+		static void Run(string[] args)
 		{
 			// The framework writes its logs into Logs/ but does not create it.
 			Directory.CreateDirectory(Path.Combine(Storage.AppRootPath, "Logs"));

@@ -182,6 +182,22 @@ namespace WelleRio.Tests.CSharp
 		}
 
 		[Fact]
+		public void TheSetupExampleReportsAMissingApplicationFileAndEndsWithCode1()
+		{
+			string kit = Path.Combine(_dir, "SetupExample");
+			Process.Start("cp", "-r \"" + Path.Combine(Repo, "build", "SetupExample") + "\" \"" + kit + "\"").WaitForExit();
+			File.Delete(Path.Combine(kit, "win", "WelleRio", "script.sql"));
+			ProcessStartInfo psi = new ProcessStartInfo("mono", "SetupExample.exe \"" + Path.Combine(_dir, "target") + "\"") { UseShellExecute = false, WorkingDirectory = kit, RedirectStandardError = true };
+			using (Process p = Process.Start(psi))
+			{
+				string error = p.StandardError.ReadToEnd();
+				p.WaitForExit();
+				Assert.Equal(1, p.ExitCode);
+				Assert.Equal("Setup failed: Could not find file \"" + Path.Combine(kit, "win", "WelleRio", "script.sql") + "\"", error.Trim());
+			}
+		}
+
+		[Fact]
 		public void AConfigWithoutDBVersionsFailsToLoad()
 		{
 			Assert.Throws<NullReferenceException>(() => LoadConfig("welleRio", "", false));
