@@ -15,6 +15,7 @@ namespace SmtpStandIn
     static class Program
     {
         static string Folder;
+        static readonly object Gate = new object();
 
         static void Main(string[] a)
         {
@@ -74,8 +75,16 @@ namespace SmtpStandIn
                             while ((line = r.ReadLine()) != null && line != ".")
                                 msg.Append(line.StartsWith(".") ? line.Substring(1) : line).Append("\r\n");
                             if (line == null) return;
-                            string path = NewFile();
-                            File.WriteAllText(path, msg.ToString(), Encoding.Latin1);
+                            string path;
+                            // The first free smtp-<n>.eml; sessions run side by side, so one at a time.
+                            lock (Gate)
+                            {
+                                Directory.CreateDirectory(Folder);
+                                int n = 1;
+                                while (File.Exists(Path.Combine(Folder, "smtp-" + n + ".eml"))) n++;
+                                path = Path.Combine(Folder, "smtp-" + n + ".eml");
+                                File.WriteAllText(path, msg.ToString(), Encoding.Latin1);
+                            }
                             Console.WriteLine($"message from {from} to {rcpts} recipient(s): {path}");
                             from = null; rcpts = 0;
                             w.WriteLine("250 OK queued as " + Path.GetFileName(path));
@@ -94,26 +103,6 @@ namespace SmtpStandIn
                             w.WriteLine("500 Command not recognized");
                             break;
                     }
-                }
-            }
-        }
-
-        // Claims the first free smtp-<n>.eml in the folder.
-        static string NewFile()
-        {
-            Directory.CreateDirectory(Folder);
-            for (int n = 1; ; n++)
-            {
-                string path = Path.Combine(Folder, "smtp-" + n + ".eml");
-                if (File.Exists(path)) continue;
-                try
-                {
-                    using (new FileStream(path, FileMode.CreateNew)) { }
-                    return path;
-                }
-                catch (IOException)
-                {
-                    if (!File.Exists(path)) throw;
                 }
             }
         }

@@ -61,7 +61,7 @@ End Module
 ''' <summary>
 ''' User maintenance's start reads the signed-in user from its own command line, so this process (the test
 ''' assembly is also an exe) is started with /user= /pwd=: the start's GetCommandLineDetails, the database
-''' named by BELDEBEX_SCENARIO_CONN, then a person (surname args(2)) added through the personnel forms.
+''' named by BELDEBEX_SCENARIO_CONN, then a person added through the personnel forms; prints the new list row's id.
 ''' </summary>
 Public Module Scenario
     Public Sub Main(args() As String)
@@ -70,14 +70,17 @@ Public Module Scenario
         mstrConn = Environment.GetEnvironmentVariable("BELDEBEX_SCENARIO_CONN")
         Answerer.Run(Sub(d)
                          d.OnForm(Of frmPersonnelDetails)(Sub(f)
-                                                              f.txtSurname.Text = args(2)
-                                                              f.ntxStandardRate.Text = "30"
+                                                              f.txtSurname.Text = "Addams"
+                                                              f.txtForenames.Text = "Mo"
+                                                              f.txtContactEmail.Text = "mo.addams@example.com"
+                                                              f.ntxStandardRate.Text = "45.50"
                                                               Click(f, "btnOKClick")
                                                           End Sub)
                      End Sub,
                      Sub()
                          Using sel As New frmPersonnelSelect
                              Click(sel, "btnPersonnelAddClick")
+                             Console.WriteLine(sel.lvwPersonnelSelect.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Addams, Mo").Tag)
                          End Using
                      End Sub)
     End Sub

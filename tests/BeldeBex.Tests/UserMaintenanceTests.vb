@@ -73,37 +73,19 @@ Public Class UserMaintenanceTests
     End Sub
 
     <Fact>
-    Public Sub PersonIsAdded()
-        Dim newId As String = ""
-        Answerer.Run(Sub(d)
-                         d.OnForm(Of frmPersonnelDetails)(Sub(f)
-                                                              f.txtSurname.Text = "Addams"
-                                                              f.txtForenames.Text = "Mo"
-                                                              f.txtContactEmail.Text = "mo.addams@example.com"
-                                                              f.ntxStandardRate.Text = "45.50"
-                                                              Click(f, "btnOKClick")
-                                                          End Sub)
-                     End Sub,
-                     Sub()
-                         Using sel As New frmPersonnelSelect
-                             Click(sel, "btnPersonnelAddClick")
-                             newId = CStr(sel.lvwPersonnelSelect.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Addams, Mo").Tag)
-                         End Using
-                     End Sub)
+    Public Sub PersonIsAddedAsMadeByTheUserOnTheCommandLine()
+        Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BeldeBex.Tests.exe") & """ /user=1 /pwd=changeme") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True}
+        psi.EnvironmentVariables("BELDEBEX_SCENARIO_CONN") = mDb.ConnectionString
+        Dim newId As String
+        Using p As Process = Process.Start(psi)
+            newId = p.StandardOutput.ReadToEnd().Trim()
+            p.WaitForExit()
+        End Using
         Dim row As DataRow = mDb.Query("SELECT * FROM mntPersonnel WHERE mntPersonEmail = @p0", "mo.addams@example.com").Rows(0)
         Assert.Equal(newId, row("mntPersonId").ToString())
         Assert.Equal("Addams", row("mntPersonSurname").ToString())
         Assert.Equal(45.5D, CDec(row("mntPersonInternalRate")))
-    End Sub
-
-    <Fact>
-    Public Sub PersonAddedIsRecordedAsMadeByTheUserOnTheCommandLine()
-        Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BeldeBex.Tests.exe") & """ /user=1 /pwd=changeme Startley") With {.UseShellExecute = False}
-        psi.EnvironmentVariables("BELDEBEX_SCENARIO_CONN") = mDb.ConnectionString
-        Using p As Process = Process.Start(psi)
-            If Not p.WaitForExit(90000) Then p.Kill()
-        End Using
-        Dim row As DataRow = mDb.Query("SELECT * FROM mntPersonnel WHERE mntPersonSurname = @p0", "Startley").Rows(0)
         Assert.Equal("1", row("mntPersonModifiedBy").ToString())
     End Sub
 
