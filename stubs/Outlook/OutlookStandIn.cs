@@ -295,53 +295,23 @@ namespace Microsoft.Office.Interop.Outlook
             return d == DateTime.MinValue ? "" : d.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture);
         }
     }
+}
 
-    internal static class OfficeOut
+/// <summary>The Outlook stand-in's part of the shared folder (stubs/OfficeOut.cs): its input files.</summary>
+internal static partial class OfficeOut
+{
+    /// <summary>The items of a store file, each as its fields (padded to 11).</summary>
+    internal static IEnumerable<string[]> ReadItems(string name)
     {
-        internal static string Folder
+        string path = Path.Combine(Folder, name);
+        if (!File.Exists(path)) yield break;
+        foreach (string line in File.ReadAllLines(path, Encoding.UTF8))
         {
-            get
-            {
-                string f = Environment.GetEnvironmentVariable("WELLERIO_OFFICE_OUT");
-                if (string.IsNullOrEmpty(f)) f = Path.Combine(Path.GetTempPath(), "office-out");
-                Directory.CreateDirectory(f);
-                return f;
-            }
-        }
-
-        /// <summary>The items of a store file, each as its fields (padded to 11).</summary>
-        internal static IEnumerable<string[]> ReadItems(string name)
-        {
-            string path = Path.Combine(Folder, name);
-            if (!File.Exists(path)) yield break;
-            foreach (string line in File.ReadAllLines(path, Encoding.UTF8))
-            {
-                if (line.Trim().Length == 0 || line.StartsWith("#")) continue;
-                string[] f = line.Split('\t');
-                if (f.Length < 11) Array.Resize(ref f, 11);
-                for (int i = 0; i < f.Length; i++) if (f[i] == null) f[i] = "";
-                yield return f;
-            }
-        }
-
-        /// <summary>Claims the first free &lt;prefix&gt;-&lt;n&gt;.txt in the folder.</summary>
-        internal static string NewFile(string prefix)
-        {
-            string folder = Folder;
-            for (int n = 1; ; n++)
-            {
-                string path = Path.Combine(folder, prefix + "-" + n + ".txt");
-                if (File.Exists(path)) continue;
-                try
-                {
-                    using (new FileStream(path, FileMode.CreateNew)) { }
-                    return path;
-                }
-                catch (IOException)
-                {
-                    if (!File.Exists(path)) throw;
-                }
-            }
+            if (line.Trim().Length == 0 || line.StartsWith("#")) continue;
+            string[] f = line.Split('\t');
+            if (f.Length < 11) Array.Resize(ref f, 11);
+            for (int i = 0; i < f.Length; i++) if (f[i] == null) f[i] = "";
+            yield return f;
         }
     }
 }

@@ -14,19 +14,14 @@ namespace SmtpStandIn
 {
     static class Program
     {
-        static string Folder;
-        static readonly object Gate = new object();
-
         static void Main(string[] a)
         {
             int port = 2525;
             for (int i = 0; i + 1 < a.Length; i += 2)
                 if (a[i] == "--port") port = int.Parse(a[i + 1]);
-            Folder = Environment.GetEnvironmentVariable("WELLERIO_OFFICE_OUT");
-            if (string.IsNullOrEmpty(Folder)) Folder = Path.Combine(Path.GetTempPath(), "office-out");
             var l = new TcpListener(IPAddress.Loopback, port);
             l.Start();
-            Console.WriteLine($"SMTP stand-in on 127.0.0.1:{port}, messages to {Folder}");
+            Console.WriteLine($"SMTP stand-in on 127.0.0.1:{port}, messages to {OfficeOut.Folder}");
             while (true)
             {
                 var c = l.AcceptTcpClient();
@@ -75,16 +70,8 @@ namespace SmtpStandIn
                             while ((line = r.ReadLine()) != null && line != ".")
                                 msg.Append(line.StartsWith(".") ? line.Substring(1) : line).Append("\r\n");
                             if (line == null) return;
-                            string path;
-                            // The first free smtp-<n>.eml; sessions run side by side, so one at a time.
-                            lock (Gate)
-                            {
-                                Directory.CreateDirectory(Folder);
-                                int n = 1;
-                                while (File.Exists(Path.Combine(Folder, "smtp-" + n + ".eml"))) n++;
-                                path = Path.Combine(Folder, "smtp-" + n + ".eml");
-                                File.WriteAllText(path, msg.ToString(), Encoding.Latin1);
-                            }
+                            string path = OfficeOut.NewFile("smtp", ".eml");
+                            File.WriteAllText(path, msg.ToString(), Encoding.Latin1);
                             Console.WriteLine($"message from {from} to {rcpts} recipient(s): {path}");
                             from = null; rcpts = 0;
                             w.WriteLine("250 OK queued as " + Path.GetFileName(path));

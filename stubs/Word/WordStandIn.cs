@@ -630,38 +630,4 @@ namespace Microsoft.Office.Interop.Word
         internal static COMException NoMember() { return new COMException("The requested member of the collection does not exist."); }
         internal static COMException OutOfRange() { return new COMException("One of the values passed to this method or property is out of range."); }
     }
-
-    internal static class OfficeOut
-    {
-        internal static string Folder
-        {
-            get
-            {
-                string f = Environment.GetEnvironmentVariable("WELLERIO_OFFICE_OUT");
-                if (string.IsNullOrEmpty(f)) f = Path.Combine(Path.GetTempPath(), "office-out");
-                Directory.CreateDirectory(f);
-                return f;
-            }
-        }
-
-        /// <summary>Claims the first free &lt;prefix&gt;-&lt;n&gt;.txt in the folder.</summary>
-        internal static string NewFile(string prefix)
-        {
-            string folder = Folder;
-            for (int n = 1; ; n++)
-            {
-                string path = Path.Combine(folder, prefix + "-" + n + ".txt");
-                if (File.Exists(path)) continue;
-                try
-                {
-                    using (new FileStream(path, FileMode.CreateNew)) { }
-                    return path;
-                }
-                catch (IOException)
-                {
-                    if (!File.Exists(path)) throw;
-                }
-            }
-        }
-    }
 }
