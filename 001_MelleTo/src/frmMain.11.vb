@@ -63,7 +63,8 @@ Partial Public Class frmMain
             If mail.Start.Date = dtMeeting.Date And mail.Start.TimeOfDay.ToString = FormatDate(dtMeetingStart, 8) Then
 
                 bMatchFound = True
-                dtAttendees = dtgMeetingAttendees.DataSource
+                If Not dtgMeetingAttendees.DataSource Is Nothing Then dtAttendees = dtgMeetingAttendees.DataSource
+                dtgMeetingAttendees.DataSource = Nothing
                 ' The Outlook recipients replace the attendee list entirely. If several calendar
                 ' entries match, each match clears the table again, so only the last match's
                 ' recipients remain.
@@ -194,9 +195,9 @@ ErrorHandler:
         objDataRow(4) = 0
         objDataRow(5) = mintCurrentMeetingId
         objDataRow(6) = cboMinutesAttendees.SelectedValue
+        dtgMeetingAttendees.DataSource = Nothing
         objDataTable.Rows.Add(objDataRow)
         intRow = objDataTable.Rows.Count
-        dtgMeetingAttendees.DataSource = Nothing
         dtgMeetingAttendees.DataSource = objDataTable
         '
         objDataCell = dtgMeetingAttendees.CurrentCell

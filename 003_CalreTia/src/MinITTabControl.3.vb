@@ -385,7 +385,8 @@ ErrLabel:
 			' when its box is ticked, otherwise the expected start.
 			If objAppointment.Start.Date = dtmDate And objAppointment.Start.TimeOfDay.ToString() = FORMAT_DATE(dtmStartTime, ShortTime) Then
 				blnAttendeesFound = True
-				objVBATable = MeetingAttendees.DataSource
+				If Not MeetingAttendees.DataSource Is Nothing Then objVBATable = MeetingAttendees.DataSource
+				MeetingAttendees.DataSource = Nothing
 				' Empty the existing attendee list - it should have been stored anyway
 				objVBATable.Rows.Clear()
 				' Get names of attendees from this appointment
@@ -479,9 +480,9 @@ ErrLabel:
 		objRow.Item(4) = 0
 		objRow.Item(5) = mintCurrentMeetingId
 		objRow.Item(6) = MinutesAttendees.SelectedValue
+		MeetingAttendees.DataSource = Nothing
 		objDataTable.Rows.Add(objRow)
 		intRowCount = objDataTable.Rows.Count
-		MeetingAttendees.DataSource = Nothing
 		MeetingAttendees.DataSource = objDataTable
 		objCurrentCell = MeetingAttendees.CurrentCell
 		objCurrentCell.RowNumber = intRowCount

@@ -51,6 +51,9 @@ Public Class TabControlTests
             .MinutesAttendeesAdd.PerformClick()
             ' A click focuses the grid, whose Enter starts editing its current cell.
             .MeetingAttendees.Focus()
+            ' What a click on the Attended cell does.
+            .MeetingAttendees.CurrentCell = New DataGridCell(0, 1)
+            Assert.Equal(New DataGridCell(0, 1), .MeetingAttendees.CurrentCell)
             CType(.MeetingAttendees.DataSource, DataTable).Rows(0)("mtgAttendeeAttended") = 1
             frm.btnSave.PerformClick()
         End With

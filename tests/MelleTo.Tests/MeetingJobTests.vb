@@ -152,6 +152,7 @@ Public Class MeetingJobTests
         Dim ids As Integer() = mDb.NewMinute("Jetty Board")
         Dim person As Integer = NewPerson("Cole", 50D)
         Dim shown As String = Nothing
+        Dim cell As DataGridCell
         Dim messages = Answerer.Run(Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
@@ -160,10 +161,14 @@ Public Class MeetingJobTests
                                             ' A click focuses the grid, whose Enter starts editing its current cell.
                                             frm.dtgMeetingAttendees.Focus()
                                             shown = CStr(frm.dtgMeetingAttendees(0, 0))
+                                            ' What a click on the Attended cell does.
+                                            frm.dtgMeetingAttendees.CurrentCell = New DataGridCell(0, 1)
+                                            cell = frm.dtgMeetingAttendees.CurrentCell
                                         End Using
                                     End Sub)
         Assert.Empty(messages)
         Assert.Contains("Cole", shown)
+        Assert.Equal(New DataGridCell(0, 1), cell)
     End Sub
 
     <Fact>

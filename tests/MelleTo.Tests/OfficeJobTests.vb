@@ -136,6 +136,7 @@ Public Class OfficeJobTests
                              "2026-03-02 10:00" & vbTab & "Other meeting" & vbTab & "" & vbTab & "" & vbTab & "dunn@example.org" & vbLf &
                              "2026-03-02 09:00" & vbTab & "Quay Board" & vbTab & "Pike; Cole" & vbTab & "" & vbTab & "pike@example.org;cole@example.org;guest@example.org" & vbLf)
         Dim attendees As String() = Nothing
+        Dim cell As DataGridCell
         Dim messages = Answerer.Run(Sub()
                                         Using frm As frmMain = mDb.StartMain()
                                             OpenMinute(frm, ids(0))
@@ -143,10 +144,13 @@ Public Class OfficeJobTests
                                             frm.dtpMeetingDate.Value = #3/2/2026 11:15:00 AM#
                                             frm.btnCheckOutlook.PerformClick()
                                             attendees = DirectCast(frm.dtgMeetingAttendees.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r("mtgAttendeeID").ToString).ToArray()
+                                            frm.dtgMeetingAttendees.CurrentCell = New DataGridCell(0, 1)
+                                            cell = frm.dtgMeetingAttendees.CurrentCell
                                         End Using
                                     End Sub)
         Assert.Equal({"Meeting attendance records have been updated with MS Outlook details." & vbNewLine & "Following attendees could not be matched with welleRio personnel - " & vbNewLine & "guest@example.org, "}, messages)
         Assert.Equal({lowe.ToString, hart.ToString}, attendees)
+        Assert.Equal(New DataGridCell(0, 1), cell)
     End Sub
 
     <Fact>
