@@ -134,6 +134,8 @@ Public Class MeetingJobTests
                                             For Each r As DataRow In DirectCast(frm.dtgMeetingAttendees.DataSource, DataTable).Rows
                                                 r("mtgAttendeeAttended") = 1
                                             Next
+                                            ' A click on Save takes the focus from the grid's cell editor first.
+                                            frm.btnSave.Focus()
                                             frm.btnSave.PerformClick()
                                             cost = frm.txtMeetingCost.Text
                                         End Using
