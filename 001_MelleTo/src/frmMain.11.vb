@@ -248,7 +248,9 @@ ErrorHandler:
             objDataRow = dtAttendees.Rows(intRow)
             ' Removing the row from the bound table removes it from the grid. The cost is then
             ' recalculated without this attendee.
+            dtgMeetingAttendees.DataSource = Nothing
             dtAttendees.Rows.Remove(objDataRow)
+            dtgMeetingAttendees.DataSource = dtAttendees
         End If
         '
         CalculateMeetingCost()

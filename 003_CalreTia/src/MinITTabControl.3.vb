@@ -511,7 +511,9 @@ ErrLabel:
 			' The row is removed by the grid's current row index, so the selected row must be the
 			' one to remove.
 			objDataRow = objDataTable.Rows.Item(intRowNumber)
+			MeetingAttendees.DataSource = Nothing
 			objDataTable.Rows.Remove(objDataRow)
+			MeetingAttendees.DataSource = objDataTable
 		End If
 		CalculateMeetingCost()
 		mbMinutesModified = True

@@ -299,16 +299,18 @@ ErrorLabel:
 
             For Each dr In dtData.Rows
                 blnFound = False
-                If dr.RowState = DataRowState.Added Then
-                    rowData = ds.Tables(0).NewRow()
-                    blnFound = True
-                ElseIf dr.RowState = DataRowState.Modified Then
+                ' An added attendee who is already stored updates the stored row.
+                If dr.RowState = DataRowState.Added Or dr.RowState = DataRowState.Modified Then
                     For Each rowData In ds.Tables(0).Rows
-                        If dr("mtgAttendeeId") = rowData("mtgAttendeeId") Then
+                        If rowData.RowState <> DataRowState.Deleted AndAlso dr("mtgAttendeeId") = rowData("mtgAttendeeId") Then
                             blnFound = True
                             Exit For
                         End If
                     Next
+                End If
+                If dr.RowState = DataRowState.Added And Not blnFound Then
+                    rowData = ds.Tables(0).NewRow()
+                    blnFound = True
                 End If
 
                 If blnFound Then
@@ -322,7 +324,7 @@ ErrorLabel:
                     rowData("mtgAttendeeModifiedDate") = SETTINGS.ServerDateTime
                     rowData("mtgAttendeeModifiedBy") = intUserID
 
-                    If dr.RowState = DataRowState.Added Then
+                    If rowData.RowState = DataRowState.Detached Then
                         ds.Tables(0).Rows.Add(rowData)
                     End If
                 End If

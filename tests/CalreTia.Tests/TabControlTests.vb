@@ -82,10 +82,18 @@ Public Class TabControlTests
         Dim attendees As DataTable = Nothing
         Dim minutes As New List(Of String)
         Dim cost As String = ""
+        Dim second As Object = mDb.Execute("INSERT INTO mntPersonnel (mntPersonSurname, mntPersonForenames, mntPersonReportInitials, mntPersonInternalRate, mntPersonRetired) VALUES ('Cole', 'Ian', 'IC', 20, 0); SELECT @@IDENTITY")
         Dim messages = Answerer.Run(Sub()
                                         Using frm = Open()
                                             AddMinute(frm)
                                             AddAttendee(frm, mPersonId)
+                                            ' A second attendee added, then removed as the grid's last row.
+                                            frm.MinIT.MinutesAttendees.SelectedValue = second.ToString
+                                            frm.MinIT.MinutesAttendeesAdd.PerformClick()
+                                            frm.MinIT.MeetingAttendees.CurrentCell = New DataGridCell(1, 0)
+                                            frm.MinIT.MinutesAttendeesRemove.PerformClick()
+                                            frm.MinIT.MeetingAttendees.CurrentCell = New DataGridCell(0, 1)
+                                            Assert.Equal(New DataGridCell(0, 1), frm.MinIT.MeetingAttendees.CurrentCell)
                                             frm.Close()
                                         End Using
                                         Using frm = Open()
@@ -97,7 +105,7 @@ Public Class TabControlTests
                                             frm.Close()
                                         End Using
                                     End Sub)
-        Assert.Equal({"Meeting Minutes have been saved.", "Meeting Minutes have been saved."}, messages)
+        Assert.Equal({"Meeting Minutes have been saved.", "Meeting Minutes have been saved.", "Do you wish to save the changes you have made to the current Meeting record ?"}, messages)
         Assert.Equal({"M1"}, minutes)
         Assert.Equal(1, attendees.Rows.Count)
         Assert.Equal("Baker, Anna", attendees.Rows(0)("mtgAttendeeDisplayName"))

@@ -174,6 +174,33 @@ Public Class MeetingJobTests
     End Sub
 
     <Fact>
+    Public Sub LastAttendeeRemovedThenAnotherTickedIsSaved()
+        Dim ids As Integer() = mDb.NewMinute("Mole Board")
+        ' Stored in this order; the grid lists them by name, so its last row is the first stored.
+        Dim people As Integer() = {NewPerson("Okafor", 40D), NewPerson("Lindqvist", 30D), NewPerson("Mensah", 50D)}
+        For Each id As Integer In people
+            mDb.Execute("INSERT INTO mtgMeetingAttendee (mtgMeetingId, mtgAttendeeId, mtgAttendeeAttended, mtgAttendeeApologyReceived, mtgAttendeeAbsent, mtgAttendeeCopy) VALUES (@p0, @p1, 0, 0, 0, 0)", ids(1), id)
+        Next
+        Dim cell As DataGridCell
+        Dim messages = Answerer.Run(Sub()
+                                        Using frm As frmMain = mDb.StartMain()
+                                            OpenMinute(frm, ids(0))
+                                            frm.dtgMeetingAttendees.CurrentCell = New DataGridCell(2, 0)
+                                            frm.btnMinutesAttendeesRemove.PerformClick()
+                                            frm.dtgMeetingAttendees.CurrentCell = New DataGridCell(0, 1)
+                                            cell = frm.dtgMeetingAttendees.CurrentCell
+                                            DirectCast(frm.dtgMeetingAttendees.DataSource, DataTable).Rows(1)("mtgAttendeeApologyReceived") = 1
+                                            frm.btnSave.Focus()
+                                            frm.btnSave.PerformClick()
+                                        End Using
+                                    End Sub)
+        Assert.Equal({"Meeting details have been saved."}, messages)
+        Assert.Equal(New DataGridCell(0, 1), cell)
+        Dim attendees As DataTable = mDb.Query("SELECT mtgAttendeeId, mtgAttendeeApologyReceived FROM mtgMeetingAttendee WHERE mtgMeetingId = @p0 ORDER BY mtgAttendeeId", ids(1))
+        Assert.Equal({people(1) & "|0", people(2) & "|1"}, attendees.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "|" & r(1).ToString))
+    End Sub
+
+    <Fact>
     Public Sub AttendeeAlreadyListedIsRefused()
         Dim ids As Integer() = mDb.NewMinute("Dock Board")
         Dim person As Integer = NewPerson("Hale", 50D)

@@ -131,10 +131,11 @@ Public Class OfficeJobTests
         Dim ids As Integer() = mDb.NewMinute("Quay Board")
         Dim lowe As Integer = NewPerson("Pike", "pike@example.org")
         Dim hart As Integer = NewPerson("Cole", "cole@example.org")
-        NewAttendee(ids(1), NewPerson("Dunn", "dunn@example.org"), 1, 0)
+        Dim dunn As Integer = NewPerson("Dunn", "dunn@example.org")
+        NewAttendee(ids(1), dunn, 1, 0)
         IO.File.WriteAllText(IO.Path.Combine(mOut, "calendar.txt"),
                              "2026-03-02 10:00" & vbTab & "Other meeting" & vbTab & "" & vbTab & "" & vbTab & "dunn@example.org" & vbLf &
-                             "2026-03-02 09:00" & vbTab & "Quay Board" & vbTab & "Pike; Cole" & vbTab & "" & vbTab & "pike@example.org;cole@example.org;guest@example.org" & vbLf)
+                             "2026-03-02 09:00" & vbTab & "Quay Board" & vbTab & "Pike; Cole" & vbTab & "" & vbTab & "dunn@example.org;pike@example.org;cole@example.org;guest@example.org" & vbLf)
         Dim attendees As String() = Nothing
         Dim cell As DataGridCell
         Dim messages = Answerer.Run(Sub()
@@ -146,11 +147,15 @@ Public Class OfficeJobTests
                                             attendees = DirectCast(frm.dtgMeetingAttendees.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r("mtgAttendeeID").ToString).ToArray()
                                             frm.dtgMeetingAttendees.CurrentCell = New DataGridCell(0, 1)
                                             cell = frm.dtgMeetingAttendees.CurrentCell
+                                            frm.btnSave.Focus()
+                                            frm.btnSave.PerformClick()
                                         End Using
                                     End Sub)
-        Assert.Equal({"Meeting attendance records have been updated with MS Outlook details." & vbNewLine & "Following attendees could not be matched with welleRio personnel - " & vbNewLine & "guest@example.org, "}, messages)
-        Assert.Equal({lowe.ToString, hart.ToString}, attendees)
+        Assert.Equal({"Meeting attendance records have been updated with MS Outlook details." & vbNewLine & "Following attendees could not be matched with welleRio personnel - " & vbNewLine & "guest@example.org, ", "Meeting details have been saved."}, messages)
+        Assert.Equal({dunn.ToString, lowe.ToString, hart.ToString}, attendees)
         Assert.Equal(New DataGridCell(0, 1), cell)
+        Dim stored As DataTable = mDb.Query("SELECT mtgAttendeeId FROM mtgMeetingAttendee WHERE mtgMeetingId = @p0 ORDER BY mtgAttendeeId", ids(1))
+        Assert.Equal({lowe.ToString, hart.ToString, dunn.ToString}, stored.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
     End Sub
 
     <Fact>
