@@ -68,6 +68,11 @@ Public Class MainDb
                                           seq, title.Substring(0, 3) & "-1", #3/2/2026#, #3/2/2026 9:00:00 AM#, #3/2/2026 10:30:00 AM#))
         Return {seq, mtg}
     End Function
+
+    ''' <summary>An attendee of a minute, with its Attended and Copy flags.</summary>
+    Public Sub NewAttendee(mtg As Integer, person As Integer, attended As Integer, copy As Integer)
+        Execute("INSERT INTO mtgMeetingAttendee (mtgMeetingId, mtgAttendeeId, mtgAttendeeAttended, mtgAttendeeApologyReceived, mtgAttendeeAbsent, mtgAttendeeCopy) VALUES (@p0, @p1, @p2, 0, 0, @p3)", mtg, person, attended, copy)
+    End Sub
 End Class
 
 ''' <summary>What the main window's tests reach in frmMain: its tree nodes, its own handlers, its file dialogs.</summary>

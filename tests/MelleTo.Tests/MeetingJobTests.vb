@@ -179,7 +179,7 @@ Public Class MeetingJobTests
         ' Stored in this order; the grid lists them by name, so its last row is the first stored.
         Dim people As Integer() = {NewPerson("Okafor", 40D), NewPerson("Lindqvist", 30D), NewPerson("Mensah", 50D)}
         For Each id As Integer In people
-            mDb.Execute("INSERT INTO mtgMeetingAttendee (mtgMeetingId, mtgAttendeeId, mtgAttendeeAttended, mtgAttendeeApologyReceived, mtgAttendeeAbsent, mtgAttendeeCopy) VALUES (@p0, @p1, 0, 0, 0, 0)", ids(1), id)
+            mDb.NewAttendee(ids(1), id, 0, 0)
         Next
         Dim cell As DataGridCell
         Dim messages = Answerer.Run(Sub()
@@ -204,7 +204,7 @@ Public Class MeetingJobTests
     Public Sub AttendeeAlreadyListedIsRefused()
         Dim ids As Integer() = mDb.NewMinute("Dock Board")
         Dim person As Integer = NewPerson("Hale", 50D)
-        mDb.Execute("INSERT INTO mtgMeetingAttendee (mtgMeetingId, mtgAttendeeId, mtgAttendeeAttended, mtgAttendeeApologyReceived, mtgAttendeeAbsent, mtgAttendeeCopy) VALUES (@p0, @p1, 1, 0, 0, 0)", ids(1), person)
+        mDb.NewAttendee(ids(1), person, 1, 0)
         Dim rows As Integer
         Dim messages = Answerer.Run(Sub()
                                         Using frm As frmMain = mDb.StartMain()

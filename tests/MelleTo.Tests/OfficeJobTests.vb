@@ -28,10 +28,6 @@ Public Class OfficeJobTests
         Return CInt(mDb.Execute("INSERT INTO mntPersonnel (mntPersonSurname, mntPersonForenames, mntPersonReportInitials, mntPersonEmail, mntPersonExternal, mntPersonManagement, mntPersonRetired, mntPersonInternalRate) VALUES (@p0, 'Ann', @p1, @p2, 0, 0, 0, 50); SELECT @@IDENTITY", surname, surname.Substring(0, 2).ToUpper(), email))
     End Function
 
-    Private Sub NewAttendee(mtg As Integer, person As Integer, attended As Integer, copy As Integer)
-        mDb.Execute("INSERT INTO mtgMeetingAttendee (mtgMeetingId, mtgAttendeeId, mtgAttendeeAttended, mtgAttendeeApologyReceived, mtgAttendeeAbsent, mtgAttendeeCopy) VALUES (@p0, @p1, @p2, 0, 0, @p3)", mtg, person, attended, copy)
-    End Sub
-
     Private Function NewAction(ids As Integer(), code As String, details As String, owner As Integer, target As Date) As Integer
         Return CInt(mDb.Execute("INSERT INTO mtgMeetingAction (mtgMeetingSequenceId, mtgMeetingId, mtgActionCode, mtgActionDetails, mtgActionPriority, mtgActionStatus, mtgActionOwner, mtgActionDate, mtgActionTargetDate) VALUES (@p0, @p1, @p2, @p3, 'H', 'O', @p4, @p5, @p6); SELECT @@IDENTITY",
                                 ids(0), ids(1), code, details, owner, #3/2/2026#, target))
@@ -46,7 +42,7 @@ Public Class OfficeJobTests
     Public Sub MinutesDocumentHoldsTitleAttendeesAndActions()
         Dim ids As Integer() = mDb.NewMinute("Ferry Board")
         Dim moss As Integer = NewPerson("Moss", "moss@example.org")
-        NewAttendee(ids(1), moss, 1, 0)
+        mDb.NewAttendee(ids(1), moss, 1, 0)
         Dim f1 As Integer = NewAction(ids, "F1", "Paint the hull", moss, #4/1/2026#)
         NewAction(ids, "F2", "Check the ramp", 1, #4/2/2026#)
         mDb.Execute("INSERT INTO mtgMeetingActionUpdate (mtgActionId, mtgMeetingId, mtgMeetingSequenceId, mtgActionUpdateDate, mtgActionUpdateDetails) VALUES (@p0, 0, @p1, @p2, 'Paint ordered')", f1, ids(0), #3/9/2026#)
@@ -83,9 +79,9 @@ Public Class OfficeJobTests
     <Fact>
     Public Sub DistributionMailGoesToTheFlaggedAttendeesWithTheFile()
         Dim ids As Integer() = mDb.NewMinute("Tug Board")
-        NewAttendee(ids(1), NewPerson("Lowe", "lowe@example.org"), 1, 0)
-        NewAttendee(ids(1), NewPerson("Hart", "hart@example.org"), 0, 1)
-        NewAttendee(ids(1), NewPerson("Kemp", "kemp@example.org"), 0, 0)
+        mDb.NewAttendee(ids(1), NewPerson("Lowe", "lowe@example.org"), 1, 0)
+        mDb.NewAttendee(ids(1), NewPerson("Hart", "hart@example.org"), 0, 1)
+        mDb.NewAttendee(ids(1), NewPerson("Kemp", "kemp@example.org"), 0, 0)
         Dim file As String = IO.Path.Combine(mOut, "Tug minutes.doc")
         Dim messages = Distribute(ids(0), file)
         Assert.Empty(messages)
@@ -96,7 +92,7 @@ Public Class OfficeJobTests
     <Fact>
     Public Sub DistributingWithNoAttendeeFlaggedIsRefused()
         Dim ids As Integer() = mDb.NewMinute("Tow Board")
-        NewAttendee(ids(1), NewPerson("Ince", "ince@example.org"), 0, 0)
+        mDb.NewAttendee(ids(1), NewPerson("Ince", "ince@example.org"), 0, 0)
         Dim file As String = IO.Path.Combine(mOut, "Tow minutes.doc")
         Dim messages = Distribute(ids(0), file)
         Assert.Equal({"No attendee recipients selected for distribution list."}, messages)
@@ -132,7 +128,7 @@ Public Class OfficeJobTests
         Dim lowe As Integer = NewPerson("Pike", "pike@example.org")
         Dim hart As Integer = NewPerson("Cole", "cole@example.org")
         Dim dunn As Integer = NewPerson("Dunn", "dunn@example.org")
-        NewAttendee(ids(1), dunn, 1, 0)
+        mDb.NewAttendee(ids(1), dunn, 1, 0)
         IO.File.WriteAllText(IO.Path.Combine(mOut, "calendar.txt"),
                              "2026-03-02 10:00" & vbTab & "Other meeting" & vbTab & "" & vbTab & "" & vbTab & "dunn@example.org" & vbLf &
                              "2026-03-02 09:00" & vbTab & "Quay Board" & vbTab & "Pike; Cole" & vbTab & "" & vbTab & "dunn@example.org;pike@example.org;cole@example.org;guest@example.org" & vbLf)
@@ -222,7 +218,7 @@ Public Class OfficeJobTests
     <Fact>
     Public Sub ProgrammeMeetingOverviewListsTheMeetingsInTheRange()
         Dim ids As Integer() = mDb.NewMinute("Pontoon Board")
-        NewAttendee(ids(1), NewPerson("Vale", "vale@example.org"), 1, 0)
+        mDb.NewAttendee(ids(1), NewPerson("Vale", "vale@example.org"), 1, 0)
         mDb.Execute("UPDATE mtgMeetingMinutes SET mtgMeetingActualStart = @p0, mtgMeetingActualEnd = @p1 WHERE mtgMeetingId = @p2", #3/2/2026 9:00:00 AM#, #3/2/2026 10:30:00 AM#, ids(1))
         Dim doc As String = Assert.Single(MeetingOverview(Function(f) f.mnuMainReportsMeetingList1))
         Assert.Contains("Programme: Pontoon Board Programme", doc)
