@@ -459,7 +459,7 @@ namespace AltaVik
 			{
 				if (c != null && !string.IsNullOrEmpty(c.SqlPassword))
 				{
-					return "Password=" + c.SqlPassword + ";";
+					return "Password='" + c.SqlPassword.Replace("'", "''") + "';";
 				}
 
 				return "";
