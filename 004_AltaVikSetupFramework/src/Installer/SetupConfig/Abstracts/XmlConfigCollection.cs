@@ -30,13 +30,13 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig.Abstracts
 		#region	-------------------------	Virtual Methods ----------------------------
 		
 		/// <summary>
-		/// The new node is never appended to parentNode, so children are written into a detached
-		/// node.
+		/// The new node is appended to parentNode, and children are written into it.
 		/// </summary>
 		public override void SaveToXml(ref XmlNode parentNode)
 		{
 			//Creating a new node.
 			XmlNode node = parentNode.OwnerDocument.CreateNode(XmlNodeType.Element,TagName, null);
+			parentNode.AppendChild(node);
 
 			//adding all child nodes to the new node.
 			foreach(XmlConfigElement elem in children)
@@ -59,15 +59,15 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig.Abstracts
 
 					str.AppendFormat("<{0}",this.TagName);
 
-					// Attribute values are written unescaped, so a quote or ampersand in a value
-					// yields malformed XML.
+					// Attribute values are escaped, so a quote or ampersand in a value
+					// still yields well-formed XML.
 					foreach(string key in _hAttributes.AllKeys)
 					{
 						if(key != null && key.Length > 0)
 						{
 							string val = _hAttributes[key];
 							if(val == null){ val  = "";}
-							str.AppendFormat(" {0}=\"{1}\" ",key,val);
+							str.AppendFormat(" {0}=\"{1}\" ",key,System.Security.SecurityElement.Escape(val));
 						}
 					}
 
