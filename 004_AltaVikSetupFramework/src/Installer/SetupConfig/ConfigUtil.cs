@@ -78,7 +78,7 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig
 			full=full.Replace(Path.AltDirectorySeparatorChar,Path.DirectorySeparatorChar);
 			// The root text is removed wherever it occurs in the path, not only at the start, so a
 			// root string repeated deeper in the path is removed there too.
-			full=full.Replace(rootPath.ToLower().Replace(Path.AltDirectorySeparatorChar,Path.DirectorySeparatorChar),"");
+			full=full.Replace(rootPath.ToLower().Replace(Path.AltDirectorySeparatorChar,Path.DirectorySeparatorChar).TrimEnd(Path.DirectorySeparatorChar),"");
 			
 			// Removing the root leaves a leading separator, as in "\debug\bin"; it is stripped so
 			// the result is relative.
