@@ -287,8 +287,9 @@ namespace AltaVik.SetupFramework.WebServer
         }
 
         /// <summary>
-        /// Maps AppPoolIdentityType to an account name. Type 1 gives the built-in SYSTEM account.
-        /// Types 2 to 4 return the WAMUserName value as stored. Any other value gives null.
+        /// Maps AppPoolIdentityType to an account name. Types 0 to 2 give the built-in SYSTEM,
+        /// LOCAL SERVICE and NETWORK SERVICE accounts. Types 3 and 4 return the WAMUserName value
+        /// as stored. Any other value gives null.
         /// </summary>
         public static string GetAppPoolUserName (string appPoolName)
         {
@@ -303,12 +304,19 @@ namespace AltaVik.SetupFramework.WebServer
                     string userName = entry.Properties["WAMUserName"][0].ToString();
                     switch (identityFlag)
                     {
-                        case "1": //LocalSystem
+                        case "0": //LocalSystem
                             ret = @"NT AUTHORITY\SYSTEM";
                             break;
 
-                        case "2": //LocalService
-                        case "3": //NetworkService
+                        case "1": //LocalService
+                            ret = @"NT AUTHORITY\LOCAL SERVICE";
+                            break;
+
+                        case "2": //NetworkService
+                            ret = @"NT AUTHORITY\NETWORK SERVICE";
+                            break;
+
+                        case "3":
                         case "4":
                             ret = userName;
                             break;
@@ -709,11 +717,11 @@ namespace AltaVik.SetupFramework.WebServer
                                     string relative = "";
                                     DirectoryEntry localEntry = childEntry;
                                     // Walks up to ROOT and builds the relative path. Because it
-                                    // walks upward, the names come out in reverse order, so "a/b"
-                                    // becomes "b\a\".
+                                    // walks upward, each name is put in front, so "a/b"
+                                    // becomes "a\b\".
                                     while ((localEntry.Parent != null) && (localEntry.Path.ToLower().Replace(@"\", "/") != ROOT.ToLower().Replace(@"\", "/")))
                                     {
-                                        relative += localEntry.Name + @"\";
+                                        relative = localEntry.Name + @"\" + relative;
                                         localEntry = localEntry.Parent;
                                     }
                                     if (Directory.Exists(Path.Combine(path, relative)))
