@@ -49,14 +49,14 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig.Abstracts
 			}
 		}
 		/// <summary>
-		/// Values are not escaped, so a quote or ampersand in a value produces invalid XML.
+		/// Values are escaped, so a quote or ampersand in a value still produces valid XML.
 		/// </summary>
 		protected string FlushAttributes()
 		{
 			StringBuilder sb = new StringBuilder();
 			foreach(string attribute in _htAttributes.Keys)
 			{
-				sb.AppendFormat(" {0}=\"{1}\" ", attribute, _htAttributes[attribute]); 
+				sb.AppendFormat(" {0}=\"{1}\" ", attribute, System.Security.SecurityElement.Escape(_htAttributes[attribute])); 
 			}
             return sb.ToString();
 		}
