@@ -171,8 +171,8 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig
 				return string.Format(@"Integrated Security=SSPI;Persist Security Info=False;Initial Catalog={0};Data Source={1}", 
                     dbname, Server);
 			else
-				return string.Format(@"Password={0};Persist Security Info=True;User ID={1};"+
-					"Initial Catalog={2};Data Source={3}",Password,User,dbname,Server);
+				return string.Format(@"Password='{0}';Persist Security Info=True;User ID={1};"+
+					"Initial Catalog={2};Data Source={3}",("" + Password).Replace("'", "''"),User,dbname,Server);
 		}
 
 		/// <summary>
