@@ -15,7 +15,7 @@ namespace WelleRio.Tests.CSharp
 <Configuration>
   <Title>Sample Installer</Title>
   <Install><UID></UID><Version><Major>2</Major><Minor>5</Minor></Version></Install>
-  <Applications rootfolder=""{0}"" rootsite=""IIS://localhost/W3SVC/1"" smtpport=""25"">
+  <Applications rootfolder=""{0}"" rootsite=""IIS://localhost/W3SVC/1"" smtpport=""25"" smtppassword=""p&amp;q&quot;r"">
     <Application name=""SampleWeb"" type=""web"" action=""START_INSTALL"" virtualdir=""sample"" group=""core"">
       <Files>
         <File name=""default.aspx"" location="""" type=""page"" action=""Default""/>
@@ -29,7 +29,7 @@ namespace WelleRio.Tests.CSharp
       <Files><File name=""Old.exe"" location="""" type=""exe"" action=""Default""/></Files>
     </Application>
   </Applications>
-  <DataBase name=""SampleDb"" server=""localhost\WELLERIO"" user=""sa"" password=""WelleRio#1"" ntauth=""false"" version=""3"" tool=""osql.exe"">
+  <DataBase name=""SampleDb"" server=""localhost\WELLERIO"" user=""sa"" password=""Welle&amp;Rio#1"" ntauth=""false"" version=""3"" tool=""osql.exe"">
     <DBVersions>
       <DBVersion number=""1""><Scripts><Script name=""CreateDataBase.sql""/><Script name=""v1_schema.sql"" DontThrowOnError=""true""/></Scripts></DBVersion>
       <DBVersion number=""3""><Scripts><Script name=""v3.sql""/></Scripts></DBVersion>
@@ -75,6 +75,9 @@ namespace WelleRio.Tests.CSharp
 			Assert.Equal(Path.Combine(Path.Combine(Path.Combine(Path.Combine(_dir, "web"), "SampleWeb"), "bin"), "Sample.dll"), dll.FullLocation);
 			Assert.Equal(Path.Combine(Path.Combine(Path.Combine("web", "SampleWeb"), "bin"), "Sample.dll"), dll.RelativeLocation);
 
+			// A quote or ampersand in a password survives the save.
+			Assert.Equal("p&q\"r", config._applications.SmtpPassword);
+			Assert.Equal("Welle&Rio#1", config._database.Password);
 			Assert.Equal("SampleDb", config._database.Name);
 			Assert.Equal(3, config._database.Version);
 			Assert.Equal(2, config._database.Versions.Count);
