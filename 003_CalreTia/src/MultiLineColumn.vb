@@ -1,6 +1,6 @@
 ''' <summary>
 ''' A DataGrid text column whose cells show their text wrapped over the cell's lines (the action
-''' update details grid of MinITTabControl, and 001's copy of it in frmMain.10).
+''' update details grid of MinITTabControl, and the main program's copy of it in frmMain).
 ''' </summary>
 Public Class MultiLineColumn
     Inherits DataGridTextBoxColumn

@@ -1,6 +1,6 @@
 // STAND-IN for Microsoft Outlook's interop assembly (Microsoft.Office.Interop.Outlook), which is not
-// on this machine. It holds only the members welleRio calls (001 frmMain.11/.16, VelvidexUtilities;
-// 003 MinITTabControl.3/.7; 007 frmVelvidexUserOutlookImport). Enum values are Outlook's own.
+// on this machine. It holds only the members welleRio calls (MelleTo's frmMain and VelvidexUtilities,
+// CalreTia's MinITTabControl, BeldeBex's frmVelvidexUserOutlookImport). Enum values are Outlook's own.
 //
 // Folder: the environment variable WELLERIO_OFFICE_OUT (default: <system temp>/office-out).
 //

@@ -1,6 +1,6 @@
 // STAND-IN for Microsoft Word's interop assembly (Microsoft.Office.Interop.Word), which is not on
-// this machine. It holds only the members welleRio calls (003 MinITTabControl.6/.8, 001 frmMain.14,
-// frmMain.15, frmWelleRioReports) and keeps the text the code types: paragraphs, and tables as
+// this machine. It holds only the members welleRio calls (CalreTia's MinITTabControl, MelleTo's frmMain
+// and frmWelleRioReports) and keeps the text the code types: paragraphs, and tables as
 // rows of cells. Enum values are Word's own.
 //
 // Output: when Application.Visible is set to True, every document of that Word instance is written
