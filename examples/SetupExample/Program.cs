@@ -1,4 +1,4 @@
-// Example caller of AltaVik.SetupFramework (004): the part a setup program plays, no more.
+// Example caller of AltaVik.SetupFramework: the part a setup program plays, no more.
 // It loads Config.xml beside this exe, installs the WelleRio application's files into the target
 // folder (argument 1, default Installed/ beside this exe), creates the welleRio database and runs its
 // version script through the SQL tool in database/tool/, then reports the pre-upgrade checks and a

@@ -1,5 +1,5 @@
 // STAND-IN for the third-party numeric text box control BINumerics.BINumerics, which is not on this
-// machine. It holds only the properties the designers set (001 and 007 frmPersonnelDetails):
+// machine. It holds only the properties the designers set (frmPersonnelDetails of MelleTo and BeldeBex):
 // AllowBlank, DecimalPlaces, MaxValue, MinValue, ThousandSeparator, plus TextBox's own. It accepts
 // only a number within MinValue..MaxValue: keys other than digits, the decimal and group
 // separators and (when MinValue < 0) a minus sign are refused, and on validation a text that is

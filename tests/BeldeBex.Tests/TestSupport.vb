@@ -30,7 +30,7 @@ Public Class UserMaintenanceDb
         mstrCurrentPassword = "changeme"
     End Sub
 
-    ''' <summary>A person saved through 007's own Person class; returns the new id.</summary>
+    ''' <summary>A person saved through BeldeBex's own Person class; returns the new id.</summary>
     Public Function AddPerson(surname As String, forenames As String, Optional email As String = "") As Integer
         Dim p As New Person(False, ConnectionString)
         p.PersonSurname = surname
@@ -40,7 +40,7 @@ Public Class UserMaintenanceDb
         Return p.PersonId
     End Function
 
-    ''' <summary>A user saved through 007's own User class, with the person's id.</summary>
+    ''' <summary>A user saved through BeldeBex's own User class, with the person's id.</summary>
     Public Sub AddUser(id As Integer, userName As String, password As String, access As Integer)
         Dim u As New User(False, ConnectionString)
         u.UserId = id

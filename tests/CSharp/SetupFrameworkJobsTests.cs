@@ -32,7 +32,7 @@ namespace WelleRio.Tests.CSharp
 			Directory.CreateDirectory(Path.Combine(_kit, "database", "tool"));
 			Directory.CreateDirectory(Path.Combine(_kit, "database", "Versions"));
 			File.Copy(Path.Combine(Repo, "stubs", "Osql", "bin", "osql.exe"), Path.Combine(_kit, "database", "tool", "osql.exe"), true);
-			File.Copy(Path.Combine(Repo, "006_WelleRioLogin", "src", "script.sql"), Path.Combine(_kit, "database", "Versions", "script.sql"), true);
+			File.Copy(Path.Combine(Repo, "WelleRioLogin", "src", "script.sql"), Path.Combine(_kit, "database", "Versions", "script.sql"), true);
 		}
 
 		public void Dispose()

@@ -60,7 +60,7 @@ Public Class FirstStartTests
     <Fact>
     Public Sub Wizard_CreatesDatabaseFromScript_AndConfigurationHoldsConnection()
         Dim name As String = LoginDb.NewName("LoginTests")
-        IO.File.Copy(LoginDb.RepoFile("006_WelleRioLogin", "src", "WelleRioConfiguration.xml"), LoginDb.AppFile("WelleRioConfiguration.xml"), True)
+        IO.File.Copy(LoginDb.RepoFile("WelleRioLogin", "src", "WelleRioConfiguration.xml"), LoginDb.AppFile("WelleRioConfiguration.xml"), True)
         LoginDb.EnsureServer()
 
         Dim result As List(Of String) = Scenario.Run("wizard", "sa", "WelleRio#1", name)

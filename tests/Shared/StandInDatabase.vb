@@ -20,7 +20,7 @@ Public Class StandInDatabase
             Call New SqlClient.SqlCommand("CREATE DATABASE [" & Name & "]", cn).ExecuteNonQuery()
         End Using
         ConnectionString = Server & ";Database=" & Name
-        Execute(IO.File.ReadAllText(RepoFile("006_WelleRioLogin", "src", "script.sql")))
+        Execute(IO.File.ReadAllText(RepoFile("WelleRioLogin", "src", "script.sql")))
     End Sub
 
     Public Shared Function NewName(prefix As String) As String
@@ -54,7 +54,7 @@ Public Class StandInDatabase
     ''' <summary>A path in the repository the tests run from.</summary>
     Public Shared Function RepoFile(ParamArray parts() As String) As String
         Dim dir As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar)
-        Do Until IO.Directory.Exists(IO.Path.Combine(dir, "006_WelleRioLogin"))
+        Do Until IO.Directory.Exists(IO.Path.Combine(dir, "WelleRioLogin"))
             dir = IO.Path.GetDirectoryName(dir)
         Loop
         Return IO.Path.Combine({dir}.Concat(parts).ToArray())

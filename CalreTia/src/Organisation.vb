@@ -10,7 +10,7 @@ Public Class Organisation
     Public Sub New()
     End Sub
 
-    ''' <summary>The form 001 uses: names the database for this and later calls, which all read SETTINGS.</summary>
+    ''' <summary>The form the main program uses: names the database for this and later calls, which all read SETTINGS.</summary>
     Public Sub New(ByVal bAccessDatabase As Boolean, ByVal strConn As String)
         Setup.UseDatabase(bAccessDatabase, strConn)
     End Sub

@@ -8,7 +8,7 @@ Public Class Programme
     Public Sub New()
     End Sub
 
-    ''' <summary>The form 001 uses: names the database for this and later calls, which all read SETTINGS.</summary>
+    ''' <summary>The form the main program uses: names the database for this and later calls, which all read SETTINGS.</summary>
     Public Sub New(ByVal bAccessDatabase As Boolean, ByVal strConn As String)
         Setup.UseDatabase(bAccessDatabase, strConn)
     End Sub

@@ -1,6 +1,6 @@
 -- =====================================================================
 -- script.sql  --  welleRio database schema, run by the database wizard
--- (002_AltaVik WelvoNex.CreateNewDatabase) on a newly created database.
+-- (AltaVik WelvoNex.CreateNewDatabase) on a newly created database.
 -- The wizard sends this whole file as ONE SqlCommand batch: no GO.
 -- * Identity keys are the first column (the insert handlers write
 --   @@IDENTITY into DataRow column 0 of "SELECT * FROM <table>").
