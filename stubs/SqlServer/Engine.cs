@@ -1,4 +1,4 @@
-// Stand-in for SQL Server: runs the T-SQL this code base sends (../shared/notes/statements-sent.sql) on SQLite files,
+// Stand-in for SQL Server: runs the T-SQL this code base sends on SQLite files,
 // one file per database, and writes the answers as TDS tokens (COLMETADATA/TABNAME/COLINFO/ROW/DONE/ERROR).
 using System;
 using System.Collections.Generic;
