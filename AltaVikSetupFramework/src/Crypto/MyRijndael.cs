@@ -167,11 +167,11 @@ namespace AltaVik.SetupFramework.Crypto
 		{
 			byte[] name = System.Text.Encoding.Unicode.GetBytes("#QFS#");
 			
-			byte[] arr2 = new byte[arr.Length - name.Length - 1];
+			byte[] withoutMarker = new byte[arr.Length - name.Length - 1];
 
-			Array.Copy(arr, arr2, arr.Length - name.Length -1);
+			Array.Copy(arr, withoutMarker, arr.Length - name.Length -1);
 			
-			return arr2;
+			return withoutMarker;
 		}
 
 		public byte[] CEncrypt(byte[] data, byte[]IV, byte[]KEY)
@@ -188,8 +188,8 @@ namespace AltaVik.SetupFramework.Crypto
 		public string CEncryptString(string data, byte[]IV, byte[]KEY)
 		{
 			byte[] arr = CEncrypt(System.Text.Encoding.Unicode.GetBytes(data), IV, KEY);
-			byte[] totalArr = System.Text.Encoding.Unicode.GetBytes("#QFS#");
-			totalArr.CopyTo(arr, arr.Length - totalArr.Length);
+			byte[] marker = System.Text.Encoding.Unicode.GetBytes("#QFS#");
+			marker.CopyTo(arr, arr.Length - marker.Length);
 
 			return System.Convert.ToBase64String(arr);
 		}

@@ -18,10 +18,8 @@ namespace AltaVik.SetupFramework.GAC
 			bool isType = src is Type;
 			System.Type t = isType?(System.Type)src:src.GetType();		
 			// DeclaredOnly means inherited members are not found.
-			BindingFlags flags = (BindingFlags)(BindingFlags.DeclaredOnly|BindingFlags.Public|BindingFlags.NonPublic|(isType?BindingFlags.Static:BindingFlags.Instance)|type);
-			object retVal = t.InvokeMember(strName,flags,null,isType?null:src,null);
-
-			return retVal;
+			BindingFlags flags = BindingFlags.DeclaredOnly|BindingFlags.Public|BindingFlags.NonPublic|(isType?BindingFlags.Static:BindingFlags.Instance)|type;
+			return t.InvokeMember(strName,flags,null,isType?null:src,null);
 		}
 
 		public static object GetProperty(object src, string strName)

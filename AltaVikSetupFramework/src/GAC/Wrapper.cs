@@ -20,13 +20,11 @@ namespace AltaVik.SetupFramework.GAC
 		static Wrapper()
 		{	
 			Assembly asm = Assembly.Load("mscorcfg, Version=1.0.5000.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a");
-			FusionType = (Type)asm.GetType("Microsoft.CLRAdmin.Fusion");
+			FusionType = asm.GetType("Microsoft.CLRAdmin.Fusion");
 		}
 
 		public static ArrayList  GetGacAssemblies()
 		{
-			ArrayList retVal = new ArrayList();
-
 			// NonPublic and Static are needed because the Fusion members called here are invoked
 			// as static and may be non-public.
 			BindingFlags flags =  BindingFlags.DeclaredOnly|BindingFlags.Static|
@@ -34,8 +32,7 @@ namespace AltaVik.SetupFramework.GAC
 	
 			// Static members are invoked with a null target; the result is cast to ArrayList and
 			// throws if the type differs.
-			retVal = (ArrayList)FusionType.InvokeMember("ReadFusionCache",flags,null,null,null);
-			return retVal;			
+			return (ArrayList)FusionType.InvokeMember("ReadFusionCache",flags,null,null,null);
 		}
 
 		/// <summary>
@@ -47,8 +44,7 @@ namespace AltaVik.SetupFramework.GAC
 			BindingFlags flags =  BindingFlags.DeclaredOnly|BindingFlags.Static|
 				BindingFlags.Public|BindingFlags.NonPublic|BindingFlags.InvokeMethod;
 
-			bool retVal = (bool)FusionType.InvokeMember("RemoveAssemblyFromGac",flags,null,null,objs);	
-			return retVal;
+			return (bool)FusionType.InvokeMember("RemoveAssemblyFromGac",flags,null,null,objs);
 		}
 
 		public static int AddAssemblytoGac(string assemFile)
@@ -58,8 +54,7 @@ namespace AltaVik.SetupFramework.GAC
 			BindingFlags flags =  BindingFlags.DeclaredOnly|BindingFlags.Static|
 				BindingFlags.Public|BindingFlags.NonPublic|BindingFlags.InvokeMethod;
 
-            int retVal = (int)FusionType.InvokeMember("AddAssemblytoGac", flags, null, null,objs);    
-			return retVal;
+            return (int)FusionType.InvokeMember("AddAssemblytoGac", flags, null, null,objs);
 		}
 		
 		/// <summary>

@@ -19,10 +19,7 @@ namespace AltaVik.SetupFramework.SqlSvr
         /// </summary>
         public static ArrayList GetSqlServerNames()
         {
-            ArrayList serverList;
-            serverList = SqlSvrUtil.GetSqlServers();
-
-            return serverList;
+            return SqlSvrUtil.GetSqlServers();
         }
 
         public static ArrayList GetSqlServerDatabases(string connStr)
@@ -657,21 +654,21 @@ namespace AltaVik.SetupFramework.SqlSvr
         {
             string sql = "update QA_Person set pers_password = @passwd where Pers_QA_PersonId = @userID";
             string sqlEmpty = "update QA_Person set pers_password = NULL where Pers_QA_PersonId = @userID";
-            string sqlConcat = null;
+            string sqlToRun = null;
             // A null password clears the column to NULL. An empty string is stored as an empty
             // string.
             if (passwd == null)
             {
-                sqlConcat = sqlEmpty;
+                sqlToRun = sqlEmpty;
             }
             else
             {
-                sqlConcat = sql;
+                sqlToRun = sql;
             }
 
             // CommandType defaults to Text, and ExecuteNonQuery opens the connection and attaches
             // it to the command.
-            SqlCommand cmd = new SqlCommand(sqlConcat);
+            SqlCommand cmd = new SqlCommand(sqlToRun);
             if (passwd != null)
             {
                 cmd.Parameters.AddWithValue("@passwd", passwd);

@@ -435,10 +435,10 @@ namespace AltaVik.SetupFramework.WebServer
             {
                 foreach (WebSite.WebSiteAddress address in ws.Addresses)
                 {
-                    WebSite ws2 = new WebSite(ws.name, ws.description, ws.location, ws.physicalLocation);
-                    ws2.AddAddress(address);
-                    ws2.DotNetFilter = ws.DotNetFilter;
-                    finalList.Add(ws2);
+                    WebSite singleAddressSite = new WebSite(ws.name, ws.description, ws.location, ws.physicalLocation);
+                    singleAddressSite.AddAddress(address);
+                    singleAddressSite.DotNetFilter = ws.DotNetFilter;
+                    finalList.Add(singleAddressSite);
                 }
             }
 
@@ -657,10 +657,10 @@ namespace AltaVik.SetupFramework.WebServer
             {
                 key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey ("SYSTEM\\CurrentControlSet\\Services\\W3SVC\\Parameters", false);
 
-                object require = key.GetValue (@"MajorVersion").ToString();
-                object not = key.GetValue (@"MinorVersion").ToString();
+                string majorVersion = key.GetValue (@"MajorVersion").ToString();
+                string minorVersion = key.GetValue (@"MinorVersion").ToString();
 
-                ret = require + "." + not;
+                ret = majorVersion + "." + minorVersion;
             }
             finally
             {

@@ -71,8 +71,6 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig
 		//  this function will return debug\bin
 		private static string SubtractPath(string fullPath,string rootPath)
 		{
-			string result=null;
-
 			string full = fullPath.ToLower() ;
 			
 			full=full.Replace(Path.AltDirectorySeparatorChar,Path.DirectorySeparatorChar);
@@ -86,18 +84,16 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig
 			{
 				full = full.Remove(0,1);
 			}
-			result=full;
-			
-			return result;
+			return full;
 		}
 
 		private static FileType GetTypeByExt(string extension)
 		{
 			// Matching is case-insensitive and ignores surrounding spaces; an empty extension
 			// falls to misc.
-			string file = extension.Trim().ToLower();
+			string normalizedExtension = extension.Trim().ToLower();
 			
-			switch(file)
+			switch(normalizedExtension)
 			{				
 				case(".exe"):
 					return FileType.exe;

@@ -81,8 +81,7 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig
 				{
 					try
 					{
-						bool scrip = bool.Parse(dont);
-						return scrip;
+						return bool.Parse(dont);
 					}
 					catch
 					{

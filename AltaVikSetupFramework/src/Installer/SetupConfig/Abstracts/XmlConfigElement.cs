@@ -16,8 +16,7 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig.Abstracts
         /// </summary>
         protected string GetAttribute(string attributeName)
         {
-            string result = _htAttributes[attributeName];
-            return result;
+            return _htAttributes[attributeName];
         }
         /// <summary>
         /// Replaces the value if the key matches exactly by ordinal comparison, otherwise adds it.
