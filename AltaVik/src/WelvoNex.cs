@@ -22,10 +22,10 @@ namespace AltaVik
 
 		private int step = 0;
 
-		servers s;
-		credentials c;
-		databases d;
-		finish f;
+		servers serverPage;
+		credentials credentialsPage;
+		databases databasePage;
+		finish finishPage;
 
 		private bool isNewDatabase = false;
 		private bool cancelled = false;
@@ -61,9 +61,9 @@ namespace AltaVik
 			this.back.Click += new EventHandler(back_Click);
 			this.next.Click += new EventHandler(next_Click);
 
-			s = new servers();
-			s.Location = new System.Drawing.Point(logo.Left + logo.Width + 10, logo.Top);
-			this.Controls.Add(s);
+			serverPage = new servers();
+			serverPage.Location = new System.Drawing.Point(logo.Left + logo.Width + 10, logo.Top);
+			this.Controls.Add(serverPage);
 		}
 
 		private void cancel_Click(object sender, EventArgs e)
@@ -172,11 +172,11 @@ namespace AltaVik
 		/// </summary>
 		private void Step0()
 		{
-			if (string.IsNullOrEmpty(s.SqlServer))
+			if (string.IsNullOrEmpty(serverPage.SqlServer))
 			{
 				MessageBox.Show("Please select an SQL Server instance!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning);
 			}
-			else if (!this.IsValidSQLServerName(s.SqlServer))
+			else if (!this.IsValidSQLServerName(serverPage.SqlServer))
 			{
 				MessageBox.Show("SQL Server instance does not exist!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning);
 			}
@@ -184,11 +184,11 @@ namespace AltaVik
 			{
 				this.back.Visible = true;
 
-				s.Visible = false;
+				serverPage.Visible = false;
 
-				c = new credentials();
-				c.Location = new System.Drawing.Point(logo.Left + logo.Width + 10, logo.Top);
-				this.Controls.Add(c);
+				credentialsPage = new credentials();
+				credentialsPage.Location = new System.Drawing.Point(logo.Left + logo.Width + 10, logo.Top);
+				this.Controls.Add(credentialsPage);
 
 				step++;
 			}
@@ -197,9 +197,9 @@ namespace AltaVik
 		private void Step1()
 		{
 			// With Windows authentication the username and password boxes are ignored.
-			if (!c.IntegratedWindowsAuthentication)
+			if (!credentialsPage.IntegratedWindowsAuthentication)
 			{
-				if (string.IsNullOrEmpty(c.SqlUsername) || string.IsNullOrEmpty(c.SqlPassword))
+				if (string.IsNullOrEmpty(credentialsPage.SqlUsername) || string.IsNullOrEmpty(credentialsPage.SqlPassword))
 				{
 					MessageBox.Show("'Username' and 'Password' fields required!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning);
 					return;
@@ -216,11 +216,11 @@ namespace AltaVik
 			}
 			else
 			{
-				c.Visible = false;
+				credentialsPage.Visible = false;
 				// The database list is loaded using the server and login just validated.
-				d = new databases(this.BasicConnectionString);
-				d.Location = new System.Drawing.Point(logo.Left + logo.Width + 10, logo.Top);
-				this.Controls.Add(d);
+				databasePage = new databases(this.BasicConnectionString);
+				databasePage.Location = new System.Drawing.Point(logo.Left + logo.Width + 10, logo.Top);
+				this.Controls.Add(databasePage);
 
 				step++;
 			}
@@ -232,13 +232,13 @@ namespace AltaVik
 		/// </summary>
 		private void Step2()
 		{
-			if (string.IsNullOrEmpty(d.ExistingDatabase) && string.IsNullOrEmpty(d.NewDatabase))
+			if (string.IsNullOrEmpty(databasePage.ExistingDatabase) && string.IsNullOrEmpty(databasePage.NewDatabase))
 			{
 				MessageBox.Show("Please select an SQL database!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning);
 				return;
 			}
 
-			if (!string.IsNullOrEmpty(d.NewDatabase))
+			if (!string.IsNullOrEmpty(databasePage.NewDatabase))
 			{
 				if (!this.CreateNewDatabase())
 					return;
@@ -253,11 +253,11 @@ namespace AltaVik
 				this.isNewDatabase = false;
 			}
 
-			d.Visible = false;
+			databasePage.Visible = false;
 
-			f = new finish();
-			f.Location = new System.Drawing.Point(logo.Left + logo.Width + 10, logo.Top);
-			this.Controls.Add(f);
+			finishPage = new finish();
+			finishPage.Location = new System.Drawing.Point(logo.Left + logo.Width + 10, logo.Top);
+			this.Controls.Add(finishPage);
 
 			// Back and Next are hidden, so the only way out is the relabelled Cancel button, which
 			// step 3 treats as Finish.
@@ -279,11 +279,11 @@ namespace AltaVik
 			{
 				MessageBox.Show("The 'script.sql' file is missing from the application root folder.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
 			}
-			else if (SqlServerUtil.CheckIfDataBaseExists(this.BasicConnectionString, d.NewDatabase))
+			else if (SqlServerUtil.CheckIfDataBaseExists(this.BasicConnectionString, databasePage.NewDatabase))
 			{
 				MessageBox.Show("Database already exists! Please choose another name.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
 			}
-			else if (!SqlServerUtil.CreateDatabase(this.BasicConnectionString, d.NewDatabase))
+			else if (!SqlServerUtil.CreateDatabase(this.BasicConnectionString, databasePage.NewDatabase))
 			{
 				MessageBox.Show("Could not create database!", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
 			}
@@ -318,7 +318,7 @@ namespace AltaVik
 					try
 					{
 						// A failed drop is ignored so that the script error is the one reported.
-						SqlServerUtil.DropDatabase(this.BasicConnectionString, d.NewDatabase);
+						SqlServerUtil.DropDatabase(this.BasicConnectionString, databasePage.NewDatabase);
 					}
 					catch
 					{
@@ -407,13 +407,13 @@ namespace AltaVik
 			{
 				case 1:
 					this.back.Visible = false;
-					c.Visible = false;
-					s.Visible = true;
+					credentialsPage.Visible = false;
+					serverPage.Visible = true;
 					break;
 
 				case 2:
-					d.Visible = false;
-					c.Visible = true;
+					databasePage.Visible = false;
+					credentialsPage.Visible = true;
 					break;
 			}
 
@@ -431,9 +431,9 @@ namespace AltaVik
 		{
 			get
 			{
-				if (s != null && !string.IsNullOrEmpty(s.SqlServer))
+				if (serverPage != null && !string.IsNullOrEmpty(serverPage.SqlServer))
 				{
-					return "Data Source=" + s.SqlServer + ";";
+					return "Data Source=" + serverPage.SqlServer + ";";
 				}
 
 				return "";
@@ -444,9 +444,9 @@ namespace AltaVik
 		{
 			get
 			{
-				if (c != null && !string.IsNullOrEmpty(c.SqlUsername))
+				if (credentialsPage != null && !string.IsNullOrEmpty(credentialsPage.SqlUsername))
 				{
-					return "User ID=" + c.SqlUsername + ";";
+					return "User ID=" + credentialsPage.SqlUsername + ";";
 				}
 
 				return "";
@@ -457,9 +457,9 @@ namespace AltaVik
 		{
 			get
 			{
-				if (c != null && !string.IsNullOrEmpty(c.SqlPassword))
+				if (credentialsPage != null && !string.IsNullOrEmpty(credentialsPage.SqlPassword))
 				{
-					return "Password='" + c.SqlPassword.Replace("'", "''") + "';";
+					return "Password='" + credentialsPage.SqlPassword.Replace("'", "''") + "';";
 				}
 
 				return "";
@@ -470,17 +470,17 @@ namespace AltaVik
 		{
 			get
 			{
-				if (d != null)
+				if (databasePage != null)
 				{
-					if (!string.IsNullOrEmpty(d.ExistingDatabase) || !string.IsNullOrEmpty(d.NewDatabase))
+					if (!string.IsNullOrEmpty(databasePage.ExistingDatabase) || !string.IsNullOrEmpty(databasePage.NewDatabase))
 					{
-						if (!string.IsNullOrEmpty(d.ExistingDatabase))
+						if (!string.IsNullOrEmpty(databasePage.ExistingDatabase))
 						{
-							return "Database=" + d.ExistingDatabase + ";";
+							return "Database=" + databasePage.ExistingDatabase + ";";
 						}
 						else
 						{
-							return "Database=" + d.NewDatabase + ";";
+							return "Database=" + databasePage.NewDatabase + ";";
 						}
 					}
 				}
@@ -493,7 +493,7 @@ namespace AltaVik
 		{
 			get
 			{
-				if (c != null && c.IntegratedWindowsAuthentication)
+				if (credentialsPage != null && credentialsPage.IntegratedWindowsAuthentication)
 				{
 					return "Integrated Security=SSPI;";
 				}
