@@ -11,14 +11,14 @@ using Microsoft.Data.Sqlite;
 
 namespace SqlServerStandIn
 {
-    enum K { Id, QId, Str, Num, Param, Var, Op }
+    enum TokenKind { Id, QId, Str, Num, Param, Var, Op }
 
-    class T
+    class Token
     {
-        public K K; public string S;
-        public T(K k, string s) { K = k; S = s; }
-        public bool Is(string x) => (K == K.Id || K == K.Op) && string.Equals(S, x, StringComparison.OrdinalIgnoreCase);
-        public bool Name => K == K.Id || K == K.QId;
+        public TokenKind K; public string S;
+        public Token(TokenKind k, string s) { K = k; S = s; }
+        public bool Is(string x) => (K == TokenKind.Id || K == TokenKind.Op) && string.Equals(S, x, StringComparison.OrdinalIgnoreCase);
+        public bool Name => K == TokenKind.Id || K == TokenKind.QId;
     }
 
     class Col { public string Name, Type = "nvarchar", Table, Base; public int Len = 4000, Prec, Scale; public bool Null = true, Ident, Key, Upd; }
@@ -47,7 +47,7 @@ namespace SqlServerStandIn
         }
         static IEnumerable<string> UserDbs() => Directory.GetFiles(Program.DataDir, "*.db").Select(Path.GetFileNameWithoutExtension).Where(n => !n.Equals("master", IC)).OrderBy(n => n);
 
-        public void Use(W w, string name)
+        public void Use(TokenWriter w, string name)
         {
             var f = DbFile(name) ?? throw new SqlErr(911, $"Database '{name}' does not exist. Make sure that the name is entered correctly.");
             Close();
@@ -62,14 +62,14 @@ namespace SqlServerStandIn
             w.Msg(0xAB, 5701, 0, $"Changed database context to '{Db}'.");
         }
 
-        public void Reset(string db) { Rollback(); fmtOnly = browse = false; if (!db.Equals(Db, IC)) Use(new W(), db); }
+        public void Reset(string db) { Rollback(); fmtOnly = browse = false; if (!db.Equals(Db, IC)) Use(new TokenWriter(), db); }
         public void Close() { tx?.Dispose(); tx = null; conn?.Dispose(); conn = null; }
         public void Begin() { tx ??= conn.BeginTransaction(); }
         public void Commit() { tx?.Commit(); tx = null; }
         public void Rollback() { tx?.Rollback(); tx = null; }
 
         // ---------- batches ----------
-        public bool Batch(W w, string sql, Dictionary<string, object> prms, bool inProc)
+        public bool Batch(TokenWriter w, string sql, Dictionary<string, object> prms, bool inProc)
         {
             int tok = inProc ? 0xFF : 0xFD, more = inProc ? 1 : 0;
             try
@@ -88,7 +88,7 @@ namespace SqlServerStandIn
             catch (Exception ex) { Error(w, ex); w.Done(tok, more | 2, 0, 0); return false; }
         }
 
-        public bool Proc(W w, string name, List<KeyValuePair<string, object>> ps, bool inProc)
+        public bool Proc(TokenWriter w, string name, List<KeyValuePair<string, object>> ps, bool inProc)
         {
             try
             {
@@ -99,7 +99,7 @@ namespace SqlServerStandIn
             catch (Exception ex) { Error(w, ex); w.Done(inProc ? 0xFF : 0xFD, 3, 0, 0); return false; }
         }
 
-        static void Error(W w, Exception ex)
+        static void Error(TokenWriter w, Exception ex)
         {
             int n = 50000; string m = ex.Message; Match g;
             if (ex is SqlErr se) n = se.N;
@@ -116,9 +116,9 @@ namespace SqlServerStandIn
             w.Msg(0xAA, n, 16, m);
         }
 
-        (int cmd, long n)? Exec(W w, List<T> ts, Dictionary<string, object> prms)
+        (int cmd, long n)? Exec(TokenWriter w, List<Token> ts, Dictionary<string, object> prms)
         {
-            string kw = ts[0].S.ToUpperInvariant(), a1 = ts.Count > 1 ? ts[1].S : "", a2 = ts.Count > 2 ? ts[2].S : "";
+            string kw = ts[0].S.ToUpperInvariant(), second = ts.Count > 1 ? ts[1].S : "", third = ts.Count > 2 ? ts[2].S : "";
             var v = (long)Scalar("PRAGMA schema_version");
             if (v != schemaVer) { tables.Clear(); colTypes = null; schemaVer = v; }
             switch (kw)
@@ -127,26 +127,26 @@ namespace SqlServerStandIn
                     if (ts[1].Is("FMTONLY")) fmtOnly = ts[^1].Is("ON");
                     else if (ts[1].Is("NO_BROWSETABLE")) browse = ts[^1].Is("ON");
                     return null;
-                case "USE": Use(w, a1); return null;
+                case "USE": Use(w, second); return null;
                 case "BEGIN": Begin(); return null;
                 case "COMMIT": Commit(); return null;
                 case "ROLLBACK": Rollback(); return null;
-                case "CREATE" when ts[1].Is("DATABASE"): CreateDb(a2); return null;
-                case "DROP" when ts[1].Is("DATABASE"): DropDb(a2); return null;
+                case "CREATE" when ts[1].Is("DATABASE"): CreateDb(third); return null;
+                case "DROP" when ts[1].Is("DATABASE"): DropDb(third); return null;
                 case "ALTER" when ts[1].Is("DATABASE"):
-                    if (DbFile(a2) == null) throw new SqlErr(5011, $"User does not have permission to alter database '{a2}', the database does not exist, or the database is not in a state that allows access checks.");
+                    if (DbFile(third) == null) throw new SqlErr(5011, $"User does not have permission to alter database '{third}', the database does not exist, or the database is not in a state that allows access checks.");
                     return null;
                 case "BACKUP":
                     {
                         var to = ts[ts.FindIndex(x => x.Is("=")) + 1];
-                        var path = to.K == K.Param ? prms?[to.S] as string : to.S;
-                        File.Copy(DbFile(a2) ?? throw new SqlErr(911, $"Database '{a2}' does not exist."), path, true);
+                        var path = to.K == TokenKind.Param ? prms?[to.S] as string : to.S;
+                        File.Copy(DbFile(third) ?? throw new SqlErr(911, $"Database '{third}' does not exist."), path, true);
                         return null;
                     }
                 case "EXEC": case "EXECUTE":
                     {
-                        var args = ts.Skip(2).Where(x => !x.Is(",")).Select(x => x.K == K.Param ? prms?[x.S] : x.K == K.Num ? double.Parse(x.S, Inv) : (object)x.S).ToList();
-                        var (sql, p) = ProcSql(a1, args);
+                        var args = ts.Skip(2).Where(x => !x.Is(",")).Select(x => x.K == TokenKind.Param ? prms?[x.S] : x.K == TokenKind.Num ? double.Parse(x.S, Inv) : (object)x.S).ToList();
+                        var (sql, p) = ProcSql(second, args);
                         return Select(w, sql, p);
                     }
                 case "CREATE" when ts[1].Is("TABLE"): CreateTable(ts); return null;
@@ -156,7 +156,7 @@ namespace SqlServerStandIn
             if (kw == "SELECT") return Select(w, text, prms);
             long n;
             using (var cmd = Cmd(text, prms)) n = cmd.ExecuteNonQuery();
-            if (kw == "INSERT" && Identity(ts[1].Is("INTO") ? a2 : a1)) lastIdentity = (long)Scalar("SELECT last_insert_rowid()");
+            if (kw == "INSERT" && Identity(ts[1].Is("INTO") ? third : second)) lastIdentity = (long)Scalar("SELECT last_insert_rowid()");
             if (kw != "INSERT" && kw != "UPDATE" && kw != "DELETE") return null;
             return (kw == "INSERT" ? 0xC3 : kw == "DELETE" ? 0xC4 : 0xC5, n);
         }
@@ -237,12 +237,12 @@ namespace SqlServerStandIn
             }
         }
 
-        void CreateTable(List<T> ts)
+        void CreateTable(List<Token> ts)
         {
             var name = ts[2];
             if ((long)Scalar("SELECT count(*) FROM sqlite_master WHERE name = @n COLLATE NOCASE", new() { ["@n"] = name.S }) > 0)
                 throw new SqlErr(2714, $"There is already an object named '{name.S}' in the database.");
-            var items = new List<List<T>> { new() };
+            var items = new List<List<Token>> { new() };
             int depth = 0;
             for (int i = 4; i < ts.Count; i++)
             {
@@ -270,7 +270,7 @@ namespace SqlServerStandIn
                     type = "INTEGER";
                     int pk = rest.FindIndex(x => x.Is("PRIMARY"));
                     if (pk < 0) { rest.AddRange(Lex("PRIMARY KEY")); pk = rest.Count - 2; }
-                    rest.Insert(pk + 2, new T(K.Id, "AUTOINCREMENT"));
+                    rest.Insert(pk + 2, new Token(TokenKind.Id, "AUTOINCREMENT"));
                 }
                 outs.Add(Emit(it.Take(1)) + " " + type + (Regex.IsMatch(type, "char|text") ? " COLLATE NOCASE " : " ") + Emit(rest));
             }
@@ -335,7 +335,7 @@ namespace SqlServerStandIn
         }
 
         // ---------- SELECT and its tokens ----------
-        (int cmd, long n) Select(W w, string sql, Dictionary<string, object> prms)
+        (int cmd, long n) Select(TokenWriter w, string sql, Dictionary<string, object> prms)
         {
             SysTables(sql);
             var cols = new List<Col>(); var rows = new List<object[]>();
@@ -377,11 +377,11 @@ namespace SqlServerStandIn
                     case "decimal": w.B(0x6A); w.B(17); w.B(c.Prec); w.B(c.Scale); break;
                     case "float": w.B(0x6D); w.B(8); break;
                     case "text": case "ntext":
-                        w.B(c.Type == "text" ? 0x23 : 0x63); w.I32(int.MaxValue); w.Bytes(W.Collation);
+                        w.B(c.Type == "text" ? 0x23 : 0x63); w.I32(int.MaxValue); w.Bytes(TokenWriter.Collation);
                         w.B(c.Table == null ? 0 : 1); if (c.Table != null) w.UsVar(c.Table);
                         break;
-                    case "varchar": w.B(0xA7); w.U16(c.Len); w.Bytes(W.Collation); break;
-                    default: w.B(0xE7); w.U16(c.Len * 2); w.Bytes(W.Collation); break;
+                    case "varchar": w.B(0xA7); w.U16(c.Len); w.Bytes(TokenWriter.Collation); break;
+                    default: w.B(0xE7); w.U16(c.Len * 2); w.Bytes(TokenWriter.Collation); break;
                 }
                 w.BVar(c.Name);
             }
@@ -439,12 +439,12 @@ namespace SqlServerStandIn
             else { c.Len = Math.Max(1, v.Max(x => Convert.ToString(x, Inv).Length)); c.Type = c.Len > 4000 ? "ntext" : "nvarchar"; }
         }
 
-        static void Value(W w, Col c, object v)
+        static void Value(TokenWriter w, Col c, object v)
         {
             if (v is DBNull) v = null;
             if (!c.Null && Array.IndexOf(FixedNames, c.Type) > 0)
             {
-                var f = new W(); Value(f, new Col { Type = c.Type }, v ?? 0L);
+                var f = new TokenWriter(); Value(f, new Col { Type = c.Type }, v ?? 0L);
                 var b = f.M.ToArray(); w.M.Write(b, 1, b.Length - 1); // drop the length byte
                 return;
             }
@@ -511,7 +511,7 @@ namespace SqlServerStandIn
         static decimal Dec(object v) => v is double d ? (decimal)d : Convert.ToDecimal(v, Inv);
 
         // ---------- RPC parameter values (TYPE_INFO + value) ----------
-        public static object ReadValue(R r)
+        public static object ReadValue(RequestReader r)
         {
             int type = r.B();
             long Int(int n) { long x = 0; for (int i = 0; i < n; i++) x |= (long)r.B() << (8 * i); return n switch { 1 => x, 2 => (short)x, 4 => (int)x, _ => x }; }
@@ -548,10 +548,10 @@ namespace SqlServerStandIn
                     {
                         int n = type == 0x6F ? (r.B() > 0 ? r.B() : 0) : type == 0x3D ? 8 : 4;
                         if (n == 0) return null;
-                        var b0 = new DateTime(1900, 1, 1);
-                        if (n == 4) { int dd = r.U16(), mm = r.U16(); return b0.AddDays(dd).AddMinutes(mm); }
+                        var baseDate = new DateTime(1900, 1, 1);
+                        if (n == 4) { int dd = r.U16(), mm = r.U16(); return baseDate.AddDays(dd).AddMinutes(mm); }
                         int days = r.I32(); uint t = (uint)r.I32();
-                        return b0.AddDays(days).AddMilliseconds(Math.Round(t * 10 / 3.0));
+                        return baseDate.AddDays(days).AddMilliseconds(Math.Round(t * 10 / 3.0));
                     }
                 case 0x28: case 0x2A:
                     {
@@ -584,9 +584,9 @@ namespace SqlServerStandIn
         }
 
         // ---------- T-SQL text ----------
-        static List<T> Lex(string s)
+        static List<Token> Lex(string s)
         {
-            var ts = new List<T>();
+            var ts = new List<Token>();
             for (int i = 0; i < s.Length;)
             {
                 char c = s[i], d = i + 1 < s.Length ? s[i + 1] : '\0';
@@ -603,25 +603,25 @@ namespace SqlServerStandIn
                         if (s[i] == close) { if (i + 1 < s.Length && s[i + 1] == close) { sb.Append(close); i += 2; continue; } i++; break; }
                         sb.Append(s[i++]);
                     }
-                    ts.Add(new T(c == '\'' ? K.Str : K.QId, sb.ToString()));
+                    ts.Add(new Token(c == '\'' ? TokenKind.Str : TokenKind.QId, sb.ToString()));
                     continue;
                 }
                 int j = i + 1;
                 if (char.IsLetter(c) || c == '_' || c == '#' || c == '@')
                 {
                     while (j < s.Length && (char.IsLetterOrDigit(s[j]) || "_#$@".IndexOf(s[j]) >= 0)) j++;
-                    ts.Add(new T(c != '@' ? K.Id : d == '@' ? K.Var : K.Param, s.Substring(i, j - i)));
+                    ts.Add(new Token(c != '@' ? TokenKind.Id : d == '@' ? TokenKind.Var : TokenKind.Param, s.Substring(i, j - i)));
                 }
                 else if (char.IsDigit(c) || c == '.' && char.IsDigit(d))
                 {
                     while (j < s.Length && (char.IsDigit(s[j]) || s[j] == '.')) j++;
-                    ts.Add(new T(K.Num, s.Substring(i, j - i)));
+                    ts.Add(new Token(TokenKind.Num, s.Substring(i, j - i)));
                 }
                 else
                 {
                     var two = s.Substring(i, Math.Min(2, s.Length - i));
                     if (new[] { "<=", ">=", "<>", "!=", "||" }.Contains(two)) j = i + 2;
-                    ts.Add(new T(K.Op, s.Substring(i, j - i)));
+                    ts.Add(new Token(TokenKind.Op, s.Substring(i, j - i)));
                 }
                 i = j;
             }
@@ -630,15 +630,15 @@ namespace SqlServerStandIn
 
         static readonly string[] StartKw = { "SELECT", "INSERT", "UPDATE", "DELETE", "SET", "USE", "CREATE", "DROP", "ALTER", "EXEC", "EXECUTE", "BACKUP", "BEGIN", "COMMIT", "ROLLBACK" };
 
-        static List<List<T>> Split(List<T> ts)
+        static List<List<Token>> Split(List<Token> ts)
         {
-            var all = new List<List<T>>(); var cur = new List<T>(); int depth = 0;
+            var all = new List<List<Token>>(); var cur = new List<Token>(); int depth = 0;
             foreach (var t in ts)
             {
                 if (t.Is("(")) depth++;
                 if (t.Is(")")) depth--;
                 if (depth == 0 && t.Is(";")) { if (cur.Count > 0) all.Add(cur); cur = new(); continue; }
-                if (depth == 0 && cur.Count > 0 && t.K == K.Id && StartKw.Any(k => t.Is(k)))
+                if (depth == 0 && cur.Count > 0 && t.K == TokenKind.Id && StartKw.Any(k => t.Is(k)))
                 {
                     var first = cur[0]; var prev = cur[^1];
                     bool keep = t.Is("SELECT") && (prev.Is("UNION") || prev.Is("ALL") || first.Is("INSERT"))
@@ -651,17 +651,17 @@ namespace SqlServerStandIn
             return all;
         }
 
-        static string Emit(IEnumerable<T> ts) => string.Join(" ", ts.Select(t => t.K switch
+        static string Emit(IEnumerable<Token> ts) => string.Join(" ", ts.Select(t => t.K switch
         {
-            K.QId => "\"" + t.S.Replace("\"", "\"\"") + "\"",
-            K.Str => "'" + t.S.Replace("'", "''") + "'",
-            K.Param => t.S.ToLowerInvariant(),
+            TokenKind.QId => "\"" + t.S.Replace("\"", "\"\"") + "\"",
+            TokenKind.Str => "'" + t.S.Replace("'", "''") + "'",
+            TokenKind.Param => t.S.ToLowerInvariant(),
             _ => t.S
         }));
 
-        string Translate(List<T> ts)
+        string Translate(List<Token> ts)
         {
-            ts = new List<T>(ts);
+            ts = new List<Token>(ts);
             // DELETE t FROM t JOIN ... WHERE ...  ->  DELETE FROM t WHERE rowid IN (SELECT t.rowid FROM ...)
             if (ts[0].Is("DELETE") && ts.Count > 3 && !ts[1].Is("FROM"))
             {
@@ -672,34 +672,34 @@ namespace SqlServerStandIn
                     for (int j = f + 1; j + 1 < ts.Count; j++)
                         if (ts[j].Name && ts[j + 1].Name && ts[j + 1].S.Equals(target.S, IC) && (ts[j - 1].Is("FROM") || ts[j - 1].Is("JOIN") || ts[j - 1].Is("("))) table = ts[j];
                     var n = Lex("DELETE FROM"); n.Add(table); n.AddRange(Lex("WHERE rowid IN ( SELECT")); n.Add(target); n.AddRange(Lex(". rowid"));
-                    n.AddRange(ts.Skip(f)); n.Add(new T(K.Op, ")"));
+                    n.AddRange(ts.Skip(f)); n.Add(new Token(TokenKind.Op, ")"));
                     ts = n;
                 }
             }
-            var ct = ColTypes(); var o = new List<T>(); string limit = null;
+            var ct = ColTypes(); var o = new List<Token>(); string limit = null;
             bool Typed(int j, string re)
             {
                 if (j < 0 || j >= ts.Count) return false;
-                if (ts[j].K == K.Str) return re == "char|text";
+                if (ts[j].K == TokenKind.Str) return re == "char|text";
                 if (j + 2 < ts.Count && ts[j + 1].Is(".")) j += 2;
                 return ts[j].Name && ct.TryGetValue(ts[j].S, out var ty) && Regex.IsMatch(ty, re);
             }
-            bool Cmp(int j) => j >= 0 && j < ts.Count && ts[j].K == K.Op && new[] { "=", "<", ">", "<=", ">=", "<>", "!=" }.Contains(ts[j].S);
+            bool Cmp(int j) => j >= 0 && j < ts.Count && ts[j].K == TokenKind.Op && new[] { "=", "<", ">", "<=", ">=", "<>", "!=" }.Contains(ts[j].S);
             for (int i = 0; i < ts.Count; i++)
             {
                 var t = ts[i];
-                if (t.Is("TOP") && i + 1 < ts.Count && ts[i + 1].K == K.Num) { limit = ts[++i].S; continue; }
-                if (t.Is("ISNULL")) { o.Add(new T(K.Id, "ifnull")); continue; }
-                if (t.Is("LEN")) { o.Add(new T(K.Id, "length")); continue; }
-                if (t.K == K.Var) { o.Add(new T(K.Id, t.S.Equals("@@IDENTITY", IC) && lastIdentity != null ? lastIdentity.ToString() : "NULL")); continue; }
+                if (t.Is("TOP") && i + 1 < ts.Count && ts[i + 1].K == TokenKind.Num) { limit = ts[++i].S; continue; }
+                if (t.Is("ISNULL")) { o.Add(new Token(TokenKind.Id, "ifnull")); continue; }
+                if (t.Is("LEN")) { o.Add(new Token(TokenKind.Id, "length")); continue; }
+                if (t.K == TokenKind.Var) { o.Add(new Token(TokenKind.Id, t.S.Equals("@@IDENTITY", IC) && lastIdentity != null ? lastIdentity.ToString() : "NULL")); continue; }
                 if (t.Name && i + 2 < ts.Count && ts[i + 1].Is(".") && (ts[i + 2].Is(".") || t.Is("dbo") || i + 3 < ts.Count && ts[i + 3].Is(".") && ts[i + 2].Is("dbo")))
                 {
                     while (i + 1 < ts.Count && (ts[i + 1].Is(".") || ts[i + 1].Is("dbo"))) i++;
                     continue;
                 }
-                if (t.Is("+") && (Typed(i - 1, "char|text") || Typed(i + 1, "char|text"))) { o.Add(new T(K.Op, "||")); continue; }
-                if (t.K == K.Str && (Cmp(i - 1) && Typed(i - 2, "date") || Cmp(i + 1) && Typed(i + 2, "date"))
-                    && DateTime.TryParse(t.S.Trim(), Inv, DateTimeStyles.None, out var dt)) { o.Add(new T(K.Str, Dt(dt))); continue; }
+                if (t.Is("+") && (Typed(i - 1, "char|text") || Typed(i + 1, "char|text"))) { o.Add(new Token(TokenKind.Op, "||")); continue; }
+                if (t.K == TokenKind.Str && (Cmp(i - 1) && Typed(i - 2, "date") || Cmp(i + 1) && Typed(i + 2, "date"))
+                    && DateTime.TryParse(t.S.Trim(), Inv, DateTimeStyles.None, out var dt)) { o.Add(new Token(TokenKind.Str, Dt(dt))); continue; }
                 o.Add(t);
             }
             return Emit(o) + (limit != null ? " LIMIT " + limit : "");

@@ -66,7 +66,7 @@ namespace SqlServerStandIn
     }
 
     // Token stream writer (little-endian, as TDS wants).
-    class W
+    class TokenWriter
     {
         public MemoryStream M = new MemoryStream();
         public static readonly byte[] Collation = { 0x09, 0x04, 0xD0, 0x00, 0x34 }; // SQL_Latin1_General_CP1_CI_AS
@@ -77,7 +77,7 @@ namespace SqlServerStandIn
         public void Bytes(byte[] b) => M.Write(b, 0, b.Length);
         public void BVar(string s) { B(s.Length); Bytes(Encoding.Unicode.GetBytes(s)); }
         public void UsVar(string s) { U16(s.Length); Bytes(Encoding.Unicode.GetBytes(s)); }
-        public void Tok(int type, Action<W> body) { var w = new W(); body(w); B(type); U16((int)w.M.Length); Bytes(w.M.ToArray()); }
+        public void Tok(int type, Action<TokenWriter> body) { var w = new TokenWriter(); body(w); B(type); U16((int)w.M.Length); Bytes(w.M.ToArray()); }
         public void EnvS(int type, string nv, string ov) => Tok(0xE3, w => { w.B(type); w.BVar(nv); w.BVar(ov); });
         public void EnvB(int type, byte[] nv, byte[] ov) => Tok(0xE3, w => { w.B(type); w.B(nv.Length); w.Bytes(nv); w.B(ov.Length); w.Bytes(ov); });
         public void Done(int tok, int status, int cmd, long count) { B(tok); U16(status); U16(cmd); I64(count); }
@@ -85,10 +85,10 @@ namespace SqlServerStandIn
     }
 
     // Reader over one request message.
-    class R
+    class RequestReader
     {
         public byte[] D; public int P;
-        public R(byte[] d, int p) { D = d; P = p; }
+        public RequestReader(byte[] d, int p) { D = d; P = p; }
         public int B() => D[P++];
         public int U16() { int v = D[P] | D[P + 1] << 8; P += 2; return v; }
         public int I32() { int v = BitConverter.ToInt32(D, P); P += 4; return v; }
@@ -123,7 +123,7 @@ namespace SqlServerStandIn
             return true;
         }
 
-        void Send(W w, int type = 4)
+        void Send(TokenWriter w, int type = 4)
         {
             var d = w.M.ToArray(); int max = packetSize - 8, id = 1;
             for (int o = 0; o < d.Length || o == 0; o += max, id++)
@@ -145,13 +145,13 @@ namespace SqlServerStandIn
                 {
                     var m = Read(out int type, out int status);
                     if (m == null) break;
-                    var w = new W();
+                    var w = new TokenWriter();
                     if ((status & 0x18) != 0) { e.Reset(loginDb); w.EnvB(18, new byte[0], new byte[0]); }
                     switch (type)
                     {
                         case 18: PreLogin(w); break;
                         case 16: if (!Login7(m, w)) { Send(w); return; } break;
-                        case 1: { var r = new R(m, 0); r.P = r.I32(); e.Batch(w, Encoding.Unicode.GetString(m, r.P, m.Length - r.P), null, false); break; }
+                        case 1: { var r = new RequestReader(m, 0); r.P = r.I32(); e.Batch(w, Encoding.Unicode.GetString(m, r.P, m.Length - r.P), null, false); break; }
                         case 3: Rpc(m, w); break;
                         case 14: Tm(m, w); break;
                         case 6: w.Done(0xFD, 0x20, 0, 0); break;
@@ -165,7 +165,7 @@ namespace SqlServerStandIn
             finally { e.Close(); client.Close(); }
         }
 
-        void PreLogin(W w)
+        void PreLogin(TokenWriter w)
         {
             // VERSION, ENCRYPTION = ENCRYPT_NOT_SUP (no TLS), INSTOPT, THREADID, MARS off.
             byte[][] opts = { new byte[] { 15, 0, 7, 0xD0, 0, 0 }, new byte[] { 2 }, new byte[] { 0 }, new byte[0], new byte[] { 0 } };
@@ -175,15 +175,15 @@ namespace SqlServerStandIn
             foreach (var o in opts) w.Bytes(o);
         }
 
-        bool Login7(byte[] m, W w)
+        bool Login7(byte[] m, TokenWriter w)
         {
-            var r = new R(m, 0);
+            var r = new RequestReader(m, 0);
             string Str(int at) { r.P = at; int o = r.U16(), n = r.U16(); return Encoding.Unicode.GetString(m, o, n * 2); }
             packetSize = Math.Clamp(BitConverter.ToInt32(m, 8), 512, 32767);
             string user = Str(40), db = Str(68);
-            r.P = 44; int po = r.U16(), pn = r.U16();
-            var pw = new byte[pn * 2];
-            for (int i = 0; i < pw.Length; i++) { int x = m[po + i] ^ 0xA5; pw[i] = (byte)((x >> 4) | ((x & 15) << 4)); }
+            r.P = 44; int passwordOffset = r.U16(), passwordLength = r.U16();
+            var pw = new byte[passwordLength * 2];
+            for (int i = 0; i < pw.Length; i++) { int x = m[passwordOffset + i] ^ 0xA5; pw[i] = (byte)((x >> 4) | ((x & 15) << 4)); }
             if (!user.Equals(Program.Login, StringComparison.OrdinalIgnoreCase) || Encoding.Unicode.GetString(pw) != Program.Password)
             {
                 w.Msg(0xAA, 18456, 14, $"Login failed for user '{user}'.");
@@ -202,16 +202,16 @@ namespace SqlServerStandIn
             e.Use(w, db);
             w.EnvS(2, "us_english", "");
             w.Msg(0xAB, 5703, 0, "Changed language setting to us_english.");
-            w.EnvB(7, W.Collation, new byte[0]);
+            w.EnvB(7, TokenWriter.Collation, new byte[0]);
             w.EnvS(4, packetSize.ToString(), "4096");
             w.Tok(0xAD, t => { t.B(1); t.Bytes(new byte[] { 0x74, 0, 0, 4 }); t.BVar("Microsoft SQL Server"); t.Bytes(new byte[] { 15, 0, 7, 0xD0 }); });
             w.Done(0xFD, 0, 0, 0);
             return true;
         }
 
-        void Rpc(byte[] m, W w)
+        void Rpc(byte[] m, TokenWriter w)
         {
-            var r = new R(m, 0); r.P = r.I32();
+            var r = new RequestReader(m, 0); r.P = r.I32();
             while (r.P < m.Length)
             {
                 int nl = r.U16(); string name;
@@ -221,8 +221,8 @@ namespace SqlServerStandIn
                 var ps = new List<KeyValuePair<string, object>>();
                 while (r.P < m.Length && r.D[r.P] != 0xFF && r.D[r.P] != 0x80 && r.D[r.P] != 0xFE)
                 {
-                    string pn = r.BVar(); r.B();
-                    ps.Add(new KeyValuePair<string, object>(pn, Engine.ReadValue(r)));
+                    string paramName = r.BVar(); r.B();
+                    ps.Add(new KeyValuePair<string, object>(paramName, Engine.ReadValue(r)));
                 }
                 bool ok;
                 if (name.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase))
@@ -238,9 +238,9 @@ namespace SqlServerStandIn
             }
         }
 
-        void Tm(byte[] m, W w)
+        void Tm(byte[] m, TokenWriter w)
         {
-            var r = new R(m, 0); r.P = r.I32();
+            var r = new RequestReader(m, 0); r.P = r.I32();
             int req = r.U16();
             var id = BitConverter.GetBytes((long)GetHashCode() << 8 | 1);
             if (req == 5) { e.Begin(); w.EnvB(8, id, new byte[0]); }
