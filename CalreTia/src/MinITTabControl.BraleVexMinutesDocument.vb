@@ -165,7 +165,7 @@ Partial Public Class MinITTabControl
             .Selection.MoveRight(Word.WdUnits.wdCell)
             .Selection.TypeText("Date")
             .Selection.MoveRight(Word.WdUnits.wdCell)
-            .Selection.TypeText(FORMAT_DATE(Me.MeetingDate.Value, 4))
+            .Selection.TypeText(FORMAT_DATE(Me.MeetingDate.Value, DateFormatType.ddmmmyyyy))
             .Selection.MoveRight(Word.WdUnits.wdCell)
             .Selection.TypeText("Venue")
             .Selection.MoveRight(Word.WdUnits.wdCell)

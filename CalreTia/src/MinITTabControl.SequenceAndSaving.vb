@@ -158,12 +158,12 @@ Partial Public Class MinITTabControl
         End If
 
 
-        strSubject = "Meeting Minutes " + FORMAT_DATE.Invoke(MeetingDate.Value, 4) + " (" + MeetingCode.Text + ") " + SequenceTitle.Text
+        strSubject = "Meeting Minutes " + FORMAT_DATE.Invoke(MeetingDate.Value, DateFormatType.ddmmmyyyy) + " (" + MeetingCode.Text + ") " + SequenceTitle.Text
         strBodyText = "Dear All" + vbCrLf + vbCrLf
         strBodyText = strBodyText + "Please find attached the minutes for the following meeting:"
         strBodyText = strBodyText + vbCrLf + vbCrLf
         strBodyText = strBodyText & SequenceTitle.Text & vbCrLf
-        strBodyText = strBodyText + FORMAT_DATE.Invoke(MeetingDate.Value, 4)
+        strBodyText = strBodyText + FORMAT_DATE.Invoke(MeetingDate.Value, DateFormatType.ddmmmyyyy)
         strBodyText = strBodyText + vbCrLf + vbCrLf + "Kind regards"
 
         objMail = objOutlook.CreateItem(Outlook.OlItemType.olMailItem)

@@ -288,7 +288,7 @@ SaveActionErr:
                     ' lists below are repopulated.
                     mintCurrentMeetingId = .MeetingId
                     txtMeetingActualLocation.Text = .MeetingActualVenue.ToString
-                    dtpMeetingDate.Value = CDate(VelvidexUtilities.FormatDate(.MeetingDate, 0))
+                    dtpMeetingDate.Value = CDate(VelvidexUtilities.FormatDate(.MeetingDate, FormatDateType.DisplayDate))
                     dtpMeetingExpectedStart.Value = .MeetingExpectedStart
                     dtpMeetingExpectedEnd.Value = .MeetingExpectedEnd
                     ' The zero date marks an actual start that was never recorded.
@@ -599,7 +599,7 @@ SaveMinuteErr:
             & vbNewLine & vbNewLine & "Please note, the following action was assigned to you at the " & txtSequenceTitle.Text & " (" & txtSequenceLevelName.Text & "):" & vbNewLine & vbNewLine _
             & "- Action reference: " & txtActionCode.Text & vbNewLine _
             & "- Action required: " & VelvidexUtilities.FormatSingleLineDisplay(txtActionDetails.Text) & vbNewLine _
-            & "- Target completion date: " & VelvidexUtilities.FormatDate(dtpActionTarget.Value, 0) & vbNewLine _
+            & "- Target completion date: " & VelvidexUtilities.FormatDate(dtpActionTarget.Value, FormatDateType.DisplayDate) & vbNewLine _
             & "- Priority: " & cboActionPriority.Text & vbNewLine & vbNewLine _
             & "If you could provide an update before the next meeting it would be much appreciated." & vbNewLine & vbNewLine & "Thank you." & vbNewLine
 

@@ -508,7 +508,7 @@ Partial Public Class frmMain
                         ' Every update row for this action is added as a new paragraph inside the
                         ' Action cell, under the details.
                         If objAction.ActionId = objRow("mtgActionId") Then
-                            strValue = FormatDate(objRow("mtgActionUpdateDate"), 0) & ": "
+                            strValue = FormatDate(objRow("mtgActionUpdateDate"), FormatDateType.DisplayDate) & ": "
                             strValue = strValue & objRow("mtgActionUpdateDetails").ToString
                             objWord.Selection.TypeParagraph()
                             objWord.Selection.TypeText(strValue)
@@ -536,7 +536,7 @@ Partial Public Class frmMain
                 ' DateTime.MinValue is treated as having no target date, so the cell is left
                 ' empty.
                 If dtDate <> System.DateTime.MinValue Then
-                    strDate = FormatDate(dtDate, 0)
+                    strDate = FormatDate(dtDate, FormatDateType.DisplayDate)
                 End If
                 objWord.Selection.MoveRight(Word.WdUnits.wdCell)
                 objWord.Selection.TypeText(strDate)

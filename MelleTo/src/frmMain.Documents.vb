@@ -42,8 +42,8 @@ Partial Public Class frmMain
                         Me.txtDocumentPath.SelectionStart = Len(Me.txtDocumentPath.Text)
 
                         ' An empty FormatDate result is treated as no date.
-                        If VelvidexUtilities.FormatDate(.DocumentDateAdded, 0) <> "" Then
-                            Me.dtpDocumentDateAdded.Value = CDate(VelvidexUtilities.FormatDate(.DocumentDateAdded, 0))
+                        If VelvidexUtilities.FormatDate(.DocumentDateAdded, FormatDateType.DisplayDate) <> "" Then
+                            Me.dtpDocumentDateAdded.Value = CDate(VelvidexUtilities.FormatDate(.DocumentDateAdded, FormatDateType.DisplayDate))
                             Me.dtpDocumentDateAdded.Checked = True
                         Else
                             Me.dtpDocumentDateAdded.Value = Now
@@ -52,8 +52,8 @@ Partial Public Class frmMain
                             ' stores Date.MinValue for it, so an empty date survives a later save.
                             Me.dtpDocumentDateAdded.Checked = False
                         End If
-                        If VelvidexUtilities.FormatDate(.DocumentDate, 0) <> "" Then
-                            Me.dtpDocumentDate.Value = CDate(VelvidexUtilities.FormatDate(.DocumentDate, 0))
+                        If VelvidexUtilities.FormatDate(.DocumentDate, FormatDateType.DisplayDate) <> "" Then
+                            Me.dtpDocumentDate.Value = CDate(VelvidexUtilities.FormatDate(.DocumentDate, FormatDateType.DisplayDate))
                             Me.dtpDocumentDate.Checked = True
                         Else
                             Me.dtpDocumentDate.Value = Now
@@ -430,8 +430,8 @@ ErrorHandler:
                     If strDate <> "" Then strAuthor = VelvidexUtilities.GetReferenceText(Val(strDate), "mntPersonnel", False, 0)
                     objListViewItem.SubItems.Add(strAuthor)
                     objListViewItem.SubItems.Add(.DocumentVersion.ToString)
-                    objListViewItem.SubItems.Add(VelvidexUtilities.FormatDate(.DocumentDate, 0))
-                    objListViewItem.SubItems.Add(VelvidexUtilities.FormatDate(.DocumentDateAdded, 0))
+                    objListViewItem.SubItems.Add(VelvidexUtilities.FormatDate(.DocumentDate, FormatDateType.DisplayDate))
+                    objListViewItem.SubItems.Add(VelvidexUtilities.FormatDate(.DocumentDateAdded, FormatDateType.DisplayDate))
                     objListViewItem.SubItems.Add(.DocumentDesc)
                     objListViewItem.SubItems.Add(.DocumentPath)
                     Me.lvwDocuments.Items.Add(objListViewItem)

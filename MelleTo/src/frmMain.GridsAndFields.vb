@@ -64,9 +64,9 @@ Partial Public Class frmMain
                         'display formatted text to list pane
                         objNewListItem.SubItems.Add(VelvidexUtilities.FormatSingleLineDisplay(.ActionDetails))
                         objNewListItem.SubItems.Add(strActionOwner)
-                        objNewListItem.SubItems.Add(VelvidexUtilities.FormatDate(.ActionDate, 0))
-                        objNewListItem.SubItems.Add(VelvidexUtilities.FormatDate(.ActionTargetDate, 0))
-                        objNewListItem.SubItems.Add(VelvidexUtilities.FormatDate(.ActionActualDate, 0))
+                        objNewListItem.SubItems.Add(VelvidexUtilities.FormatDate(.ActionDate, FormatDateType.DisplayDate))
+                        objNewListItem.SubItems.Add(VelvidexUtilities.FormatDate(.ActionTargetDate, FormatDateType.DisplayDate))
+                        objNewListItem.SubItems.Add(VelvidexUtilities.FormatDate(.ActionActualDate, FormatDateType.DisplayDate))
                         objNewListItem.SubItems.Add(strActionStatus)
                         objNewListItem.SubItems.Add(.MeetingId.ToString)
                         lvwActionsList.Items.Add(objNewListItem)

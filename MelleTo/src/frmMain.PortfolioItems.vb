@@ -746,7 +746,7 @@ OnError:
 				' The tag holds the meeting id as text; the columns are code, date, creator and
 				' venue.
 				lviMinutesListItem.Tag = .MeetingId.ToString
-				lviMinutesListItem.SubItems.Add(FormatDate(.MeetingDate, 0))
+				lviMinutesListItem.SubItems.Add(FormatDate(.MeetingDate, FormatDateType.DisplayDate))
 				lviMinutesListItem.SubItems.Add(strMinutesCreatedBy)
 				lviMinutesListItem.SubItems.Add(.MeetingActualVenue.ToString)
 				Call lvwMinutesList.Items.Add(lviMinutesListItem)

@@ -717,10 +717,10 @@ ErrorHandler:
                     txtActionMeetingCode.Tag = .MeetingId.ToString
                     txtActionMeetingCode.Text = GetMeetingCode(txtActionMeetingCode.Tag)
                     txtActionDetails.Text = .ActionDetails.ToString
-                    dtpActionCreated.Value = CDate(FormatDate(.ActionDate, 0))
+                    dtpActionCreated.Value = CDate(FormatDate(.ActionDate, FormatDateType.DisplayDate))
                     '
-                    If Not FormatDate(.ActionTargetDate, 0) = "" Then
-                        dtpActionTarget.Value = CDate(FormatDate(.ActionTargetDate, 0))
+                    If Not FormatDate(.ActionTargetDate, FormatDateType.DisplayDate) = "" Then
+                        dtpActionTarget.Value = CDate(FormatDate(.ActionTargetDate, FormatDateType.DisplayDate))
                         dtpActionTarget.Checked = True
                     Else
                         ' With no target date, the picker is left unchecked and its value set to
@@ -730,8 +730,8 @@ ErrorHandler:
                         dtpActionTarget.Checked = False
                     End If
                     '
-                    If Not FormatDate(.ActionActualDate, 0) = "" Then
-                        dtpActionCompletion.Value = CDate(FormatDate(.ActionActualDate, 0))
+                    If Not FormatDate(.ActionActualDate, FormatDateType.DisplayDate) = "" Then
+                        dtpActionCompletion.Value = CDate(FormatDate(.ActionActualDate, FormatDateType.DisplayDate))
                         dtpActionCompletion.Checked = True
                     Else
                         dtpActionCompletion.Value = Now

@@ -604,7 +604,7 @@ Partial Public Class frmMain
                             ' Each matching update goes on its own bold paragraph inside the
                             ' Action cell, as "date: details", below the action text.
                             If objMinutesAction.ActionId = drUpdate("mtgActionId") Then
-                                strTempText = FormatDate(CDate(drUpdate("mtgActionUpdateDate")), 0) & ": "
+                                strTempText = FormatDate(CDate(drUpdate("mtgActionUpdateDate")), FormatDateType.DisplayDate) & ": "
                                 strTempText = strTempText & drUpdate("mtgActionUpdateDetails").ToString
                                 .Selection.Font.Bold = True
                                 .Selection.TypeParagraph()
@@ -636,7 +636,7 @@ Partial Public Class frmMain
                     ' #12:00:00 AM# is the default Date value, the one an unset target date holds.
                     ' Such actions get an empty target-date cell.
                     If dtTargetDate <> #12:00:00 AM# Then
-                        strTempText = FormatDate(dtTargetDate, 0)
+                        strTempText = FormatDate(dtTargetDate, FormatDateType.DisplayDate)
                     End If
 
                     .Selection.MoveRight(Word.WdUnits.wdCell)

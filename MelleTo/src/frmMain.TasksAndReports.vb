@@ -252,7 +252,7 @@ ErrorHandler:
 						pdteTargetDate = Nothing
 						If (pstrTargetDate <> "") And (IsDate(pstrTargetDate) = True) Then
 							pdteTargetDate = CDate(pstrTargetDate)
-							pstrTargetDate = VelvidexUtilities.FormatDate(CDate(pstrTargetDate), 0)
+							pstrTargetDate = VelvidexUtilities.FormatDate(CDate(pstrTargetDate), FormatDateType.DisplayDate)
 						End If
 						
 						pstrPriorityCode = pdtrTask("tskTaskPriority").ToString

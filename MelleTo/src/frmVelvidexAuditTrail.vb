@@ -45,9 +45,9 @@ Public Class frmVelvidexAuditTrail
 			' day are included.
 			strSQLQuery = "SELECT * from mntAuditTrail" & " " & _
 			 "WHERE  mntAuditDateTime >=  #" & _
-			 FormatDate(datAuditDate, 7) & _
+			 FormatDate(datAuditDate, FormatDateType.DatabaseDate) & _
 			 "# AND mntAuditDateTime <# " & _
-			 FormatDate(DateAdd(DateInterval.Day, 1, datAuditDate), 7) & "#"
+			 FormatDate(DateAdd(DateInterval.Day, 1, datAuditDate), FormatDateType.DatabaseDate) & "#"
 		Else
 			' The sortable form (ISO 8601, 2012-05-11T00:00:00) is read as year, month, day whatever
 			' the login's DATEFORMAT or the culture's date separator.
@@ -72,7 +72,7 @@ Public Class frmVelvidexAuditTrail
 				For Each datRow In dstAuditTrail.Tables(0).Rows
 
 					strAuditDate = datRow.Item("mntAuditDateTime").ToString
-					strAuditDate = FormatDate(CDate(datRow.Item("mntAuditDateTime")), 0)
+					strAuditDate = FormatDate(CDate(datRow.Item("mntAuditDateTime")), FormatDateType.DisplayDate)
 					strAuditTime = FormatDate(CDate(datRow.Item("mntAuditDateTime")), 6)
 					strAuditId = datRow.Item("mntAuditId").ToString
                     strAuditTable = datRow.Item("mntAuditTable").ToString
@@ -141,11 +141,11 @@ Err_Handler:
 	End Sub
 
     Private Sub btnRefreshClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.Click
-		RetrieveAuditTrail(CDate(FormatDate(dtpAuditDate.Value, 7)))
+		RetrieveAuditTrail(CDate(FormatDate(dtpAuditDate.Value, FormatDateType.DatabaseDate)))
 	End Sub
 
     Private Sub dtpAuditDateValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpAuditDate.ValueChanged
-		RetrieveAuditTrail(CDate(FormatDate(dtpAuditDate.Value, 7)))
+		RetrieveAuditTrail(CDate(FormatDate(dtpAuditDate.Value, FormatDateType.DatabaseDate)))
 	End Sub
      
     Private Sub lvwAuditTrailColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvwAuditTrail.ColumnClick

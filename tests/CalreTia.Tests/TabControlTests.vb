@@ -177,7 +177,7 @@ Public Class TabControlTests
         Assert.Contains("Meeting Action review details assigned.", messages)
         Dim task As DataRow = mDb.Query("SELECT * FROM tskTaskList WHERE tskChildTableItemId = @p0", intActionId).Rows(0)
         Assert.Equal(mPersonId, CInt(task("tskPersonId")))
-        Assert.Equal(19, CInt(task("tskTaskType")))
+        Assert.Equal(CInt(Velvidex.TaskType.MeetingAction), CInt(task("tskTaskType")))
         Assert.Equal("MTG", task("tskAssociatedType"))
         Assert.Equal(mSequenceId, CInt(task("tskAssociatedId")))
         Assert.Equal(1, CInt(task("tskAssignedBy")))
