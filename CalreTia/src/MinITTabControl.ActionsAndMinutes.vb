@@ -669,10 +669,10 @@ ErrorHandler:
     '* XX/XX/XXXX      / Part of legacy code
     '* 22/12/2006      / Update datatypes to ensure compatibility
     '* 26/08/2009      / Explicitly compare properties under control
-    '* 11/01/2010      / SPR 20138 Minutes: Modify the display of 'Expcted start'
+    '* 11/01/2010      / Minutes: Modify the display of 'Expcted start'
     '                     and 'Expacted finish' to remove the seconds
     '* Mar10           / Minor change to track decimalisation in Rectification SR
-    '* Apr10           / SPR 20083 Ensure actual start and end times are populated
+    '* Apr10           / Ensure actual start and end times are populated
     '***************************************************************************
 
     Private Sub lvwMinutesListClick(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -463,7 +463,7 @@ Public Class Programme
 
         'initialise return value to false
         Retrieve = False
-        ' Refreshes SETTINGS.ServerDateTime, which is stored as RecordRetrievedDate at 500.
+        ' Refreshes SETTINGS.ServerDateTime, which is stored as RecordRetrievedDate below.
         RetrieveCurrentServerDateTime()
 
         'assign main variables
@@ -482,7 +482,7 @@ Public Class Programme
                     mstrProgrammeName = .Item("prgProgrammeName").ToString
                     mstrProgrammeCode = .Item("prgProgrammeCode").ToString
                     ' Only a value whose text is "1" reads as True. Null and any other value read
-                    ' as False. The same rule applies at 466 and 496.
+                    ' as False. The same rule applies to prgProgSubProgramme and prgProgEssential.
                     mbProgDisabled = IIf(.Item("prgProgDisabled").ToString = "1", True, False)
                     ' IIf evaluates both branches, so ToString is used to keep a null column from
                     ' failing. A null reads as "" and becomes 0; "12" becomes 12 through the
@@ -499,7 +499,7 @@ Public Class Programme
                     mstrProgFundingDetails = .Item("prgProgFundingDetails").ToString
                     mintProgPhases = IIf(IsNumeric(.Item("prgProgPhases").ToString), .Item("prgProgPhases").ToString, 0)
                     ' A null column gives an empty string, which is not a date, so the member
-                    ' becomes Date.MinValue. Update turns that back into NULL at 614.
+                    ' becomes Date.MinValue. Update turns that back into NULL.
                     mdatProgStartDate = IIf(IsDate(.Item("prgProgStartDate").ToString), .Item("prgProgStartDate").ToString, CDate(Nothing))
                     mdatProgTargetDate = IIf(IsDate(.Item("prgProgTargetDate").ToString), .Item("prgProgTargetDate").ToString, CDate(Nothing))
                     mdatProgForecastDate = IIf(IsDate(.Item("prgProgForecastDate").ToString), .Item("prgProgForecastDate").ToString, CDate(Nothing))
@@ -527,7 +527,7 @@ Public Class Programme
                     mintProgTechnicalFactor = IIf(IsNumeric(.Item("prgProgTechnicalFactor").ToString), .Item("prgProgTechnicalFactor").ToString, 0)
                     mintProgImportanceFactor = IIf(IsNumeric(.Item("prgProgImportanceFactor").ToString), .Item("prgProgImportanceFactor").ToString, 0)
                     mintProgRiskFactor = IIf(IsNumeric(.Item("prgProgRiskFactor").ToString), .Item("prgProgRiskFactor").ToString, 0)
-                    ' The clock was read at 448, before the select ran. If another user saves
+                    ' The clock was read at the start of Retrieve, before the select ran. If another user saves
                     ' between the clock read and the select, the next Update sees a conflict and
                     ' is refused. That user's change is never silently overwritten.
                     mdatRecordRetrievedDate = SETTINGS.ServerDateTime
@@ -577,7 +577,7 @@ ErrorHandler:
 
         'initialies return value to false
         Update = False
-        ' Refreshes server time so the row stamp at 647 and the audit entry share the current
+        ' Refreshes server time so the prgProgModifiedDate stamp and the audit entry share the current
         ' server time.
         RetrieveCurrentServerDateTime()
 
@@ -641,7 +641,7 @@ ErrorHandler:
                     End If
 
                     ' Stop if another save has stamped the row after this object was loaded. Both
-                    ' times come from the server clock (448 and 647), so clients with different
+                    ' times come from the server clock (in Retrieve and in Update), so clients with different
                     ' local clocks still compare correctly. A record that was never retrieved has
                     ' a RecordRetrievedDate of Date.MinValue, so any stored modified date counts
                     ' as later and the save is refused. Retrieve must therefore run before Update
@@ -686,7 +686,7 @@ ErrorHandler:
                             ' For Access, an empty background or notes value is stored as a single
                             ' space. This also changes the member values, so after a save these
                             ' properties return " " rather than "". Retrieve trims them back to ""
-                            ' at 489 and 490.
+                            ' when it reads them.
                             If mstrProgBackground = "" Then
                                 mstrProgBackground = Space(1)
                             End If
