@@ -1276,7 +1276,7 @@ ErrorHandler:
         Dim dtsSearchItem As New DataSet
         Dim row As DataRow
         Dim strSQL As String
-        Dim intTypeId As String
+        Dim strUserId As String
         Dim strPasswordVariable As String = ""
         Dim strUserName As String = ""
         Dim strUserAccess As String
@@ -1286,8 +1286,8 @@ ErrorHandler:
         If VelvidexUser.UserID = "" Then VelvidexUser.UserID = "1"
 
         'Get password for user
-        intTypeId = CStr(Val(VelvidexUser.UserID))
-        strSQL = "SELECT *,(SELECT COUNT(*) FROM mntUser WHERE mntUserDisabled = 0) AS UserCount FROM mntUser WHERE mntUserID = " & intTypeId
+        strUserId = CStr(Val(VelvidexUser.UserID))
+        strSQL = "SELECT *,(SELECT COUNT(*) FROM mntUser WHERE mntUserDisabled = 0) AS UserCount FROM mntUser WHERE mntUserID = " & strUserId
 
         'Launch function
         If Not GetDataSet(dtsSearchItem, strSQL) Then

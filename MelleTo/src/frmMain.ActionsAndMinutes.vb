@@ -137,7 +137,7 @@ Partial Public Class frmMain
         On Error GoTo SaveActionErr
 
         Dim blnDataToSave As Boolean
-        Dim minOn As CalreTia.MinutesAction
+        Dim objAction As CalreTia.MinutesAction
         Dim intActionUpdates As Integer '-1 indicates no updates to action
 
         SaveActions = False
@@ -160,8 +160,8 @@ Partial Public Class frmMain
         If Operation = Velvidex.UpdateAction.Delete Then
 
             'Mark the relevant record as deleted
-            For Each minOn In MeetingSequence.Actions
-                With minOn
+            For Each objAction In MeetingSequence.Actions
+                With objAction
                     If intItemId = .ActionId Then
                         .ActionDeleted = True
                         blnDataToSave = True
@@ -173,17 +173,17 @@ Partial Public Class frmMain
 
             'Create new item 
             If Operation = Velvidex.UpdateAction.Add Then
-                minOn = New CalreTia.MinutesAction
+                objAction = New CalreTia.MinutesAction
                 blnDataToSave = True
                 ' Only Add sets -1. Update and Delete leave it at 0, so SaveActionUpdates runs for
                 ' both, including when no matching record was found.
                 intActionUpdates = -1
             Else
                 'Find existing item on Collection 
-                For Each minOn In MeetingSequence.Actions
+                For Each objAction In MeetingSequence.Actions
                     ' If no record has this id, blnDataToSave stays False and nothing is written.
-                    ' Exit For keeps minOn on the match.
-                    If minOn.ActionId = intItemId Then
+                    ' Exit For keeps objAction on the match.
+                    If objAction.ActionId = intItemId Then
                         blnDataToSave = True
                         Exit For
                     End If
@@ -192,7 +192,7 @@ Partial Public Class frmMain
 
             'Update item on collection
             If blnDataToSave Then
-                With minOn
+                With objAction
                     .MeetingSequenceId = mintCurrentSequenceId
                     .MeetingId = Val(txtActionMeetingCode.Tag)
                     .ActionDetails = txtActionDetails.Text
@@ -216,7 +216,7 @@ Partial Public Class frmMain
                         .ActionAdded = True
                         ' A new record joins the collection only after all its fields are filled,
                         ' so ActionsUpdate sees it complete with ActionAdded set.
-                        MeetingSequence.Actions.Add(minOn)
+                        MeetingSequence.Actions.Add(objAction)
                     End If
                 End With
             End If
@@ -264,7 +264,7 @@ SaveActionErr:
     ' Populate fields for selected minutes record
     Private Sub lvwMinutesListClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwMinutesList.Click
         Dim lviCurrent As ListViewItem
-        Dim minOn As CalreTia.Minute
+        Dim objMinute As CalreTia.Minute
         Dim intCounter As Integer = 0
 
         ' Any error ends the handler with no message. Fields set before the error keep their new
@@ -276,10 +276,10 @@ SaveActionErr:
         'Find the selected item on Collection and display
         lviCurrent = lvwMinutesList.SelectedItems.Item(0)
 
-        For Each minOn In MeetingSequence.Minutes
-            If minOn.MeetingId = Val(lviCurrent.Tag) Then
+        For Each objMinute In MeetingSequence.Minutes
+            If objMinute.MeetingId = Val(lviCurrent.Tag) Then
 
-                With minOn
+                With objMinute
                     txtMeetingCode.Text = .MeetingCode.ToString
                     txtMeetingCode.Tag = .MeetingId.ToString
                     txtMeetingNotes.Text = .MeetingNotes.ToString
@@ -454,7 +454,7 @@ ErrorHandler:
         On Error GoTo SaveMinuteErr
 
         Dim blnDataToSave As Boolean
-        Dim minOn As CalreTia.Minute
+        Dim objMinute As CalreTia.Minute
 
         SaveMinutes = False
 
@@ -470,8 +470,8 @@ ErrorHandler:
         If Operation = Velvidex.UpdateAction.Delete Then
 
             'Mark the relevant record as deleted
-            For Each minOn In MeetingSequence.Minutes
-                With minOn
+            For Each objMinute In MeetingSequence.Minutes
+                With objMinute
                     If intItemId = .MeetingId Then
                         .MeetingDeleted = True
                         blnDataToSave = True
@@ -483,12 +483,12 @@ ErrorHandler:
 
             'Create new item 
             If Operation = Velvidex.UpdateAction.Add Then
-                minOn = New CalreTia.Minute
+                objMinute = New CalreTia.Minute
                 blnDataToSave = True
             Else
                 'Find existing item on Collection 
-                For Each minOn In MeetingSequence.Minutes
-                    If minOn.MeetingId = intItemId Then
+                For Each objMinute In MeetingSequence.Minutes
+                    If objMinute.MeetingId = intItemId Then
                         blnDataToSave = True
                         Exit For
                     End If
@@ -497,7 +497,7 @@ ErrorHandler:
 
             'Update item on collection
             If blnDataToSave Then
-                With minOn
+                With objMinute
                     .MeetingSequenceId = mintCurrentSequenceId
                     .MeetingNotes = txtMeetingNotes.Text
                     .MeetingCode = txtMeetingCode.Text
@@ -518,7 +518,7 @@ ErrorHandler:
                     If Operation = Velvidex.UpdateAction.Add Then
                         'Set flag to add record
                         .MeetingAdded = True
-                        MeetingSequence.Minutes.Add(minOn)
+                        MeetingSequence.Minutes.Add(objMinute)
                     End If
                 End With
             End If

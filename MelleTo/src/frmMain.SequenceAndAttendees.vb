@@ -31,9 +31,9 @@ Partial Public Class frmMain
         Dim outlookApp As New Outlook.Application
         Dim nsp As Outlook.NameSpace = outlookApp.GetNamespace("MAPI")
         'access the default calendar folder.
-        Dim myInboxFolder As Outlook.MAPIFolder = nsp.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderCalendar)
-        Dim meetingItems As Outlook.Items = myInboxFolder.Items
-        Dim mail As Outlook.AppointmentItem
+        Dim calendarFolder As Outlook.MAPIFolder = nsp.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderCalendar)
+        Dim meetingItems As Outlook.Items = calendarFolder.Items
+        Dim appointment As Outlook.AppointmentItem
         Dim recipient As Outlook.Recipient
         '
         Dim requiredAttendees, optionalAttendees As String
@@ -41,7 +41,7 @@ Partial Public Class frmMain
         '
         Dim dtMeeting As Date
         Dim dtMeetingStart As Date
-        Dim SendersMail As String
+        Dim strRecipientAddress As String
         Dim strNoMail As String = ""
         '
         meetingItems.IncludeRecurrences = True
@@ -54,13 +54,13 @@ Partial Public Class frmMain
 
         ' Recurrences are included, so a single occurrence of a recurring series can match this
         ' meeting's date.
-        For Each mail In meetingItems
+        For Each appointment In meetingItems
 
             ' A calendar entry matches only when its start date equals the meeting date and its
             ' start time text equals FormatDate(dtMeetingStart, 8). TimeSpan.ToString gives
             ' "hh:mm:ss", so the comparison holds only when format 8 yields text of the same
             ' shape.
-            If mail.Start.Date = dtMeeting.Date And mail.Start.TimeOfDay.ToString = FormatDate(dtMeetingStart, 8) Then
+            If appointment.Start.Date = dtMeeting.Date And appointment.Start.TimeOfDay.ToString = FormatDate(dtMeetingStart, 8) Then
 
                 bMatchFound = True
                 If Not dtgMeetingAttendees.DataSource Is Nothing Then dtAttendees = dtgMeetingAttendees.DataSource
@@ -71,17 +71,17 @@ Partial Public Class frmMain
                 dtAttendees.Rows.Clear()
                 '
                 'Get attendees
-                requiredAttendees = mail.RequiredAttendees
-                optionalAttendees = mail.OptionalAttendees
+                requiredAttendees = appointment.RequiredAttendees
+                optionalAttendees = appointment.OptionalAttendees
                 '
                 'Create new attendee record for each attendee
-                For Each recipient In mail.Recipients
+                For Each recipient In appointment.Recipients
                     '
-                    SendersMail = recipient.Address
+                    strRecipientAddress = recipient.Address
                     ' A result of zero means no personnel record was found for the address, and
                     ' the address is added to the unmatched list. Any other value is stored as the
                     ' attendee ID.
-                    strName = GetPersonFromMailAddress(SendersMail)
+                    strName = GetPersonFromMailAddress(strRecipientAddress)
                     '
                     If Not CDbl(strName) = 0 Then
                         'Valid email address
@@ -106,7 +106,7 @@ Partial Public Class frmMain
 
                     Else
                         'Record unmatched email addresses
-                        strNoMail = strNoMail & SendersMail & ", "
+                        strNoMail = strNoMail & strRecipientAddress & ", "
                         '
                     End If
 
@@ -119,7 +119,7 @@ Partial Public Class frmMain
         ' Only the references are dropped here; Outlook is not told to quit.
         nsp = Nothing
         meetingItems = Nothing
-        myInboxFolder = Nothing
+        calendarFolder = Nothing
         '
         Cursor.Current = System.Windows.Forms.Cursors.Default
         '

@@ -16,15 +16,15 @@ Public Class frmWelleRioLocateDatabase
 #Region " Form Events "
 
 	Private Sub btnFindDatabase_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindDatabase.Click
-		Dim PathString As OpenFileDialog = New OpenFileDialog
-		PathString.InitialDirectory = "c:\My Documents"
-		PathString.Title = " Documents"
+		Dim dlgFindDatabase As OpenFileDialog = New OpenFileDialog
+		dlgFindDatabase.InitialDirectory = "c:\My Documents"
+		dlgFindDatabase.Title = " Documents"
 		' Only files named welleRio.mdb are offered for selection.
-		PathString.Filter = "WelleRio Access Database|welleRio.mdb"
-		PathString.FilterIndex = 1
-		PathString.RestoreDirectory = True
-		If PathString.ShowDialog() = Windows.Forms.DialogResult.OK Then
-			Dim strDb As String = PathString.FileName
+		dlgFindDatabase.Filter = "WelleRio Access Database|welleRio.mdb"
+		dlgFindDatabase.FilterIndex = 1
+		dlgFindDatabase.RestoreDirectory = True
+		If dlgFindDatabase.ShowDialog() = Windows.Forms.DialogResult.OK Then
+			Dim strDb As String = dlgFindDatabase.FileName
 			If strDb <> "" Then
 				strDatabasePath = strDb
 				' Keep the previous path so it is restored if saving the configuration fails. The

@@ -273,12 +273,12 @@ Partial Public Class frmWelleRioTreeEdit
         System.Windows.Forms.Cursor.Current = Cursors.Default
     End Function
     Private Function UpdateOrganisationDetails() As Boolean
-        Dim lojbOrg As CalreTia.Organisation
+        Dim objOrganisation As CalreTia.Organisation
 		
 		
-		lojbOrg = New CalreTia.Organisation(mbAccessDatabase, mstrConn)
+		objOrganisation = New CalreTia.Organisation(mbAccessDatabase, mstrConn)
 		
-		With lojbOrg
+		With objOrganisation
 			
 			.Retrieve(mintID, False)
 			
@@ -292,15 +292,15 @@ Partial Public Class frmWelleRioTreeEdit
             End If
 			
 		End With
-		lojbOrg = Nothing
+		objOrganisation = Nothing
         
     End Function
     Private Function UpdateProgrammeDetails() As Boolean
-		Dim lojbProg As CalreTia.Programme
+		Dim objProgramme As CalreTia.Programme
 		
-		lojbProg = New CalreTia.Programme(mbAccessDatabase, mstrConn)
+		objProgramme = New CalreTia.Programme(mbAccessDatabase, mstrConn)
 		
-		With lojbProg
+		With objProgramme
 			
 			.Retrieve(mintID, False)
 			
@@ -323,15 +323,15 @@ Partial Public Class frmWelleRioTreeEdit
             End If
 			
 		End With
-		lojbProg = Nothing
+		objProgramme = Nothing
 	End Function
 	
 	Private Function UpdateProjectDetails() As Boolean
-		Dim lojbProj As CalreTia.Project
+		Dim objProject As CalreTia.Project
 		
-		lojbProj = New CalreTia.Project(mbAccessDatabase, mstrConn)
+		objProject = New CalreTia.Project(mbAccessDatabase, mstrConn)
 		
-		With lojbProj
+		With objProject
 			
 			.Retrieve(mintID, False)
 			
@@ -359,7 +359,7 @@ Partial Public Class frmWelleRioTreeEdit
             End If
 			
 		End With
-		lojbProj = Nothing
+		objProject = Nothing
 	End Function
 	
 	Private Sub btnParentFindClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnParentFind.Click
