@@ -57,7 +57,7 @@ Public Delegate Function GetStringPiece(ByVal str As String, ByVal pos As Intege
 Public Delegate Function FormatDate(ByVal _date As Date, ByVal type As Integer) As String
 Public Delegate Function FormatSingleLineDisplay(ByVal details As String) As String
 Public Delegate Sub SetMainSaveState(ByVal state As Boolean)
-Public Delegate Sub ColumnClick(ByVal lsitView As System.Windows.Forms.ListView, ByVal column As Integer, ByVal _date As Boolean, ByVal specialSort As Integer)
+Public Delegate Sub ColumnClick(ByVal listView As System.Windows.Forms.ListView, ByVal column As Integer, ByVal _date As Boolean, ByVal specialSort As Integer)
 Public Delegate Function AddTreeNode(ByVal treeView As System.Windows.Forms.TreeView, ByVal parentNodeId As String, ByVal nodeId As String, ByVal nodeText As String, ByVal bSelect As Boolean) As Boolean
 Public Delegate Sub FindTreeNode(ByVal treeView As System.Windows.Forms.TreeView, ByVal parentNode As System.Windows.Forms.TreeNode, ByVal nodeId As String, ByRef notFound As Boolean)
 #End Region

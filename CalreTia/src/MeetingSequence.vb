@@ -237,7 +237,7 @@ Public Class MeetingSequence
     ''' return False.
     ''' </summary>
     Function Retrieve(ByVal intReferenceId As Integer, Optional ByVal bRetrieveChildren As Boolean = False) As Boolean
-        Dim dsRnd As New DataSet
+        Dim dsSequence As New DataSet
         Dim dRow As DataRow
         Dim strSQLQuery As String
 
@@ -248,12 +248,12 @@ Public Class MeetingSequence
         strSQLQuery = "SELECT *, " & IIf(SETTINGS.IsAccessDb, "Now()", "GetDate()") & " as ServerDateTime " & _
                       " FROM mtgMeetingSequence" & _
                       " WHERE mtgMeetingSequenceId = " & intReferenceId
-        Call RetrieveDataSet(dsRnd, strSQLQuery, "")
+        Call RetrieveDataSet(dsSequence, strSQLQuery, "")
 
-        If dsRnd.Tables.Count > 0 Then
-            If dsRnd.Tables(0).Rows.Count > 0 Then
+        If dsSequence.Tables.Count > 0 Then
+            If dsSequence.Tables(0).Rows.Count > 0 Then
                 Retrieve = True
-                dRow = dsRnd.Tables(0).Rows(0)
+                dRow = dsSequence.Tables(0).Rows(0)
 
                 mintMeetingSequenceId = dRow("mtgMeetingSequenceId")
                 mstrMeetingLevel = dRow("mtgMeetingLevel").ToString
@@ -280,7 +280,7 @@ Public Class MeetingSequence
                 mintMeetingSequenceModifiedBy = IIf(IsNumeric(dRow("mtgMeetingModifiedBy").ToString), dRow("mtgMeetingModifiedBy").ToString, 0)
             End If
         End If
-        dsRnd.Dispose()
+        dsSequence.Dispose()
 
         ' Children are loaded after the parent row and are keyed on the requested id.
         If bRetrieveChildren Then
@@ -328,12 +328,12 @@ RetrieveError:
 
         Dim strSQLQuery As String
         Dim type As String = "U"
-        Dim dateF As Date = Nothing
-        Dim dateU As Date = Date.Now
-        Dim rowId As Integer
-        Dim dsRnd As New DataSet
+        Dim datStoredModifiedDate As Date = Nothing
+        Dim datAuditDate As Date = Date.Now
+        Dim intModifiedBy As Integer
+        Dim dsSequence As New DataSet
         Dim dRow As DataRow
-        Dim strMnA As String 'minuteActivity
+        Dim strAuditText As String 'minuteActivity
 
         On Error GoTo UpdateError
 
@@ -356,32 +356,32 @@ RetrieveError:
             ' Generates the INSERT and UPDATE commands from the SELECT. It needs the key column in
             ' that SELECT to build an UPDATE.
             cBuilder = New OleDbCommandBuilder(OleDbdaTmp)
-            OleDbdaTmp.Fill(dsRnd)
+            OleDbdaTmp.Fill(dsSequence)
         Else
             SQLcnTmp = New SqlConnection(SETTINGS.DbConnStr)
             SQLdaTmp = New SqlDataAdapter(strSQLQuery, SQLcnTmp)
             SQLCommandBuilder = New SqlCommandBuilder(SQLdaTmp)
-            SQLdaTmp.Fill(dsRnd)
+            SQLdaTmp.Fill(dsSequence)
         End If
 
-        If dsRnd.Tables.Count > 0 Then
+        If dsSequence.Tables.Count > 0 Then
             If bNewItem Then
-                dRow = dsRnd.Tables(0).NewRow()
-                dsRnd.Tables(0).Rows.Add(dRow)
+                dRow = dsSequence.Tables(0).NewRow()
+                dsSequence.Tables(0).Rows.Add(dRow)
                 type = "A"
             End If
 
-            If dsRnd.Tables(0).Rows.Count > 0 Then
-                dRow = dsRnd.Tables(0).Rows(0)
+            If dsSequence.Tables(0).Rows.Count > 0 Then
+                dRow = dsSequence.Tables(0).Rows(0)
 
-                ' For a new row, or when the stored date is null, dateF stays Nothing and the
+                ' For a new row, or when the stored date is null, datStoredModifiedDate stays Nothing and the
                 ' check below passes.
-                If IsDate(dRow("mtgMeetingModifiedDate")) Then dateF = dRow("mtgMeetingModifiedDate")
+                If IsDate(dRow("mtgMeetingModifiedDate")) Then datStoredModifiedDate = dRow("mtgMeetingModifiedDate")
 
                 ' Refuses when the stored modified date is later than the load time. Example:
                 ' loaded at 10:00:00 and saved by another user at 10:00:05 gives DateDiff 5, so
                 ' the save is refused and no audit entry is written.
-                If DateDiff(DateInterval.Second, mdatRecordRetrievedDate, dateF) > 0 Then
+                If DateDiff(DateInterval.Second, mdatRecordRetrievedDate, datStoredModifiedDate) > 0 Then
                     MsgBox("Current record has been modified by another user. Please re-apply changes then re-save record.", MsgBoxStyle.Critical, SETTINGS.MsgCaption)
                     Exit Function
                 End If
@@ -403,12 +403,12 @@ RetrieveError:
                 dRow("mtgMeetingPurpose") = mstrMeetingPurpose
                 dRow("mtgSequenceDisabled") = IIf(mbMeetingSequenceDisabled, "1", "0")
                 ' The same server time goes on the row and in the audit entry, so both agree.
-                dateU = SETTINGS.ServerDateTime
+                datAuditDate = SETTINGS.ServerDateTime
                 dRow("mtgMeetingModifiedDate") = SETTINGS.ServerDateTime
                 dRow("mtgMeetingModifiedBy") = mintMeetingSequenceModifiedBy
-                rowId = mintMeetingSequenceModifiedBy
+                intModifiedBy = mintMeetingSequenceModifiedBy
                 ' The audit text holds at most the first 100 characters of the title.
-                strMnA = Left$(mstrMeetingTitle, 100)
+                strAuditText = Left$(mstrMeetingTitle, 100)
             End If
 
             If SETTINGS.IsAccessDb Then
@@ -417,7 +417,7 @@ RetrieveError:
                     ' read back from the row straight afterwards.
                     AddHandler OleDbdaTmp.RowUpdated, AddressOf OnRowUpdatedOleDBMainKey
                 End If
-                OleDbdaTmp.Update(dsRnd)
+                OleDbdaTmp.Update(dsSequence)
                 OleDbcnTmp.Close()
                 OleDbdaTmp.Dispose()
                 OleDbdaTmp = Nothing
@@ -425,7 +425,7 @@ RetrieveError:
                 If bNewItem Then
                     AddHandler SQLdaTmp.RowUpdated, AddressOf OnRowUpdatedSQLMainKey
                 End If
-                SQLdaTmp.Update(dsRnd)
+                SQLdaTmp.Update(dsSequence)
                 SQLcnTmp.Close()
                 SQLdaTmp.Dispose()
                 SQLdaTmp = Nothing
@@ -434,7 +434,7 @@ RetrieveError:
             If bNewItem Then
                 ' Adopts the key of the inserted row so that the audit entry and later child saves
                 ' use it.
-                mintMeetingSequenceId = dsRnd.Tables(0).Rows(0)("mtgMeetingSequenceId")
+                mintMeetingSequenceId = dsSequence.Tables(0).Rows(0)("mtgMeetingSequenceId")
                 intReferenceId = mintMeetingSequenceId
             End If
         End If
@@ -442,14 +442,14 @@ RetrieveError:
         Update = True
 
         Select Case type
-            Case "A" : strMnA = "New Meeting Sequence " & strMnA & " record added."
-            Case "U" : strMnA = "Meeting Sequence record updated."
-            Case "D" : strMnA = "Meeting Sequence record deleted."
+            Case "A" : strAuditText = "New Meeting Sequence " & strAuditText & " record added."
+            Case "U" : strAuditText = "Meeting Sequence record updated."
+            Case "D" : strAuditText = "Meeting Sequence record deleted."
         End Select
 
         ' Reached only after a successful save. For an insert, intReferenceId is by now the new
         ' id.
-        UpdateAuditTrail("MTG", intReferenceId, 0, 0, "mtgMeetingSequence", type, strMnA, dateU, rowId)
+        UpdateAuditTrail("MTG", intReferenceId, 0, 0, "mtgMeetingSequence", type, strAuditText, datAuditDate, intModifiedBy)
 
         Exit Function
 

@@ -27,14 +27,14 @@ Partial Public Class MinITTabControl
 
     Private Sub lvwActionsListColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
 
-        Dim NumericSort As Boolean
+        Dim blnDateSort As Boolean
 
-        Dim intDateColumn As Integer = 0
+        Dim intSpecialSort As Integer = 0
 
-        ' Columns 3, 4 and 5 sort numerically and all other columns sort as text.
-        If e.Column = 3 Or e.Column = 4 Or e.Column = 5 Then NumericSort = True
+        ' Columns 3, 4 and 5 sort as dates and all other columns sort as text.
+        If e.Column = 3 Or e.Column = 4 Or e.Column = 5 Then blnDateSort = True
 
-        COLUMN_CLICK.Invoke(ActionsList, e.Column, NumericSort, intDateColumn)
+        COLUMN_CLICK.Invoke(ActionsList, e.Column, blnDateSort, intSpecialSort)
 
     End Sub
 
@@ -122,17 +122,17 @@ Partial Public Class MinITTabControl
         Dim objActions As New MinutesActions
 
         Dim dtData As DataTable
-        ' Val returns 0 for "" and for "NEW", so a cleared or not yet saved action has no sequence
+        ' Val returns 0 for "" and for "NEW", so a cleared or not yet saved action has no action
         ' id and nothing is written.
-        Dim intSequenceId As Integer = Val(ActionCode.Tag)
+        Dim intActionId As Integer = Val(ActionCode.Tag)
 
-        If intSequenceId = 0 Then
+        If intActionId = 0 Then
             Exit Function
         Else
             dtData = CType(ActionUpdates.DataSource, DataTable)
             ' Without a bound table nothing is written, and the function returns False.
             If Not dtData Is Nothing Then
-                SaveActionUpdates = objActions.UpdateActionUpdateData(intSequenceId, mintCurrentSequenceId, GET_USER.Invoke.UserID, dtData)
+                SaveActionUpdates = objActions.UpdateActionUpdateData(intActionId, mintCurrentSequenceId, GET_USER.Invoke.UserID, dtData)
             End If
         End If
 
@@ -772,14 +772,14 @@ ErrorHandler:
 
     Private Sub lvwMinutesListColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
 
-        Dim NumericSort As Boolean
+        Dim blnDateSort As Boolean
 
-        Dim intDateColumn As Integer = 0
+        Dim intSpecialSort As Integer = 0
 
-        ' Only column 1 sorts numerically.
-        If e.Column = 1 Then NumericSort = True
+        ' Only column 1 sorts as a date.
+        If e.Column = 1 Then blnDateSort = True
 
-        COLUMN_CLICK.Invoke(MinutesList, e.Column, NumericSort, intDateColumn)
+        COLUMN_CLICK.Invoke(MinutesList, e.Column, blnDateSort, intSpecialSort)
 
     End Sub
 

@@ -551,7 +551,7 @@ CatchAllErrors:
         Dim i As Integer
         Dim intLastPosition As Integer
         Dim strDocumentName As String
-        Dim strDocuemntPath As String
+        Dim strDocumentPath As String
 
         'Get file selection control
         dlgOpen = New OpenFileDialog
@@ -598,17 +598,17 @@ CatchAllErrors:
             ' With no backslash, the whole string becomes the name and the path is left empty.
             If intLastPosition Then
                 strDocumentName = Mid$(strFilename, intLastPosition + 1, strFilename.Length - intLastPosition)
-                strDocuemntPath = Strings.Left(strFilename, intLastPosition)
+                strDocumentPath = Strings.Left(strFilename, intLastPosition)
 
             Else
                 strDocumentName = strFilename
-                strDocuemntPath = ""
+                strDocumentPath = ""
 
             End If
 
             'Update the currently selected details
             DocumentName.Text = strDocumentName
-            DocumentPath.Text = strDocuemntPath
+            DocumentPath.Text = strDocumentPath
 
             DocumentName.SelectionStart = Len(DocumentName.Text)
             DocumentPath.SelectionStart = Len(DocumentPath.Text)

@@ -9,24 +9,24 @@ Public Class ActionComparer
 		Dim strArray2() As String
 		Dim intValue1 As Integer
 		Dim intValue2 As Integer
-		Dim strCodeMalpha As String
-		Dim strCodeNapha As String
+		Dim strPrefixX As String
+		Dim strPrefixY As String
 
 		' If either argument is not a MinutesAction, the pair counts as equal, so such items keep
 		' no defined order.
 		If Not TypeOf x Is MinutesAction Or Not TypeOf y Is MinutesAction Then Return 0
 
 		With CType(x, MinutesAction)
-			If .ActionCode.LastIndexOf("/") <> -1 Then strCodeMalpha = .ActionCode.Substring(0, .ActionCode.LastIndexOf("/"))
+			If .ActionCode.LastIndexOf("/") <> -1 Then strPrefixX = .ActionCode.Substring(0, .ActionCode.LastIndexOf("/"))
 		End With
 
 		With CType(y, MinutesAction)
-			If .ActionCode.LastIndexOf("/") <> -1 Then strCodeNapha = .ActionCode.Substring(0, .ActionCode.LastIndexOf("/"))
+			If .ActionCode.LastIndexOf("/") <> -1 Then strPrefixY = .ActionCode.Substring(0, .ActionCode.LastIndexOf("/"))
 		End With
 
 		' A code without a slash leaves its prefix as Nothing. The whole codes are then compared
 		' as strings, and one of the three returns below always applies.
-		If strCodeMalpha Is Nothing Or strCodeNapha Is Nothing Then
+		If strPrefixX Is Nothing Or strPrefixY Is Nothing Then
 			With CType(x, MinutesAction)
 				If .ActionCode < CType(y, MinutesAction).ActionCode Then
 					Return -1
@@ -42,9 +42,9 @@ Public Class ActionComparer
 			End With
 		End If
 
-		If strCodeMalpha < strCodeNapha Then
+		If strPrefixX < strPrefixY Then
 			Return -1
-		ElseIf strCodeMalpha > strCodeNapha Then
+		ElseIf strPrefixX > strPrefixY Then
 			Return 1
 		Else
 

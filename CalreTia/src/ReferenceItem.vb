@@ -76,17 +76,17 @@ Public Class ReferenceItem
 
         On Error GoTo RetrieveError
 
-        Dim dsRnd As New DataSet
+        Dim dsItem As New DataSet
         Dim dRow As DataRow
         Dim strSQLQuery As String
         Dim bFound As Boolean
 
         strSQLQuery = ""
-        Call RetrieveDataSet(dsRnd, strSQLQuery, "")
+        Call RetrieveDataSet(dsItem, strSQLQuery, "")
 
-        If dsRnd.Tables.Count > 0 Then
-            If dsRnd.Tables(0).Rows.Count > 0 Then
-                dRow = dsRnd.Tables(0).Rows(0)
+        If dsItem.Tables.Count > 0 Then
+            If dsItem.Tables(0).Rows.Count > 0 Then
+                dRow = dsItem.Tables(0).Rows(0)
 
                 dRow = Nothing
 
@@ -96,8 +96,8 @@ Public Class ReferenceItem
 
         End If
 
-        dsRnd.Dispose()
-        dsRnd = Nothing
+        dsItem.Dispose()
+        dsItem = Nothing
 
         Retrieve = bFound
 
