@@ -125,8 +125,8 @@ Public Class OfficeJobTests
     <Fact>
     Public Sub CalendarEntryAttendeesBecomeTheMinutesAttendees()
         Dim ids As Integer() = mDb.NewMinute("Quay Board")
-        Dim lowe As Integer = NewPerson("Pike", "pike@example.org")
-        Dim hart As Integer = NewPerson("Cole", "cole@example.org")
+        Dim pike As Integer = NewPerson("Pike", "pike@example.org")
+        Dim cole As Integer = NewPerson("Cole", "cole@example.org")
         Dim dunn As Integer = NewPerson("Dunn", "dunn@example.org")
         mDb.NewAttendee(ids(1), dunn, 1, 0)
         IO.File.WriteAllText(IO.Path.Combine(mOut, "calendar.txt"),
@@ -148,10 +148,10 @@ Public Class OfficeJobTests
                                         End Using
                                     End Sub)
         Assert.Equal({"Meeting attendance records have been updated with MS Outlook details." & vbNewLine & "Following attendees could not be matched with welleRio personnel - " & vbNewLine & "guest@example.org, ", "Meeting details have been saved."}, messages)
-        Assert.Equal({dunn.ToString, lowe.ToString, hart.ToString}, attendees)
+        Assert.Equal({dunn.ToString, pike.ToString, cole.ToString}, attendees)
         Assert.Equal(New DataGridCell(0, 1), cell)
         Dim stored As DataTable = mDb.Query("SELECT mtgAttendeeId FROM mtgMeetingAttendee WHERE mtgMeetingId = @p0 ORDER BY mtgAttendeeId", ids(1))
-        Assert.Equal({lowe.ToString, hart.ToString, dunn.ToString}, stored.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
+        Assert.Equal({pike.ToString, cole.ToString, dunn.ToString}, stored.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
     End Sub
 
     <Fact>
