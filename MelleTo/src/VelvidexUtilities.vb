@@ -45,7 +45,7 @@ Module VelvidexUtilities
             strProcessName = strProcessName & ".exe"
 
             strAppParameters = " /user=" & VelvidexUser.UserID
-            If CStr(strParameters) <> "" Then strAppParameters = strAppParameters & " /seq=" & strParameters
+            If strParameters <> "" Then strAppParameters = strAppParameters & " /seq=" & strParameters
 
             Try
                 Shell(strProcessName & strAppParameters, AppWinStyle.NormalFocus, False, -1)
@@ -822,7 +822,7 @@ ErrorHandler:
         If Not (lvwSelect Is Nothing) Then
 
             'Don't sort Actions list
-            If lvwSelect.Name.ToString = "lvwActionsList" Then
+            If lvwSelect.Name = "lvwActionsList" Then
                 Exit Sub
             End If
 
@@ -1650,7 +1650,7 @@ ErrorHandler:
 
         ' Remove is a Sub that throws when the delete fails.
         Try
-            objOrganisation.Remove(CInt(Val(intOrgId)), CInt(Val(VelvidexUser.UserID)))
+            objOrganisation.Remove(intOrgId, CInt(Val(VelvidexUser.UserID)))
             OrganisationDelete = True
         Catch
         End Try

@@ -821,7 +821,7 @@ LocalErr:
 		
 		
 		' Get the node ID details
-		strCurrentTagID = CStr(eventArgs.Node.Tag.ToString)
+		strCurrentTagID = eventArgs.Node.Tag.ToString
 		strCurrentSelectionType = VB.Left(strCurrentTagID, 2)
 		
 		' *****Is the user managing tasks
@@ -840,7 +840,7 @@ LocalErr:
 		
 		Dim strCurrentTagID As String
 		' Get the node ID details
-		strCurrentTagID = CStr(eventArgs.Node.Tag.ToString)
+		strCurrentTagID = eventArgs.Node.Tag.ToString
 		
 	End Sub
 	

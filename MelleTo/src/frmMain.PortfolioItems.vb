@@ -137,13 +137,8 @@ Partial Public Class frmMain
 	
 	Private Sub mnuMainAboutClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMainAbout.Click
 		Dim frmVelvidexAbout As New frmVelvidexAbout
-		Dim CurPos As Point
-		
-		CurPos = New Point()
-		CurPos = Windows.Forms.Cursor.Position
-		
 		With frmVelvidexAbout
-			.Location = CurPos
+			.Location = Windows.Forms.Cursor.Position
 		End With
 		
 		frmVelvidexAbout.ShowDialog()

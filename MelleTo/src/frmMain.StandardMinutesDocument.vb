@@ -96,9 +96,7 @@ Partial Public Class frmMain
         ' user never sees it being typed.
         TempApp = New Word.ApplicationClass
 
-        Dim docs As Word.Documents
-        docs = TempApp.Documents
-        doc = docs.Add()
+        doc = TempApp.Documents.Add()
         ' Margins are in points: 56 pt is 56/72 ≈ 0.78 inch. The bottom margin keeps Word's
         ' default.
         doc.PageSetup.LeftMargin = 56

@@ -732,13 +732,9 @@ ErrorHandler:
 
 	Private Sub mnuMainAuditClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMainAudit.Click
 		Dim frmAudit As frmVelvidexAuditTrail
-		Dim pointNew As Point
 
 		frmAudit = New frmVelvidexAuditTrail
-		pointNew = New Point
-		pointNew = System.Windows.Forms.Cursor.Position
-
-		frmAudit.Location = pointNew
+		frmAudit.Location = System.Windows.Forms.Cursor.Position
 
 		frmAudit.ShowDialog()
 		' A form shown with ShowDialog is not disposed when it closes, so it is disposed here.

@@ -336,7 +336,7 @@ Public Class frmWelleRioReports
                                 ' gives "1.5 hours", 20 minutes ".33 hours", 61 minutes "1.02
                                 ' hours", and exactly 60 minutes "1 hour". Zero minutes formats as
                                 ' an empty string and becomes "n/a" below.
-                                strLength = Format(CDec(decMinutes / 60), "#.##")
+                                strLength = Format(decMinutes / 60, "#.##")
                                 strLength = CType(IIf(strLength = "1", strLength & " hour", strLength & " hours"), String)
                             End If
                             If strLength = "" Then strLength = "n/a"
@@ -431,7 +431,7 @@ Public Class frmWelleRioReports
                                             ' cost of 30 for a 90-minute meeting adds 30 × 90 / 60
                                             ' = 45.00. An attendee with a zero cost, or a meeting
                                             ' of zero length, is still listed but adds nothing.
-                                            decTotalMeetingCost += CDec((decPersonnelCost * decMeetingCost) / 60)
+                                            decTotalMeetingCost += (decPersonnelCost * decMeetingCost) / 60
                                         End If
                                         drReportItem.Item("repAttendees") = strCostAttendees
                                         ' The total is shown after the currency symbol with group
@@ -515,7 +515,7 @@ Public Class frmWelleRioReports
                             If datStart <> Nothing And datEnd <> Nothing Then
                                 ' Same length rule as report 1, e.g. 45 minutes gives ".75 hours".
                                 decMinutes = CDec(DateDiff(DateInterval.Minute, datStart, datEnd))
-                                strLength = Format(CDec(decMinutes / 60), "#.##")
+                                strLength = Format(decMinutes / 60, "#.##")
                                 strLength = CType(IIf(strLength = "1", strLength & " hour", strLength & " hours"), String)
                             End If
                             If strLength = "" Then strLength = "n/a"
@@ -588,7 +588,7 @@ Public Class frmWelleRioReports
                                         decMeetingCost = CDec(Val(drReportItem.Item("repCostColumn2")))
                                         decTotalMeetingCost = CDec(Val(drReportItem.Item("repCostColumn3")))
                                         If decPersonnelCost <> 0 And decMeetingCost <> 0 Then
-                                            decTotalMeetingCost += CDec((decPersonnelCost * decMeetingCost) / 60)
+                                            decTotalMeetingCost += (decPersonnelCost * decMeetingCost) / 60
                                         End If
                                         drReportItem.Item("repAttendees") = strCostAttendees
                                         drReportItem.Item("repCostColumn1") = mstrCurrencySymbol & Format(decTotalMeetingCost, "#,##0.00")

@@ -199,7 +199,7 @@ L0:
             Exit Sub
         End If
 
-        lvwItem = CType(lvwScheduleSelect.SelectedItems.Item(0), ListViewItem)
+        lvwItem = lvwScheduleSelect.SelectedItems.Item(0)
         ' Val of the sentinel tag "NEW" is 0, so CurrentSequenceID 0 means the user chose to
         ' create a new sequence. A tag of "42" gives 42.
         mintCurrentSequenceID = CInt(Val(lvwItem.Tag))

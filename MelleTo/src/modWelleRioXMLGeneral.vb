@@ -23,8 +23,8 @@ Module modWelleRioXMLGeneral
         Dim strElementName As String
 
         Velvidex.mstrRegionalSetting = CultureInfo.CurrentCulture.ToString
-        Velvidex.mstrThousandSeparator = CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator.ToString
-        Velvidex.mstrDecimalSeparator = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator.ToString
+        Velvidex.mstrThousandSeparator = CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator
+        Velvidex.mstrDecimalSeparator = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
         Velvidex.mstrApplicationPath = Application.StartupPath & IO.Path.DirectorySeparatorChar
 
@@ -68,21 +68,21 @@ Module modWelleRioXMLGeneral
                         If strElementName = "DatabaseType" Then
                             ' Only "Access" sets the flag and nothing here clears it, so any other
                             ' value leaves it as it was.
-                            If xrTemp.Value.ToString = "Access" Then
+                            If xrTemp.Value = "Access" Then
                                 Velvidex.mbAccessDatabase = True
                             End If
                         End If
                         If strElementName = "DatabasePath" Then
-                            Velvidex.mstrDatabasePath = xrTemp.Value.ToString
+                            Velvidex.mstrDatabasePath = xrTemp.Value
                         End If
                         If strElementName = "DatabaseConnection" Then
-                            Velvidex.mstrConn = xrTemp.Value.ToString
+                            Velvidex.mstrConn = xrTemp.Value
                             ' The raw provider value is kept apart from the connection string,
                             ' which is extended below.
                             Velvidex.mstrDatabaseProvider = Velvidex.mstrConn
                         End If
                         If strElementName = "DatabaseSecurity" Then
-                            Velvidex.mstrDatabasePassword = xrTemp.Value.ToString
+                            Velvidex.mstrDatabasePassword = xrTemp.Value
                         End If
                     End If
 
