@@ -272,19 +272,19 @@ CheckUserExit:
 
                     If bDatabaseDetails Then
                         If strCurrentElement = "DatabaseType" Then
-                            If xmlConfig.Value.ToString = "Access" Then
+                            If xmlConfig.Value = "Access" Then
                                 mbAccessDatabase = True
                             End If
                         End If
                         If strCurrentElement = "DatabasePath" Then
-                            mstrDatabasePath = xmlConfig.Value.ToString
+                            mstrDatabasePath = xmlConfig.Value
                         End If
                         If strCurrentElement = "DatabaseConnection" Then
-                            mstrConn = xmlConfig.Value.ToString
+                            mstrConn = xmlConfig.Value
                             mstrDatabaseProvider = mstrConn
                         End If
                         If strCurrentElement = "DatabaseSecurity" Then
-                            strSecurity = xmlConfig.Value.ToString
+                            strSecurity = xmlConfig.Value
                         End If
                     End If
 

@@ -78,7 +78,7 @@ ErrorHandler:
         strActionType = "U"
 
 		datUpdatedModificationDate = Date.MinValue
-		datNewModificationDate = CDate(Date.Now)
+		datNewModificationDate = Date.Now
 		Update = False
 
         RetrieveCurrentServerDateTime()
@@ -158,7 +158,7 @@ ErrorHandler:
                     End If
 
                     If SETTINGS.IsAccessDb Then
-                        If CStr(objDocument.DocumentPath) = "" Then
+                        If objDocument.DocumentPath = "" Then
                             objDocument.DocumentPath = Space(1)
                         End If
                     End If

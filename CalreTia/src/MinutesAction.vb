@@ -65,8 +65,8 @@ Public Class ActionComparer
 
 			' With equal prefixes, the trailing numbers decide the order. Leading zeros are
 			' ignored, so "A/07" and "A/7" compare as equal.
-			intValue1 = CInt(Convert.ToInt32(strArray((strArray.Length - 1))))
-			intValue2 = CInt(Convert.ToInt32(strArray2((strArray2.Length - 1))))
+			intValue1 = Convert.ToInt32(strArray((strArray.Length - 1)))
+			intValue2 = Convert.ToInt32(strArray2((strArray2.Length - 1)))
 			If intValue1 < intValue2 Then
 				Return -1
 			ElseIf intValue1 = intValue2 Then

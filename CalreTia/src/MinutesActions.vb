@@ -96,8 +96,7 @@ Public Class MinutesActions
         Next
 
         ' The final order comes from ActionComparer, not from the SQL ORDER BY.
-        Dim objCOMP As ActionComparer = New ActionComparer()
-        System.Array.Sort(arrActions, objCOMP)
+        System.Array.Sort(arrActions, New ActionComparer())
 
 
         ' A Collection cannot be sorted in place, so it is rebuilt from the sorted array with the

@@ -132,7 +132,7 @@ Public Class Organisation
                     mintOrgParentOrgID = IIf(IsNumeric(.Item("orgParentOrgID").ToString), .Item("orgParentOrgID").ToString, 0)
                     ' Only a stored value exactly equal to 1 reads as True; every other value
                     ' reads as False.
-                    mbOrganisationDisabled = IIf(.Item("orgDisabled".ToString()) = 1, True, False)
+                    mbOrganisationDisabled = IIf(.Item("orgDisabled") = 1, True, False)
                     mstrOrganisationNotes = .Item("orgOrganisationNotes").ToString
                     ' A null or unparsable date gives Nothing, which for a Date field is Date's
                     ' default value rather than an empty value.

@@ -940,7 +940,7 @@ PROC_ERR:
         strActionType = IIf(bNewItem, "A", "U")
 
         'update audit trail
-        UpdateAuditTrail("PRJ", intRefNumber, 0, 0, "prjProject", strActionType, strOption, SETTINGS.ServerDateTime, CInt(mintProjectModifiedBy))
+        UpdateAuditTrail("PRJ", intRefNumber, 0, 0, "prjProject", strActionType, strOption, SETTINGS.ServerDateTime, mintProjectModifiedBy)
 
         Exit Function
 

@@ -285,19 +285,19 @@ Module modWelleRioLogin
 						If bDatabaseParams Then
 							Select Case strElementName
 								Case "DatabaseType"
-									If .Value.ToString = "Access" Then
+									If .Value = "Access" Then
 										mbAccessDatabase = True
 									End If
 
 								Case "DatabasePath"
-									mstrDatabasePath = .Value.ToString
+									mstrDatabasePath = .Value
 
 								Case "DatabaseConnection"
-									mstrConn = .Value.ToString
+									mstrConn = .Value
 									mstrDatabaseProvider = mstrConn ' Most of these will be 'SQLOLEDB and gets over the limit on char length in String mstrDatabaseProvider
 
 								Case "DatabaseSecurity"
-									mstrDatabasePassword = .Value.ToString
+									mstrDatabasePassword = .Value
 
 
 							End Select
