@@ -374,8 +374,8 @@ RetrieveError:
             If dsSequence.Tables(0).Rows.Count > 0 Then
                 dRow = dsSequence.Tables(0).Rows(0)
 
-                ' For a new row, or when the stored date is null, datStoredModifiedDate stays Nothing and the
-                ' check below passes.
+                ' For a new row, or when the stored date is null, datStoredModifiedDate stays Nothing
+                ' and the check below passes.
                 If IsDate(dRow("mtgMeetingModifiedDate")) Then datStoredModifiedDate = dRow("mtgMeetingModifiedDate")
 
                 ' Refuses when the stored modified date is later than the load time. Example:

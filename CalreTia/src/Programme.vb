@@ -527,7 +527,7 @@ Public Class Programme
                     mintProgTechnicalFactor = IIf(IsNumeric(.Item("prgProgTechnicalFactor").ToString), .Item("prgProgTechnicalFactor").ToString, 0)
                     mintProgImportanceFactor = IIf(IsNumeric(.Item("prgProgImportanceFactor").ToString), .Item("prgProgImportanceFactor").ToString, 0)
                     mintProgRiskFactor = IIf(IsNumeric(.Item("prgProgRiskFactor").ToString), .Item("prgProgRiskFactor").ToString, 0)
-                    ' The clock was read at the start of Retrieve, before the select ran. If another user saves
+                    ' The clock was read above, before the select ran. If another user saves
                     ' between the clock read and the select, the next Update sees a conflict and
                     ' is refused. That user's change is never silently overwritten.
                     mdatRecordRetrievedDate = SETTINGS.ServerDateTime
@@ -577,7 +577,7 @@ ErrorHandler:
 
         'initialies return value to false
         Update = False
-        ' Refreshes server time so the prgProgModifiedDate stamp and the audit entry share the current
+        ' Refreshes server time so the row stamp and the audit entry share the current
         ' server time.
         RetrieveCurrentServerDateTime()
 
@@ -641,7 +641,7 @@ ErrorHandler:
                     End If
 
                     ' Stop if another save has stamped the row after this object was loaded. Both
-                    ' times come from the server clock (in Retrieve and in Update), so clients with different
+                    ' times come from the server clock, so clients with different
                     ' local clocks still compare correctly. A record that was never retrieved has
                     ' a RecordRetrievedDate of Date.MinValue, so any stored modified date counts
                     ' as later and the save is refused. Retrieve must therefore run before Update
