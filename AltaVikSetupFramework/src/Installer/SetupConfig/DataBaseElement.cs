@@ -172,7 +172,7 @@ namespace AltaVik.SetupFramework.Installer.SetupConfig
                     dbname, Server);
 			else
 				return string.Format(@"Password='{0}';Persist Security Info=True;User ID={1};"+
-					"Initial Catalog={2};Data Source={3}",("" + Password).Replace("'", "''"),User,dbname,Server);
+					"Initial Catalog={2};Data Source={3}",(Password ?? "").Replace("'", "''"),User,dbname,Server);
 		}
 
 		/// <summary>
