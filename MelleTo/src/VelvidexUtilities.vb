@@ -49,6 +49,7 @@ Module VelvidexUtilities
 
             Try
                 Shell(strProcessName & strAppParameters, AppWinStyle.NormalFocus, False, -1)
+                LaunchWelleRioApplication = True
             Catch
                 MsgBox("Minutes and Actions application incorrectly configured.", MsgBoxStyle.Critical, "WelleRio")
             End Try
@@ -211,7 +212,7 @@ ErrorHandler:
         If strTableName = "mntRAGStatus" Or strTableName = "mntHMLFactor" Or strTableName = "mntRiskStatus" Or strTableName = "mntIssueStatus" Or strTableName = "mntActionStatus" Or strTableName = "mntInvolvement" Or strTableName = "mntContactType" Or strTableName = "mntExpectedPossible" Or strTableName = "mntWeekDays" Or strTableName = "mntFrequency" Or strTableName = "mntDays" Or strTableName = "mntMinutesStatus" Then
             PopulateStandardCombo(cboReference, strTableName, bDisplayId)
         Else
-            PopulateGeneralReferenceCombo(cboReference, strTableName, bDisplayId)
+            If Not PopulateGeneralReferenceCombo(cboReference, strTableName, bDisplayId) Then Return False
         End If
 
         Return True
@@ -495,7 +496,7 @@ ErrorHandler:
         Return True
 
 ErrorHandler:
-
+        ExceptionHandler()
         Return False
     End Function
 
@@ -606,7 +607,7 @@ ErrorHandler:
         dtaReferenceData = dsReferenceData.Tables(strTableName)
         If dtaReferenceData Is Nothing Then
             strResult = strItem
-            Return Nothing
+            Return strResult
         End If
 
         'Get the data item
@@ -925,7 +926,7 @@ ErrorHandler:
 
         'Process current node 
         For Each tnTree In tnParentNode.Nodes
-            FindTreeNode(tvwSelected, tnTree, strNodeID, bNodeFound)
+            SelectFormFindTreeNode(tvwSelected, tnTree, strNodeID, bNodeFound)
 
             If tnTree.Tag = strNodeID Then
                 bNodeFound = True
@@ -960,7 +961,7 @@ ErrorHandler:
 
         Dim strTypeCode As String
         nodSelect = tvwSelected.SelectedNode
-        If Not IsNothing(nodSelect) Then
+        If bFlag AndAlso Not IsNothing(nodSelect) Then
 
             'Add tree node
             nodAdd = nodSelect.Nodes.Add(strNodeText)
@@ -1035,10 +1036,18 @@ ErrorHandler:
             'Whilst node is selected it is deleted in current parent folder
             FindTreeNode(tvwSelected, tnRootNode, strNodeTag, bFlag)
             ndSelect = tvwSelected.SelectedNode
-            If Not IsNothing(ndSelect) Then
+            If bFlag AndAlso Not IsNothing(ndSelect) Then
 
                 'Cloned Node
                 ndAdd = ndSelect.Clone()
+
+                'New parent must exist before the original is removed
+                bFlag = False
+                FindTreeNode(tvwSelected, tnRootNode, strNewParentNode, bFlag)
+                If Not bFlag Then
+                    mbTreeviewCancelSelect = False
+                    Exit Function
+                End If
 
                 'Original removed
                 ndSelect.Remove()
@@ -1640,7 +1649,7 @@ ErrorHandler:
         Exit Function
 
 ErrorHandler:
-        GetDatabaseField = False
+        GetDatabaseField = ""
         ExceptionHandler()
     End Function
     Public Function OrganisationDelete(ByVal intOrgId As Integer) As Boolean
@@ -1855,7 +1864,7 @@ ErrorHandler:
         Exit Function
 
 ErrorHandler:
-        GetProjectName = False
+        GetProjectName = ""
         ExceptionHandler()
         Exit Function
 
@@ -2091,6 +2100,7 @@ ErrorHandler:
         End If
         If mstrThousandSeparator = "." And mstrDecimalSeparator <> "." Then
             strInput = Replace(strInput, ".", "")
+            strInput = Replace(strInput, mstrDecimalSeparator, ".")
         End If
 
         For lngCount = 1 To Len(strInput)
@@ -2110,7 +2120,7 @@ ErrorHandler:
         If strResult = "" Then
             ConvertTextToDecimal = 0
         Else
-            ConvertTextToDecimal = CDec(strResult)
+            ConvertTextToDecimal = Decimal.Parse(strResult, Globalization.CultureInfo.InvariantCulture)
         End If
 
     End Function
