@@ -197,7 +197,7 @@ ErrorHandler:
         objDataRow(6) = cboMinutesAttendees.SelectedValue
         dtgMeetingAttendees.DataSource = Nothing
         objDataTable.Rows.Add(objDataRow)
-        intRow = objDataTable.Rows.Count
+        intRow = objDataTable.Rows.Count - 1
         dtgMeetingAttendees.DataSource = objDataTable
         '
         objDataCell = dtgMeetingAttendees.CurrentCell
@@ -232,8 +232,8 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         '
         dtgMeetingAttendees.Focus()
-        ' The grid's current row index is used as a position in the DataTable, so grid rows must
-        ' appear in table order.
+        ' The grid's current row index is used as a position in the table's default view, which
+        ' follows the grid's sort order.
         intRow = dtgMeetingAttendees.CurrentRowIndex
         '
         dgCurrentDataCell = dtgMeetingAttendees.CurrentCell
@@ -245,7 +245,7 @@ ErrorHandler:
         '
         If Not dtAttendees Is Nothing Then
             'Delete selected attendee from list
-            objDataRow = dtAttendees.Rows(intRow)
+            objDataRow = dtAttendees.DefaultView(intRow).Row
             ' Removing the row from the bound table removes it from the grid. The cost is then
             ' recalculated without this attendee.
             dtgMeetingAttendees.DataSource = Nothing
@@ -575,7 +575,7 @@ ErrorHandler:
         'Exit if cancelling save
         If CheckDetailSave() = False Then Exit Sub
         '
-        Call SequenceSearch(False)
+        Call SequenceSearch(True)
         '
     End Sub
 
@@ -767,6 +767,7 @@ ErrorHandler:
         '
 ErrorHandler:
         '
+        ExceptionHandler()
         Exit Sub
         '
     End Sub

@@ -201,6 +201,29 @@ Public Class MeetingJobTests
     End Sub
 
     <Fact>
+    Public Sub AttendeeRemovedFromTheGridSortedByAHeaderIsTheOneSelected()
+        Dim ids As Integer() = mDb.NewMinute("Sluice Board")
+        Dim people As Integer() = {NewPerson("Abbott", 40D), NewPerson("Byrne", 30D)}
+        For Each id As Integer In people
+            mDb.NewAttendee(ids(1), id, 0, 0)
+        Next
+        Dim messages = Answerer.Run(Sub()
+                                        Using frm As frmMain = mDb.StartMain()
+                                            OpenMinute(frm, ids(0))
+                                            Dim attendees As DataTable = frm.dtgMeetingAttendees.DataSource
+                                            ' What a click on the name column's header does twice: Byrne now shows first.
+                                            attendees.DefaultView.Sort = attendees.Columns(0).ColumnName & " DESC"
+                                            frm.dtgMeetingAttendees.CurrentCell = New DataGridCell(0, 0)
+                                            frm.btnMinutesAttendeesRemove.PerformClick()
+                                            frm.btnSave.Focus()
+                                            frm.btnSave.PerformClick()
+                                        End Using
+                                    End Sub)
+        Assert.Equal({"Meeting details have been saved."}, messages)
+        Assert.Equal({people(0)}, mDb.Query("SELECT mtgAttendeeId FROM mtgMeetingAttendee WHERE mtgMeetingId = @p0", ids(1)).Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
+    End Sub
+
+    <Fact>
     Public Sub AttendeeAlreadyListedIsRefused()
         Dim ids As Integer() = mDb.NewMinute("Dock Board")
         Dim person As Integer = NewPerson("Hale", 50D)
