@@ -533,9 +533,8 @@ ErrorHandler:
             End If
         End If
 
-        ' The flag is cleared on every path that reaches here, including when nothing was saved or
-        ' the update failed.
-        mbMinutesModified = False
+        ' The flag is cleared only when the save succeeded, so unsaved edits stay flagged.
+        If SaveMinutes Then mbMinutesModified = False
         Exit Function
 
 SaveMinuteErr:
