@@ -79,8 +79,10 @@ Partial Public Class frmMain
 
         Exit Sub
 
-' Errors end the handler with no message, leaving the fields as far as they were filled.
+' Errors are reported and the edit fields cleared, so no partly loaded values remain.
 lvwDocumentsClick_Error:
+        Call ExceptionHandler()
+        Call Me.ClearDocumentsFields()
 
     End Sub
 
