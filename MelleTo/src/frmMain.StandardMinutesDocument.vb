@@ -775,8 +775,14 @@ Partial Public Class frmMain
 
 ErrorHandler:
         MsgBox("An error has occurred creating the set of minutes document.", MsgBoxStyle.Critical, "WelleRio")
-        ' An error before the window is made visible leaves the Word instance running and hidden.
-        ' Releasing these references does not close it.
+        ' An error before the window is made visible would leave the Word instance running and
+        ' hidden, so it is closed here without saving. Releasing the references alone does not
+        ' close it.
+        On Error GoTo -1
+        On Error Resume Next
+        If Not TempApp Is Nothing AndAlso Not TempApp.Visible Then
+            TempApp.Quit(Word.WdSaveOptions.wdDoNotSaveChanges)
+        End If
         doc = Nothing
         TempApp = Nothing
     End Sub

@@ -35,6 +35,7 @@ namespace Microsoft.Office.Interop.Word
     public enum WdToggleVariant { wdFalse = 0, wdTrue = -1 }
     public enum WdUnderline { wdUnderlineNone = 0, wdUnderlineSingle = 1 }
     public enum WdOrientation { wdOrientPortrait = 0, wdOrientLandscape = 1 }
+    public enum WdSaveOptions { wdDoNotSaveChanges = 0 }
 
     /// <summary>Word itself. Both New Application() and New ApplicationClass() start an instance.</summary>
     public class Application
@@ -70,6 +71,13 @@ namespace Microsoft.Office.Interop.Word
                 _visible = value;
                 if (value) foreach (Document d in Documents.All) d.WriteOut();
             }
+        }
+
+        /// <summary>Ends the instance: its documents are closed unwritten, whatever SaveChanges says.</summary>
+        public void Quit(object SaveChanges = null)
+        {
+            Documents.All.Clear();
+            Documents.Active = null;
         }
     }
 
