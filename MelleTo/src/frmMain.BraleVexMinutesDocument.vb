@@ -563,9 +563,14 @@ Partial Public Class frmMain
         Exit Sub
 
 ErrProc:
-        ' Any error in the steps above ends here, including errors raised by Word. The document
-        ' built so far stays in the Word instance that was started.
+        ' Any error in the steps above ends here, including errors raised by Word. If Word was
+        ' started but not yet shown, it is closed without saving the document built so far.
         MsgBox("An error has occurred creating the set of minutes document.", MsgBoxStyle.Critical, "WelleRio")
+        If objWordApp IsNot Nothing Then
+            If Not objWordApp.Visible Then
+                objWordApp.Quit(Word.WdSaveOptions.wdDoNotSaveChanges)
+            End If
+        End If
         objWorddocument = Nothing
         objWordApp = Nothing
         Exit Sub
