@@ -225,6 +225,7 @@ Partial Public Class frmMain
 		Dim strCurrentNodeText As String
 		
 		nodCurrentTreeNode = tvwMainLeft.SelectedNode
+		If nodCurrentTreeNode Is Nothing Then Exit Function
 		strCurrentFullTag = nodCurrentTreeNode.Tag
 		strCurrentNodeText = nodCurrentTreeNode.Text
 		
@@ -317,6 +318,7 @@ Partial Public Class frmMain
 		
 		nodCurrentTreeNode = tvwMainLeft.SelectedNode
 		
+		If nodCurrentTreeNode Is Nothing Then Exit Function
 		strCurrentNodeText = nodCurrentTreeNode.Text
 		strCurrentFullTag = nodCurrentTreeNode.Tag
 		strCurrentItemType = Strings.Left(strCurrentFullTag, 2)
@@ -470,7 +472,7 @@ Partial Public Class frmMain
 	
 	Public Function SaveItem(Optional ByVal bDisplayOK As Boolean = True) As Boolean
 		' Sets the fields and object and saves them to the database
-		Dim bAllOK As Boolean
+		Dim bAllOK As Boolean = True
 		
 		' Checks run when something is modified or when the caller asks for a save with
 		' confirmation.
@@ -496,7 +498,7 @@ Partial Public Class frmMain
 			' The "NEW" tag marks an unsaved new minute; otherwise a list item must be selected.
 			If mbMinutesModified = True AndAlso (txtMeetingCode.Tag = "NEW" Or lvwMinutesList.SelectedItems.Count > 0) Then
 				' Minute has been modified and is new or selected
-				bAllOK = UpdateCurrentMinute()
+				bAllOK = UpdateCurrentMinute() AndAlso bAllOK
 			End If
 			
 			If bDisplayOK And bAllOK Then
@@ -506,9 +508,10 @@ Partial Public Class frmMain
 			End If
 		End If
 		
-		' The flags are cleared on every path that reaches here, even when nothing needed saving.
-		' The validation exits above leave them set and return False by default. Otherwise the
-		' function returns True whatever bAllOK holds.
+		' The flags are cleared when the saves succeeded or nothing needed saving. The validation
+		' exits above and a failed save leave them set and return False.
+		If Not bAllOK Then Return False
+		
 		mbSequenceModified = False
 		mbMinutesModified = False
 		mbActionsModified = False
@@ -587,7 +590,7 @@ ErrorCatch:
 		Call ExceptionHandler()
 		Call ClearControl()
 		Search = False
-		If Not frmWelleRioSelect Is Nothing Then frmWelleRioSelect = Nothing
+		If Not frmWelleRioSelect Is Nothing Then frmWelleRioSelect.Dispose() : frmWelleRioSelect = Nothing
 		
 	End Function
 	
@@ -690,8 +693,11 @@ ErrorCatch:
 		
 		Exit Function
 		
-' Errors return False with no message.
+' Errors are reported, the controls cleared and False returned.
 OnError: 
+		Call ExceptionHandler()
+		Call ClearControl()
+		System.Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
 		
 	End Function
 	
