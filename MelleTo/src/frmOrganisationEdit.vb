@@ -81,7 +81,7 @@ Public Class frmOrganisationEdit
 
         'Validate data if required and save if necessary
         'Make sure that a new organisation Name has been entered
-        If txtDescriptive.Text = "" Then
+        If Trim(txtDescriptive.Text) = "" Then
             MsgBox("A name for the organisation must be entered. ", MsgBoxStyle.Exclamation, "WelleRio")
             txtDescriptive.Focus()
             Exit Sub
@@ -91,8 +91,9 @@ Public Class frmOrganisationEdit
         ' stays False.
         If mstrOrganisation <> Trim(txtDescriptive.Text) Then
             mstrOrganisation = Trim(txtDescriptive.Text)
-            UpdateOrganisationEdit()
-            mbItemChanged = True
+            If UpdateOrganisationEdit() Then
+                mbItemChanged = True
+            End If
         End If
 
         Me.Close()
