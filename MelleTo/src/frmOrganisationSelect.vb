@@ -91,6 +91,7 @@ Public Class frmOrganisationSelect
         Dim iItem As Integer = 0
 
         nActiveNode = tvwOrganisation.SelectedNode
+        If nActiveNode Is Nothing Then Exit Sub
 
         'update the label with the correct description
         mstrOrganisationName = nActiveNode.Text
@@ -122,6 +123,8 @@ Public Class frmOrganisationSelect
                 tvwOrganisation.SelectedNode = tnRoot
             End If
         End If
+
+        MyBase.OnLoad(e)
 
     End Sub
 
