@@ -181,13 +181,13 @@ LeaveFunction:
 
         odtPersonnel = dsReference.Tables("mntPersonnel")
         ' Cached rows are cleared and rebuilt from every mntPersonnel row, not just the edited
-        ' one.
-        odtPersonnel.Rows.Clear()
+        ' one, and only once the query has read them.
         ' Put the current data into the datatable
         strSQL = "SELECT * FROM mntPersonnel"
         odtPersonnelRefresh = Nothing
         odtPersonnelRefresh = New DataTable
-        Call VelvidexUtilities.GetDataTableGeneral(odtPersonnelRefresh, strSQL)
+        If Not VelvidexUtilities.GetDataTableGeneral(odtPersonnelRefresh, strSQL) Then Return False
+        odtPersonnel.Rows.Clear()
 
         For Each odRowRefresh In odtPersonnelRefresh.Rows
             odRow = odtPersonnel.NewRow
