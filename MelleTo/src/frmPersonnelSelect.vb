@@ -168,6 +168,7 @@ Public Class frmPersonnelSelect
         ' name, 1 department, 2 organisation, 3 Int/Ext, 4 office, 5 mobile, 6 email, 7 fax, 8
         ' home, 9 address. Reordering columns means changing every index here, in the double-click
         ' handler and in PersonnelEdit.
+        mstrPersonnelDept = lvwSelectItem.SubItems(1).Text
         mstrPersonnelTelOffice = lvwSelectItem.SubItems(4).Text
         mstrPersonnelMobile = lvwSelectItem.SubItems(5).Text
         mstrPersonnelEmail = lvwSelectItem.SubItems(6).Text
@@ -251,6 +252,7 @@ Public Class frmPersonnelSelect
 			lvwSelectItem = lvwPersonnelSelect.SelectedItems.Item(0)
             mstrPersonnelName = lvwSelectItem.Text
             mintPersonnelId = CInt(IIf(IsNumeric(lvwSelectItem.Tag), lvwSelectItem.Tag, 0))
+            mstrPersonnelDept = lvwSelectItem.SubItems(1).Text
             mstrPersonnelTelOffice = lvwSelectItem.SubItems(4).Text
             mstrPersonnelMobile = lvwSelectItem.SubItems(5).Text
             mstrPersonnelEmail = lvwSelectItem.SubItems(6).Text
