@@ -97,7 +97,7 @@ Public Class frmProgNew
             Exit Sub
         End If
 
-        SaveNewProgramme()
+        If Not SaveNewProgramme() Then Exit Sub
         Me.Close()
     End Sub
 
@@ -177,6 +177,7 @@ Public Class frmProgNew
         mstrProgrammeCode = txtProgCode.Text
 
         NewProgramme = True
+        SaveNewProgramme = True
         clsProgramme = Nothing
 
         System.Windows.Forms.Cursor.Current = Cursors.Default
@@ -243,6 +244,7 @@ ErrorTrap:
             txtParentID.Text = CStr(objOrgSelect.OrganisationId)
             txtParentName.Text = objOrgSelect.OrganisationName
         End If
+        objOrgSelect.Dispose()
         objOrgSelect = Nothing
 
         Exit Function
