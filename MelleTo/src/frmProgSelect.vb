@@ -147,6 +147,8 @@ Public Class frmProgSelect
 
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
 
+        MyBase.OnLoad(e)
+
         Dim itm As ListViewItem
         Dim intCount As Integer = 0
 
