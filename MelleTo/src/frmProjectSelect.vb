@@ -307,6 +307,8 @@ ErrLabel:
         Dim lvwItem As ListViewItem
         Dim intLoop As Integer = 0
 
+        MyBase.OnLoad(e)
+
         If mintDefaultId <> 0 And lvwProjectSelect.Items.Count > 0 Then
             For Each lvwItem In lvwProjectSelect.Items
                 If lvwItem.Tag = mintDefaultId Then
