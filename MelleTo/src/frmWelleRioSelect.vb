@@ -342,6 +342,7 @@ L0:
         End If
 
 
+        fra.Dispose()
         fra = Nothing
 
         Exit Sub
@@ -382,6 +383,7 @@ L0:
         End If
 
 
+        fra.Dispose()
         fra = Nothing
 
         Exit Sub
@@ -425,6 +427,7 @@ L0:
         End If
 
 
+        fra.Dispose()
         fra = Nothing
 
         Exit Sub
