@@ -44,6 +44,7 @@ Module modWelleRioXMLGeneral
         xrTemp.WhitespaceHandling = WhitespaceHandling.None
 
 
+        Try
         Do While xrTemp.Read
             'Read the XMLfile, and do something according to the items that are being read.
             Select Case xrTemp.NodeType
@@ -96,6 +97,11 @@ Module modWelleRioXMLGeneral
                     End Select
             End Select
         Loop
+        Catch
+            xrTemp.Close()
+            MsgBox("Could not load the welleRio configuration file." & vbNewLine & "Unable to proceed with the application.", Constants.vbOKOnly Or Constants.vbExclamation, "WelleRio")
+            Exit Function
+        End Try
 
         If Not xrTemp Is Nothing Then
             xrTemp.Close()
@@ -119,8 +125,8 @@ Module modWelleRioXMLGeneral
             ' An empty stored password adds no password clause; otherwise the stored value is
             ' passed through GetDatabasePassword before use.
             If Velvidex.mstrDatabasePassword <> "" Then
-                Velvidex.mstrDatabasePassword = GetDatabasePassword(Velvidex.mstrDatabasePassword)
-                Velvidex.mstrConn &= "Persist Security Info=False;Jet OLEDB:Database Password=" & Velvidex.mstrDatabasePassword & ";"
+                Dim strDatabasePassword As String = GetDatabasePassword(Velvidex.mstrDatabasePassword)
+                Velvidex.mstrConn &= "Persist Security Info=False;Jet OLEDB:Database Password=" & strDatabasePassword & ";"
             End If
         End If
 
