@@ -326,7 +326,7 @@ LocalError:
             End If
         End If
 
-        Exit Function
+        Return True
 
 LocalError:
         ' On any error the local clock is kept as the server time.
@@ -500,6 +500,7 @@ LocalError:
         'Tidy up
         cboPersonnel.SelectedIndex = 0
         dsPers = Nothing
+        blnSuccess = True
         Return blnSuccess
 LocalError:
         ExceptionHandler()
@@ -813,9 +814,9 @@ LocalError:
                  strTableName = "mntContactType" Or _
                  strTableName = "mntExpectedPossible" Or strTableName = "mntWeekDays" Or _
                  strTableName = "mntFrequency" Or strTableName = "mntDays" Or strTableName = "mntMinutesStatus" Then
-            PopulateStandardCombo(cboReference, strTableName, bDisplayId)
+            Return PopulateStandardCombo(cboReference, strTableName, bDisplayId)
         Else
-            PopulateGeneralReferenceCombo(cboReference, strTableName, bDisplayId)
+            Return PopulateGeneralReferenceCombo(cboReference, strTableName, bDisplayId)
         End If
         Return True
 
