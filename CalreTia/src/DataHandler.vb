@@ -83,7 +83,7 @@ ErrorHandler:
 		Return strSQL
 
 ExceptionHandler:
-		GetDatabaseField = False
+		GetDatabaseField = ""
 		ExceptionHandler()
 	End Function
 
@@ -160,6 +160,7 @@ ErrorHandler:
 	Public Function UpdateDatabaseField(ByVal strTableName As String, ByVal strFieldName As String, ByVal strPrimaryKey As String, ByVal strValue As String) As Boolean
 		Dim strSQL_W As String
 		Dim strActionText As String
+		Dim objOpenConn As IDbConnection = Nothing
 
 		On Error GoTo ErrorHandler
 		UpdateDatabaseField = False
@@ -175,6 +176,7 @@ ErrorHandler:
 		If SETTINGS.IsAccessDb Then
 			Dim objConn As New OleDb.OleDbConnection(SETTINGS.DbConnStr)
 			objConn.Open()
+			objOpenConn = objConn
 
 			Dim objCmd As New OleDb.OleDbCommand(strSQL_W, objConn)
 			objCmd.Parameters.AddWithValue("@Value", If(strValue, ""))
@@ -183,6 +185,7 @@ ErrorHandler:
 		Else
 			Dim objConn As New SqlClient.SqlConnection(SETTINGS.DbConnStr)
 			objConn.Open()
+			objOpenConn = objConn
 
 			Dim objCmd As New SqlClient.SqlCommand(strSQL_W, objConn)
 			objCmd.Parameters.AddWithValue("@Value", If(strValue, ""))
@@ -198,6 +201,7 @@ ErrorHandler:
 
 ErrorHandler:
 		UpdateDatabaseField = False
+		If objOpenConn IsNot Nothing Then objOpenConn.Close()
 		ExceptionHandler()
 	End Function
 	''' <summary>
@@ -208,10 +212,12 @@ ErrorHandler:
 		On Error GoTo ErrorHandler
 
 		ExecuteSqlScript = False
+		Dim objOpenConn As IDbConnection = Nothing
 
 		If SETTINGS.IsAccessDb Then
 			Dim objConn As New OleDb.OleDbConnection(SETTINGS.DbConnStr)
 			objConn.Open()
+			objOpenConn = objConn
 
 			Dim objCmd As New OleDb.OleDbCommand(strSQL, objConn)
 			objCmd.ExecuteNonQuery()
@@ -219,6 +225,7 @@ ErrorHandler:
 		Else
 			Dim objConn As New SqlClient.SqlConnection(SETTINGS.DbConnStr)
 			objConn.Open()
+			objOpenConn = objConn
 
 			Dim objCmd As New SqlClient.SqlCommand(strSQL, objConn)
 			objCmd.ExecuteNonQuery()
@@ -229,6 +236,7 @@ ErrorHandler:
 
 ErrorHandler:
 		ExecuteSqlScript = False
+		If objOpenConn IsNot Nothing Then objOpenConn.Close()
 		ExceptionHandler()
 	End Function
 
