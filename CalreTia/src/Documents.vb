@@ -144,6 +144,7 @@ ErrorHandler:
                 End If
 
                 If blnUpdate Then
+                    datUpdatedModificationDate = Date.MinValue
                     If IsDate(dRow.Item("mtgDocumentModifiedDate")) Then
                         datUpdatedModificationDate = dRow.Item("mtgDocumentModifiedDate")
                     End If
@@ -197,6 +198,9 @@ ErrorHandler:
                     objAccessDA.Update(mDS)
                 Catch ex As Exception
                     MessageBox.Show(ex.Message)
+                    objAccessConn.Close()
+                    objAccessDA.Dispose()
+                    Exit Function
                 End Try
                 objAccessConn.Close()
                 objAccessDA.Dispose()
