@@ -431,6 +431,8 @@ RetrieveError:
                 SQLdaTmp = Nothing
             End If
 
+            If dsSequence.Tables(0).Rows.Count > 0 Then mdatRecordRetrievedDate = datAuditDate
+
             If bNewItem Then
                 ' Adopts the key of the inserted row so that the audit entry and later child saves
                 ' use it.
