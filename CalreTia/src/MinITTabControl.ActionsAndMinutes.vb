@@ -399,7 +399,7 @@ ErrorHandler:
         ' Both a description and a code are required before anything is saved.
         If ActionDescription.Text = "" Then
             MsgBox("Please enter details for the action.", MsgBoxStyle.Information, SETTINGS.MsgCaption)
-            ActionDetails.Focus()
+            ActionDescription.Focus()
             Exit Sub
         End If
 
@@ -752,8 +752,9 @@ ErrorHandler:
 
         Exit Sub
 
-' Errors end the handler silently, and the controls may be left partly filled.
+' Errors are reported to the user, and the controls may be left partly filled.
 ErrorHandler:
+        Call ExceptionHandler()
 
     End Sub
 
