@@ -431,6 +431,7 @@ CatchAllErrors:
         If mnuResponse = MsgBoxResult.Yes Then
 
             'Get selected item
+            If DocumentsList.SelectedItems.Count = 0 Then Exit Sub
             objItem = DocumentsList.SelectedItems(0)
             If Not objItem Is Nothing Then
                 intItemCount = objItem.Index
