@@ -706,11 +706,12 @@ Partial Public Class MinITTabControl
 
 Exit_Point:
         Exit Sub
-' The handler shows a message, drops the references and restores the cursor. It does not close
-' Word or any partly built document.
+' The handler shows a message, quits the Word instance started here without saving the partly
+' built document, drops the references and restores the cursor.
 ErrHandler:
         MsgBox("An error has occurred creating the set of minutes document.", MsgBoxStyle.Critical, welleRioDataDefinitions.SETTINGS.MsgCaption)
         objWordDoc = Nothing
+        If Not objWordApp Is Nothing Then objWordApp.Quit(Microsoft.Office.Interop.Word.WdSaveOptions.wdDoNotSaveChanges)
         objWordApp = Nothing
         Cursor.Current = Cursors.Default 'Arrow
         GoTo Exit_Point
