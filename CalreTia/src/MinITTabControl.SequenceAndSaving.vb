@@ -374,8 +374,11 @@ ErrHandler:
                 Case "PRG"
                     strBaseNodeKey = "PG"
 
-                Case "PRJ", "INI"
+                Case "PRJ"
                     strBaseNodeKey = "PJ"
+
+                Case "INI"
+                    strBaseNodeKey = "PI"
 
                 Case "ORG"
                     strBaseNodeKey = "OR"
