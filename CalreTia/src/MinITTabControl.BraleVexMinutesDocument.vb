@@ -564,6 +564,7 @@ DocError:
         ' Do anything needed to recover from this error.
         MsgBox("An error has occurred creating the set of minutes document.", MsgBoxStyle.Critical, welleRioDataDefinitions.SETTINGS.MsgCaption)
         WordDoc = Nothing
+        If Not WordApp Is Nothing Then WordApp.Quit(Word.WdSaveOptions.wdDoNotSaveChanges)
         WordApp = Nothing
         Cursor.Current = Cursors.Default
 
