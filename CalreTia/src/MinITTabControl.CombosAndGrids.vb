@@ -114,8 +114,10 @@ ErrHandler:
       Select Case liResponse
         Case MsgBoxResult.Yes
           SaveItem()
+          If mbMinutesModified Or mbSequenceModified Or mbActionsModified Then Check = False
         Case MsgBoxResult.Cancel
-          ' Only Cancel returns False. Any other answer lets Reset run and the caller continue.
+          ' Cancel, or a save that stopped with changes pending, returns False. Any other answer
+          ' lets Reset run and the caller continue.
           Check = False
       End Select
     End If
