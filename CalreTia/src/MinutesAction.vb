@@ -52,8 +52,13 @@ Public Class ActionComparer
 			strArray = CType(x, MinutesAction).ActionCode.Split("/"c)
 			strArray2 = CType(y, MinutesAction).ActionCode.Split("/"c)
 
-			' If either trailing segment is not numeric, the whole codes are compared as strings.
-			If Not IsNumeric(strArray((strArray.Length - 1))) Or Not IsNumeric(strArray2((strArray2.Length - 1))) Then
+			' A numeric trailing segment sorts before a non-numeric one. If both are non-numeric,
+			' the whole codes are compared as strings.
+			Dim bNumeric1 As Boolean = Integer.TryParse(strArray((strArray.Length - 1)), intValue1)
+			Dim bNumeric2 As Boolean = Integer.TryParse(strArray2((strArray2.Length - 1)), intValue2)
+			If bNumeric1 And Not bNumeric2 Then Return -1
+			If bNumeric2 And Not bNumeric1 Then Return 1
+			If Not bNumeric1 Or Not bNumeric2 Then
 				If CType(x, MinutesAction).ActionCode < CType(y, MinutesAction).ActionCode Then
 					Return -1
 				ElseIf CType(x, MinutesAction).ActionCode = CType(y, MinutesAction).ActionCode Then
