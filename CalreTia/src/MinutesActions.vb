@@ -112,6 +112,9 @@ Public Class MinutesActions
 
 
 bad_exit:
+        MsgBox("Error occurred in retrieving meeting actions - " _
+              & Err.Description, MsgBoxStyle.Critical, SETTINGS.MsgCaption)
+        col = New Collection
         Return col
 
     End Function
@@ -150,6 +153,8 @@ bad_exit:
         Dim strAuditTrail As String
         Dim bolUpdateSuccess As Boolean = False
         Dim objMinutesAction As MinutesAction = New MinutesAction
+        Dim colAudit As New Collection
+        Dim arrAudit As Object()
 
         On Error GoTo bad_exit
 
@@ -192,6 +197,7 @@ bad_exit:
                             intModifiedBy = objMinutesAction.ActionModifiedBy
                             intRecordId = objMinutesAction.ActionId
                             rstMeetingActions.Delete()
+                            colAudit.Add(New Object() {strAction, intRecordId, "", intModifiedBy})
 
                             Exit For
                         End If
@@ -210,6 +216,7 @@ resume_next:
                     strAction = "A"
 
                 ElseIf objMinutesAction.ActionModified Then
+                    strAction = "U"
                     For Each rstMeetingActions In dsMeetingActions.Tables(0).Rows
                         If rstMeetingActions.RowState <> DataRowState.Deleted AndAlso _
                             rstMeetingActions("mtgActionId") = objMinutesAction.ActionId Then
@@ -290,6 +297,7 @@ resume_next:
                         intRecordId = .ActionId
                         ' The audit text holds at most the first 100 characters of the details.
                         strAuditTrail = Left(.ActionDetails, 100)
+                        colAudit.Add(New Object() {strAction, intRecordId, strAuditTrail, intModifiedBy})
 
                     End With
 
@@ -324,6 +332,12 @@ resume_next:
 
         'update audit trail                                      
 
+        For Each arrAudit In colAudit
+            strAction = arrAudit(0)
+            intRecordId = arrAudit(1)
+            strAuditTrail = arrAudit(2)
+            intModifiedBy = arrAudit(3)
+
         Select Case strAction
 
             Case "A"
@@ -340,6 +354,7 @@ resume_next:
         UpdateAuditTrail("MTG", intReferenceId, intRecordId, 0, _
                          "mtgMeetingActions", strAction, strAuditTrail, _
                          datServerDateTime, intModifiedBy)
+        Next
 
         Return bolUpdateSuccess
 
@@ -553,6 +568,7 @@ bad_exit:
         If Not ExecuteDeleteCommand(strSQL) Then
             Return False
         Else
+            Return True
 
         End If
 
@@ -580,7 +596,7 @@ bad_exit:
             Catch
                 MsgBox("Error occurred in removing associated benefit measurement details - " _
                       & Err.Description, MsgBoxStyle.Critical, SETTINGS.MsgCaption)
-                ExecuteDeleteCommand = False
+                Return False
             Finally
                 cnn.Close()
             End Try
@@ -597,7 +613,7 @@ bad_exit:
             Catch
                 MsgBox("Error occurred in removing associated benefit measurement details - " _
                       & Err.Description, MsgBoxStyle.Critical, SETTINGS.MsgCaption)
-                ExecuteDeleteCommand = False
+                Return False
             Finally
                 cnnSQL.Close()
             End Try
