@@ -272,7 +272,9 @@ ErrorTrap:
         ' server time saved in orgModifiedDate.
         strAuditDetail = IIf(bNewItem, "New Organisation created", "Organisation details updaded")
         strAuditType = IIf(bNewItem, "A", "U")
-        UpdateAuditTrail("ORG", intRefNumber, 0, 0, "orgOrganisation", strAuditType, strAuditDetail, Date.Now, mintOrganisationModifiedBy)
+        If Update Then
+            UpdateAuditTrail("ORG", intRefNumber, 0, 0, "orgOrganisation", strAuditType, strAuditDetail, Date.Now, mintOrganisationModifiedBy)
+        End If
 
         dsOrganisation.Dispose()
         dsOrganisation = Nothing
@@ -407,18 +409,18 @@ ErrorTrap:
             ' A failed statement undoes every earlier delete in the transaction. Throw then passes
             ' the same exception to the caller with its stack trace intact.
             If SETTINGS.IsAccessDb Then
-                oleDbTran.Rollback()
+                If oleDbTran IsNot Nothing Then oleDbTran.Rollback()
             Else
-                sqlTran.Rollback()
+                If sqlTran IsNot Nothing Then sqlTran.Rollback()
             End If
             Throw
         Finally
             If SETTINGS.IsAccessDb Then
-                If oleDbCon.State = ConnectionState.Open Then
+                If oleDbCon IsNot Nothing AndAlso oleDbCon.State = ConnectionState.Open Then
                     oleDbCon.Close()
                 End If
             Else
-                If sqlConn.State = ConnectionState.Open Then
+                If sqlConn IsNot Nothing AndAlso sqlConn.State = ConnectionState.Open Then
                     sqlConn.Close()
                 End If
             End If
