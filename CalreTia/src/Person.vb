@@ -466,7 +466,7 @@ ErrorTrap:
         ' saved as mntPersonModifiedDate.
         strAuditDetail = IIf(bNewItem, "New Person item created", "Person item details updaded")
         strAuditType = IIf(bNewItem, "A", "U")
-        UpdateAuditTrail("MNT", intRefNumber, 0, 0, "mntPersonnel", strAuditType, strAuditDetail, SETTINGS.ServerDateTime, mintPersonModifiedBy)
+        If Update Then UpdateAuditTrail("MNT", intRefNumber, 0, 0, "mntPersonnel", strAuditType, strAuditDetail, SETTINGS.ServerDateTime, mintPersonModifiedBy)
         Exit Function
 
 ErrorTrap:
