@@ -506,16 +506,16 @@ Public Class Programme
                     mdatProgActualCompDate = IIf(IsDate(.Item("prgProgActualCompDate").ToString), .Item("prgProgActualCompDate").ToString, CDate(Nothing))
                     mdatProgAnticipatedStartDate = IIf(IsDate(.Item("prgProgAnticipatedStartDate").ToString), .Item("prgProgAnticipatedStartDate").ToString, CDate(Nothing))
                     mdatProgAnticipatedCompDate = IIf(IsDate(.Item("prgProgAnticipatedCompDate").ToString), .Item("prgProgAnticipatedCompDate").ToString, CDate(Nothing))
-                    mdecProgBudget = IIf(IsDBNull(.Item("prgProgBudget")), DBNull.Value, .Item("prgProgBudget").ToString)
+                    mdecProgBudget = IIf(IsDBNull(.Item("prgProgBudget")), 0, .Item("prgProgBudget").ToString)
                     ' IsNumeric is applied to the raw column value here, not its text. A null is
                     ' not numeric, so this gives 0.
                     mintProgBudgetCurrency = IIf(IsNumeric(.Item("prgProgBudgetCurrency")), .Item("prgProgBudgetCurrency").ToString, 0)
-                    mdecProgCostToDate = IIf(IsDBNull(.Item("prgProgCostToDate")), DBNull.Value, .Item("prgProgCostToDate").ToString)
-                    mdecProgCostExpected = IIf(IsDBNull(.Item("prgProgCostExpected")), DBNull.Value, .Item("prgProgCostExpected").ToString)
-                    mdecProgCostActual = IIf(IsDBNull(.Item("prgProgCostActual")), DBNull.Value, .Item("prgProgCostActual").ToString)
-                    mdecProgBenefitExpected = IIf(IsDBNull(.Item("prgProgBenefitExpected")), DBNull.Value, .Item("prgProgBenefitExpected").ToString)
-                    mdecProgBenefitActual = IIf(IsDBNull(.Item("prgProgBenefitActual")), DBNull.Value, .Item("prgProgBenefitActual").ToString)
-                    mdecProgEffort = IIf(IsDBNull(.Item("prgProgEffort")), DBNull.Value, .Item("prgProgEffort").ToString)
+                    mdecProgCostToDate = IIf(IsDBNull(.Item("prgProgCostToDate")), 0, .Item("prgProgCostToDate").ToString)
+                    mdecProgCostExpected = IIf(IsDBNull(.Item("prgProgCostExpected")), 0, .Item("prgProgCostExpected").ToString)
+                    mdecProgCostActual = IIf(IsDBNull(.Item("prgProgCostActual")), 0, .Item("prgProgCostActual").ToString)
+                    mdecProgBenefitExpected = IIf(IsDBNull(.Item("prgProgBenefitExpected")), 0, .Item("prgProgBenefitExpected").ToString)
+                    mdecProgBenefitActual = IIf(IsDBNull(.Item("prgProgBenefitActual")), 0, .Item("prgProgBenefitActual").ToString)
+                    mdecProgEffort = IIf(IsDBNull(.Item("prgProgEffort")), 0, .Item("prgProgEffort").ToString)
                     mstrProgBackground = Trim(.Item("prgProgBackground").ToString)
                     mstrProgNotes = Trim(.Item("prgProgNotes").ToString)
                     mstrProgOverallRAG = .Item("prgProgOverallRAG").ToString
@@ -752,6 +752,9 @@ ErrorHandler:
 
         ' The audit type is "A" for a new programme and "U" for an update. The entry uses the
         ' modifier set on ProgModifiedBy.
+        If Update = False Then
+            Exit Function
+        End If
         strTrailDescription = IIf(bNewItem = True, "New programme created", "Main programme details updaded")
         strTrailType = IIf(bNewItem = True, "A", "U")
         UpdateAuditTrail("PRG", intRefNumber, 0, 0, "prgProgramme", strTrailType, strTrailDescription, SETTINGS.ServerDateTime, mintProgModifiedBy)
@@ -917,9 +920,13 @@ ErrorHandler:
 
         Catch ex As Exception
             If SETTINGS.IsAccessDb = True Then
-                AccessTX.Rollback()
+                If AccessTX IsNot Nothing Then
+                    AccessTX.Rollback()
+                End If
             Else
-                SQLTX.Rollback()
+                If SQLTX IsNot Nothing Then
+                    SQLTX.Rollback()
+                End If
             End If
 
             ' The rollback has already undone every delete in this call. Rethrowing skips the
