@@ -542,6 +542,8 @@ Public Class oTasks
                objTask.TableType = Trim(xrowWelleRio.Item("tskTableType").ToString)
                objTask.TableItemID = IIf(IsNumeric(xrowWelleRio.Item("tskTableItemId").ToString) = True, _
                                          xrowWelleRio.Item("tskTableItemId").ToString, 0)
+               objTask.ChildTableItemID = IIf(IsNumeric(xrowWelleRio.Item("tskChildTableItemId").ToString) = True, _
+                                              xrowWelleRio.Item("tskChildTableItemId").ToString, 0)
                objTask.TargetDate = IIf(IsDate(xrowWelleRio.Item("tskTargetDate").ToString) = True, _
                                         xrowWelleRio.Item("tskTargetDate").ToString, Date.MinValue)
                objTask.AssignedDate = IIf(IsDate(xrowWelleRio.Item("tskAssignedDate").ToString) = True, _
@@ -559,6 +561,8 @@ Public Class oTasks
                ' Any value other than "0", including an empty or null column, counts as
                ' completed. This is the reverse of the test in Task.Retrieve.
                objTask.TaskCompleted = IIf(xrowWelleRio.Item("tskTaskCompleted").ToString = "0", False, True)
+               objTask.TaskStatus = IIf(IsNumeric(xrowWelleRio.Item("tskTaskCompleted").ToString) = True, _
+                                        xrowWelleRio.Item("tskTaskCompleted").ToString, 0)
                objTask.TaskModifiedDate = IIf(IsDate(xrowWelleRio.Item("tskTaskModifiedDate").ToString) = True, _
                                               xrowWelleRio.Item("tskTaskModifiedDate").ToString, Date.MinValue)
                objTask.TaskModifiedBy = IIf(IsNumeric(xrowWelleRio.Item("tskTaskModifiedBy").ToString) = True, _
@@ -656,9 +660,11 @@ ErrLabel:
                Else
                   If objTask.TaskModified Then
                      For Each xrowWelleRio In rstWelleRioV4.Tables(0).Rows
-                        If xrowWelleRio.Item("tskTaskId") = objTask.TaskId Then
-                           bSaveIt = True
-                           Exit For
+                        If xrowWelleRio.RowState <> DataRowState.Deleted Then
+                           If xrowWelleRio.Item("tskTaskId") = objTask.TaskId Then
+                              bSaveIt = True
+                              Exit For
+                           End If
                         End If
                      Next
                   End If
@@ -669,14 +675,26 @@ ErrLabel:
                      objTask.TaskDetails = Space(1)
                   End If
 
-                  ' Only the details and the modified stamp are copied here. The task's other
-                  ' properties are not written by this batch save, so a new row gets no other
-                  ' values from the Task object.
+                  ' For an existing row only the details and the modified stamp are copied here.
+                  ' A new row also gets the task's other properties below.
                   xrowWelleRio.Item("tskTaskDetails") = objTask.TaskDetails
                   xrowWelleRio.Item("tskTaskModifiedDate") = SETTINGS.ServerDateTime
                   xrowWelleRio.Item("tskTaskModifiedBy") = objTask.TaskModifiedBy
 
                   If objTask.TaskAdded = True Then
+                     xrowWelleRio.Item("tskPersonId") = objTask.PersonId
+                     xrowWelleRio.Item("tskAssociatedType") = objTask.AssociatedType
+                     xrowWelleRio.Item("tskAssociatedId") = objTask.AssociatedID
+                     xrowWelleRio.Item("tskTableType") = objTask.TableType
+                     xrowWelleRio.Item("tskTableItemId") = objTask.TableItemID
+                     xrowWelleRio.Item("tskChildTableItemId") = objTask.ChildTableItemID
+                     xrowWelleRio.Item("tskTargetDate") = IIf(objTask.TargetDate = Date.MinValue, DBNull.Value, objTask.TargetDate)
+                     xrowWelleRio.Item("tskAssignedDate") = IIf(objTask.AssignedDate = Date.MinValue, DBNull.Value, objTask.AssignedDate)
+                     xrowWelleRio.Item("tskCompletedDate") = IIf(objTask.CompletedDate = Date.MinValue, DBNull.Value, objTask.CompletedDate)
+                     xrowWelleRio.Item("tskTaskPriority") = objTask.TaskPriority
+                     xrowWelleRio.Item("tskAssignedBy") = objTask.AssignedBy
+                     xrowWelleRio.Item("tskTaskType") = objTask.TaskType
+                     xrowWelleRio.Item("tskTaskCompleted") = objTask.TaskStatus
                      rstWelleRioV4.Tables(0).Rows.Add(xrowWelleRio)
                   End If
                End If
