@@ -219,7 +219,7 @@ Module modWelleRioLogin
 						Exit Function
 					Else
 						bNoMatch = True
-						CheckDatabaseUserTable = True
+						CheckDatabaseUserTable = False
 					End If
 
 				End If
@@ -417,12 +417,15 @@ Module modWelleRioLogin
 
 	Public Function ExecuteSqlScript(ByVal sSql As String) As Boolean
 
+		Dim dbConActive As IDisposable = Nothing
+
 		On Error GoTo ExecuteSqlScript_ERR
 
 		If mbAccessDatabase Then
 
 			Dim command As OleDbCommand
 			Dim dbCon1 As New OleDbConnection(mstrConn)
+			dbConActive = dbCon1
 
 			dbCon1.Open()
 			'================================
@@ -435,6 +438,7 @@ Module modWelleRioLogin
 
 			Dim command As SqlCommand
 			Dim dbCon1 As New SqlConnection(mstrConn)
+			dbConActive = dbCon1
 			dbCon1.Open()
 			'================================
 			command = New SqlCommand(sSql, dbCon1)
@@ -449,6 +453,7 @@ Module modWelleRioLogin
 
 ExecuteSqlScript_ERR:
 		ExecuteSqlScript = False
+		If Not dbConActive Is Nothing Then dbConActive.Dispose()
 
 	End Function
 	Public Function GetDataSet(ByRef objDS As DataSet, ByVal strSQL As String) As Boolean
@@ -625,7 +630,7 @@ GetDataSet_ERR:
 			SaveNewConfigParameters = True
 		Catch
 			MsgBox("Unable to update configuration file with new database connection details.", MsgBoxStyle.Critical, mstrMessageCaption)
-			SaveNewConfigParameters = True
+			SaveNewConfigParameters = False
 
 		End Try
 
@@ -701,12 +706,15 @@ PostMailDetails_ERR:
 		'http://systemnetmail.com/faq/4.4.aspx
 		If bMailSSL Then client.EnableSsl = True
 		client.Send(message)
-
+		message.Dispose()
+		client.Dispose()
 
 		Exit Function
 
 SendMail_ERR:
 		SendMail = False
+		If Not message Is Nothing Then message.Dispose()
+		If Not client Is Nothing Then client.Dispose()
 
 	End Function
 
