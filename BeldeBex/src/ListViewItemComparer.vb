@@ -176,8 +176,8 @@ Public Class ListViewItemComparer
                 If IsNumeric(listviewX.SubItems(mintcol).Text) And IsNumeric(listviewY.SubItems(mintcol).Text) Then
                     returnVal = System.Decimal.Compare(CDec(listviewX.SubItems(mintcol).Text), CDec(listviewY.SubItems(mintcol).Text))
                 Else
-                    ' The True argument makes this text comparison case-insensitive.
-                    returnVal = [String].Compare(listviewX.SubItems(mintcol).Text, listviewY.SubItems(mintcol).Text, True)
+                    ' The IgnoreCase option decides whether this text comparison is case-insensitive.
+                    returnVal = [String].Compare(listviewX.SubItems(mintcol).Text, listviewY.SubItems(mintcol).Text, mbIgnoreCase)
                 End If
             End If
 
