@@ -450,7 +450,9 @@ ErrLabel:
         strLogAction = IIf(bNewItem, "A", "U")
 
 
-        UpdateAuditTrail("MNT", intRefNumber, 0, 0, "mntPersonnel", strLogAction, strLogDescription, mintPersonModifiedBy)
+        If bDataUpdated Then
+            UpdateAuditTrail("MNT", intRefNumber, 0, 0, "mntPersonnel", strLogAction, strLogDescription, mintPersonModifiedBy)
+        End If
 
         Return bDataUpdated
 
