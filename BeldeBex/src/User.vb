@@ -306,7 +306,9 @@ ErrLabel:
         strLogAction = IIf(bNewItem, "A", "U")
 
 
-        UpdateAuditTrail("MNT", intRefNumber, 0, 0, "mntUser", strLogAction, strLogDescription, Val(mstrCurrentUserId))
+        If bDataUpdated Then
+            UpdateAuditTrail("MNT", intRefNumber, 0, 0, "mntUser", strLogAction, strLogDescription, Val(mstrCurrentUserId))
+        End If
 
         Return bDataUpdated
 
