@@ -58,6 +58,7 @@ Public Class frmPersonnelDetails
                 txtNotes.Text = .PersonNotes.ToString
                 chkManagement.Checked = .PersonManagement
                 chkExternal.Checked = .PersonExternal
+                chkRetired.Checked = .PersonRetired
                 txtDepartment.Text = .PersonDepartment.ToString
                 txtCompany.Text = .PersonCompany.ToString
                 txtContactOffice.Text = .PersonTelOffice.ToString
@@ -120,7 +121,7 @@ Public Class frmPersonnelDetails
             .PersonMobile = txtContactMobile.Text
             .PersonNotes = txtNotes.Text
             .PersonReportInitials = txtReportInitials.Text
-            ' Retired is hidden and never loaded, so it is always saved unchecked.
+            ' Retired is hidden, so it saves back the value that was loaded.
             .PersonRetired = chkRetired.Checked
             .PersonSurname = txtSurname.Text
             ' The home number is hidden and read-only, so it saves back the value that was loaded.

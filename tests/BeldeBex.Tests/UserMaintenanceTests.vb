@@ -90,6 +90,28 @@ Public Class UserMaintenanceTests
     End Sub
 
     <Fact>
+    Public Sub RetiredPersonEditedStaysRetired()
+        Dim personId As Integer = mDb.AddPerson("Oldfield", "Ruth")
+        mDb.Execute("UPDATE mntPersonnel SET mntPersonRetired = 1 WHERE mntPersonId = @p0", personId)
+        Dim messages = Answerer.Run(Sub(d) d.OnForm(Of frmPersonnelDetails)(Sub(f)
+                                                                f.txtJobTitle.Text = "Archivist"
+                                                                f.ntxStandardRate.Text = "30.00"
+                                                                Click(f, "btnOKClick")
+                                                            End Sub),
+                     Sub()
+                         Using sel As New frmPersonnelSelect
+                             sel.Show()
+                             Item(sel.lvwPersonnelSelect, personId).Selected = True
+                             Click(sel, "btnPersonnelEditClick")
+                         End Using
+                     End Sub)
+        Assert.Empty(messages)
+        Dim row As DataRow = mDb.Query("SELECT * FROM mntPersonnel WHERE mntPersonId = @p0", personId).Rows(0)
+        Assert.Equal("Archivist", row("mntPersonJobTitle").ToString())
+        Assert.Equal("1", row("mntPersonRetired").ToString())
+    End Sub
+
+    <Fact>
     Public Sub TwoOutlookContactsBecomeTwoPeopleAndTwoUsers()
         IO.File.WriteAllLines(IO.Path.Combine(mDb.OfficeFolder, "contacts.txt"), {
             String.Join(vbTab, "Olive", "Outlook", "Ms", "Acme", "Sales", "Manager", "olive@example.com", "0101", "0102", "1 High St", "0701"),
