@@ -178,6 +178,7 @@ Public Class frmPersonnelSelect
         ' Office, Mobile, Email, Fax, Home, Address. Email to Address sit in zero-width columns,
         ' so they are hidden but still carry data. Adding or moving a column shifts every index
         ' here, in the double-click handler and in PersonnelEdit.
+        mstrPersonnelDept = lvwItem.SubItems(1).Text
         mstrPersonnelTelOffice = lvwItem.SubItems(4).Text
         mstrPersonnelMobile = lvwItem.SubItems(5).Text
         mstrPersonnelEmail = lvwItem.SubItems(6).Text
@@ -274,6 +275,8 @@ ErrorTrap:
         Dim lvwItem As ListViewItem
         Dim intCount As Integer = 0
 
+        MyBase.OnLoad(e)
+
         If mintDefaultId <> 0 And lvwPersonnelSelect.Items.Count > 0 Then
             For Each lvwItem In lvwPersonnelSelect.Items
                 ' Tag holds the id as a string and is compared with an Integer. If no row matches,
@@ -314,6 +317,7 @@ ErrorTrap:
                 Exit Sub
             End If
 
+            mstrPersonnelDept = lvwItem.SubItems(1).Text
             mstrPersonnelTelOffice = lvwItem.SubItems(4).Text
             mstrPersonnelMobile = lvwItem.SubItems(5).Text
             mstrPersonnelEmail = lvwItem.SubItems(6).Text
@@ -480,6 +484,7 @@ PersonnelEdit_Exit:
 ErrorTrap:
 
         Call ExceptionHandler()
+        frmPersonnelEdit.Dispose()
 
     End Sub
 
@@ -526,6 +531,7 @@ ErrorTrap:
                     lvwItemNew.SubItems.Add(.txtContactHome.Text)
                     lvwItemNew.SubItems.Add(.txtContactAddress.Text)
                     lvwPersonnelSelect.Items.Add(lvwItemNew)
+                    btnPersonnelEdit.Enabled = True
                     ColumnClick(lvwPersonnelSelect, 0, False, 0)
                     ColumnClick(lvwPersonnelSelect, 0, False, 0)
                 End If
