@@ -126,7 +126,7 @@ Public Class frmVelvidexUserDetails
 				txtPassword.Focus()
 				Exit Sub
 			End If
-		ElseIf Len(txtPassword.Text) < 6 Then 
+		ElseIf txtPassword.Enabled = True AndAlso Len(txtPassword.Text) < 6 Then 
 			MsgBox("Please enter a password of at least six characters.", MsgBoxStyle.Exclamation, mstrMessageCaption)
 			If txtPassword.Enabled = True Then
 				txtPassword.Focus()
@@ -211,6 +211,9 @@ ErrorTag:
 				txtPersonnelName.Text = .PersonnelName.ToString
 			End If
 		End With
+
+		frmPersonnel.Dispose()
+		frmPersonnel = Nothing
 		
 		Exit Sub
 		
