@@ -248,6 +248,7 @@ CheckUserExit:
 
         xmlConfig.WhitespaceHandling = Xml.WhitespaceHandling.None
 
+        Try
         Do While xmlConfig.Read
 
             Select Case xmlConfig.NodeType
@@ -304,6 +305,12 @@ CheckUserExit:
             End Select
 
         Loop
+        Catch
+            xmlConfig.Close()
+            MsgBox("Could not load the welleRio configuration file." & vbNewLine & "Unable to proceed with the application.", MsgBoxStyle.Exclamation, mstrMessageCaption)
+            PopulateConfigParameters = False
+            Exit Function
+        End Try
 
         If Not (xmlConfig Is Nothing) Then
             xmlConfig.Close()
@@ -738,6 +745,11 @@ LoadDatabaseParametersError:
         Return True
 
 ExecuteSQLError:
+        If mbAccessDatabase Then
+            If Not (cnOleDB Is Nothing) Then cnOleDB.Close()
+        Else
+            If Not (cnSQL Is Nothing) Then cnSQL.Close()
+        End If
         ExecuteSqlScript = False
         ExceptionHandler()
 
