@@ -482,7 +482,7 @@ ErrLabel:
 		objRow.Item(6) = MinutesAttendees.SelectedValue
 		MeetingAttendees.DataSource = Nothing
 		objDataTable.Rows.Add(objRow)
-		intRowCount = objDataTable.Rows.Count
+		intRowCount = objDataTable.Rows.Count - 1
 		MeetingAttendees.DataSource = objDataTable
 		objCurrentCell = MeetingAttendees.CurrentCell
 		objCurrentCell.RowNumber = intRowCount
@@ -508,9 +508,9 @@ ErrLabel:
 		strCellValue = objCurrentCell.ToString()
 		objDataTable = MeetingAttendees.DataSource
 		If objDataTable IsNot Nothing Then
-			' The row is removed by the grid's current row index, so the selected row must be the
-			' one to remove.
-			objDataRow = objDataTable.Rows.Item(intRowNumber)
+			' The grid's current row index is a position in the table's default view, which follows
+			' the grid's sort order.
+			objDataRow = objDataTable.DefaultView(intRowNumber).Row
 			MeetingAttendees.DataSource = Nothing
 			objDataTable.Rows.Remove(objDataRow)
 			MeetingAttendees.DataSource = objDataTable
