@@ -216,6 +216,8 @@ Public Class frmPersonnelSelect
 
 	Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
 
+		MyBase.OnLoad(e)
+
 		Dim lvwItem As ListViewItem
 		Dim intSelectItem As Integer = 0
 

@@ -261,6 +261,8 @@ ErrorTrap:
     ''' </summary>
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
 
+        MyBase.OnLoad(e)
+
         If mintDefaultParentId = 0 Then mintDefaultParentId = 1
         txtParentID.Text = mintDefaultParentId.ToString
         txtParentName.Text = mstrDefaultParentName

@@ -273,6 +273,8 @@ Public Class frmProjectNew
 
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
 
+        MyBase.OnLoad(e)
+
         ' With no default organisation and no programme, organisation 1 is used, so the
         ' organisation option starts checked.
         If mintDefaultOrgID = 0 And mintDefaultProgID = 0 Then
