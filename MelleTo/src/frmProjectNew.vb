@@ -352,6 +352,7 @@ Public Class frmProjectNew
             End If
         End If
 
+        frmSelectOrg.Dispose()
         frmSelectOrg = Nothing
 
 
@@ -390,6 +391,7 @@ ErrLabel:
 
         End If
 
+        frmProgSelect.Dispose()
         frmProgSelect = Nothing
 
         Exit Sub
@@ -421,6 +423,7 @@ ErrLabel:
         End If
 
 
+        frmProjectSelect.Dispose()
         frmProjectSelect = Nothing
 
         Exit Sub
