@@ -268,6 +268,7 @@ Module modWelleRioLogin
 		objXmlTextReader.WhitespaceHandling = WhitespaceHandling.None
 
 		With objXmlTextReader
+			Try
 			Do While .Read()
 				Select Case .NodeType
 					Case XmlNodeType.Element
@@ -317,6 +318,11 @@ Module modWelleRioLogin
 				End Select
 
 			Loop
+			Catch
+				objXmlTextReader.Close()
+				MsgBox("Could not load the welleRio configuration file." & vbCrLf & "Unable to proceed with the application.", MsgBoxStyle.Exclamation, mstrMessageCaption)
+				Return False
+			End Try
 
 			If Not (objXmlTextReader Is Nothing) Then
 				objXmlTextReader.Close()
