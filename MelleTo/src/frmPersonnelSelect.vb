@@ -456,6 +456,7 @@ LocalError:
                 itmX.SubItems.Add(.txtContactAddress.Text)
 
                 lvwPersonnelSelect.Items.Add(itmX)
+                btnPersonnelEdit.Enabled = True
                 Call ColumnClick(lvwPersonnelSelect, 0, False, 0)
                 Call ColumnClick(lvwPersonnelSelect, 0, False, 0)
             End If
