@@ -1021,6 +1021,7 @@ ErrorHandler:
 
         Dim ndAdd As TreeNode
         Dim ndSelect As TreeNode
+        Dim ndParent As TreeNode
 
         Dim datFrom As Date
         Dim intNodeImage As Integer = 0
@@ -1048,6 +1049,7 @@ ErrorHandler:
                     mbTreeviewCancelSelect = False
                     Exit Function
                 End If
+                ndParent = tvwSelected.SelectedNode
 
                 'Original removed
                 ndSelect.Remove()
@@ -1055,9 +1057,7 @@ ErrorHandler:
                 'Whilst node is deselected it is added to new parent folder
                 Try
                     'Add tree node
-                    FindTreeNode(tvwSelected, tnRootNode, strNewParentNode, bFlag)
-                    ndSelect = tvwSelected.SelectedNode
-                    ndSelect.Nodes.Add(ndAdd)
+                    ndParent.Nodes.Add(ndAdd)
                 Catch
                     mbTreeviewCancelSelect = False
                     Exit Function
