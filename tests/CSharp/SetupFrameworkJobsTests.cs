@@ -179,6 +179,10 @@ namespace WelleRio.Tests.CSharp
 			decryptor.Decrypt(encryptor.Encrypted, encryptor.IV, encryptor.Key);
 
 			Assert.Equal(message, decryptor.Decrypted);
+
+			string encrypted = encryptor.CEncryptString("welleRio password 1", encryptor.IV, encryptor.Key);
+			decryptor.Decrypt(Convert.FromBase64String(encrypted), encryptor.IV, encryptor.Key);
+			Assert.Equal(message, decryptor.Decrypted);
 		}
 
 		[Fact]

@@ -188,8 +188,7 @@ namespace AltaVik.SetupFramework.Crypto
 		public string CEncryptString(string data, byte[]IV, byte[]KEY)
 		{
 			byte[] arr = CEncrypt(System.Text.Encoding.Unicode.GetBytes(data), IV, KEY);
-			byte[] marker = System.Text.Encoding.Unicode.GetBytes("#QFS#");
-			marker.CopyTo(arr, arr.Length - marker.Length);
+			AppendQFS(ref arr);
 
 			return System.Convert.ToBase64String(arr);
 		}
