@@ -147,8 +147,9 @@ ErrorLabel:
                     strMode = "A"
                 ElseIf mt.MeetingModified Then
                     For Each rowData In ds.Tables(0).Rows
-                        If rowData("mtgMeetingId") = mt.MeetingId Then
+                        If rowData.RowState <> DataRowState.Deleted AndAlso rowData("mtgMeetingId") = mt.MeetingId Then
                             blnAdded = True
+                            strMode = "U"
                             Exit For
                         End If
                     Next
