@@ -669,21 +669,21 @@ Public Class Project
                 mdatProjectAnticipatedStartDate = CDate(IIf(IsDate(datRow("prjProjectAnticipatedStartDate").ToString), datRow("prjProjectAnticipatedStartDate").ToString, Nothing))
                 mdatProjectAnticipatedCompDate = CDate(IIf(IsDate(datRow("prjProjectAnticipatedCompDate").ToString), datRow("prjProjectAnticipatedCompDate").ToString, Nothing))
 
-                mdecProjectBudget = CDec(IIf(IsDBNull(datRow("prjProjectBudget")), DBNull.Value, datRow("prjProjectBudget").ToString))
+                mdecProjectBudget = CDec(IIf(IsDBNull(datRow("prjProjectBudget")), 0, datRow("prjProjectBudget").ToString))
                 ' IsNumeric gets the raw value here rather than its text. A null, such as a
                 ' missing programme from the left join, still gives 0.
                 mintProjectBudgetCurrency = CInt(IIf(IsNumeric(datRow("prjProjectBudgetCurrency")), datRow("prjProjectBudgetCurrency").ToString, 0))
                 mintProjectParentProgCurrency = CInt(IIf(IsNumeric(datRow("prgProgBudgetCurrency")), datRow("prgProgBudgetCurrency").ToString, 0))
-                mdecProjectCostToDate = CDec(IIf(IsDBNull(datRow("prjProjectCostToDate")), DBNull.Value, datRow("prjProjectCostToDate").ToString))
+                mdecProjectCostToDate = CDec(IIf(IsDBNull(datRow("prjProjectCostToDate")), 0, datRow("prjProjectCostToDate").ToString))
                 mbProjectCostToDateOverride = IIf(datRow("prjProjectCostToDateOverride").ToString = "1", True, False)
-                mdecProjectCostExpected = CDec(IIf(IsDBNull(datRow("prjProjectCostExpected")), DBNull.Value, datRow("prjProjectCostExpected").ToString))
-                mdecProjectCostActual = CDec(IIf(IsDBNull(datRow("prjProjectCostActual")), DBNull.Value, datRow("prjProjectCostActual").ToString))
-                mdecProjectBenefitExpected = CDec(IIf(IsDBNull(datRow("prjProjectBenefitExpected")), DBNull.Value, datRow("prjProjectBenefitExpected").ToString))
-                mdecProjectBenefitActual = CDec(IIf(IsDBNull(datRow("prjProjectBenefitActual")), DBNull.Value, datRow("prjProjectBenefitActual").ToString))
-                mdecProjectEffortInitial = CDec(IIf(IsDBNull(datRow("prjProjectEffortInitial")), DBNull.Value, datRow("prjProjectEffortInitial").ToString))
-                mdecProjectEffortForecast = CDec(IIf(IsDBNull(datRow("prjProjectEffortForecast")), DBNull.Value, datRow("prjProjectEffortForecast").ToString))
-                mdecProjectEffortToDate = CDec(IIf(IsDBNull(datRow("prjProjectEffortToDate")), DBNull.Value, datRow("prjProjectEffortToDate").ToString))
-                mdecProjectEffortActual = CDec(IIf(IsDBNull(datRow("prjProjectEffortActual")), DBNull.Value, datRow("prjProjectEffortActual").ToString))
+                mdecProjectCostExpected = CDec(IIf(IsDBNull(datRow("prjProjectCostExpected")), 0, datRow("prjProjectCostExpected").ToString))
+                mdecProjectCostActual = CDec(IIf(IsDBNull(datRow("prjProjectCostActual")), 0, datRow("prjProjectCostActual").ToString))
+                mdecProjectBenefitExpected = CDec(IIf(IsDBNull(datRow("prjProjectBenefitExpected")), 0, datRow("prjProjectBenefitExpected").ToString))
+                mdecProjectBenefitActual = CDec(IIf(IsDBNull(datRow("prjProjectBenefitActual")), 0, datRow("prjProjectBenefitActual").ToString))
+                mdecProjectEffortInitial = CDec(IIf(IsDBNull(datRow("prjProjectEffortInitial")), 0, datRow("prjProjectEffortInitial").ToString))
+                mdecProjectEffortForecast = CDec(IIf(IsDBNull(datRow("prjProjectEffortForecast")), 0, datRow("prjProjectEffortForecast").ToString))
+                mdecProjectEffortToDate = CDec(IIf(IsDBNull(datRow("prjProjectEffortToDate")), 0, datRow("prjProjectEffortToDate").ToString))
+                mdecProjectEffortActual = CDec(IIf(IsDBNull(datRow("prjProjectEffortActual")), 0, datRow("prjProjectEffortActual").ToString))
 
                 ' Trim removes the single space that Update stores on Access for an empty
                 ' background, notes or aim.

@@ -182,7 +182,7 @@ CREATE TABLE prjProject (
     prjProjectActualCompDate        datetime      NULL,
     prjProjectAnticipatedStartDate  datetime      NULL,
     prjProjectAnticipatedCompDate   datetime      NULL,
-    prjProjectBudget                money         NULL CONSTRAINT DF_prjProject_Budget      DEFAULT (0),  -- !null-unsafe (CDec)
+    prjProjectBudget                money         NULL CONSTRAINT DF_prjProject_Budget      DEFAULT (0),
     prjProjectBudgetCurrency        int           NULL CONSTRAINT DF_prjProject_Currency    DEFAULT (0),
     prjProjectCostToDate            money         NULL CONSTRAINT DF_prjProject_CostToDate  DEFAULT (0),
     prjProjectCostToDateOverride    int           NULL CONSTRAINT DF_prjProject_CostOvr     DEFAULT (0),
