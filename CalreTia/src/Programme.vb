@@ -644,8 +644,8 @@ ErrorHandler:
                     ' times come from the server clock, so clients with different
                     ' local clocks still compare correctly. A record that was never retrieved has
                     ' a RecordRetrievedDate of Date.MinValue, so any stored modified date counts
-                    ' as later and the save is refused. Retrieve must therefore run before Update
-                    ' on an existing record.
+                    ' as later and the save is refused. Retrieve, or a save by this object, must
+                    ' therefore come before Update on an existing record.
                     If datModifiedDate > mdatRecordRetrievedDate Then
                         MsgBox("Current record has been modified by another user. Please re-apply changes then re-save record.", MsgBoxStyle.Critical, SETTINGS.MsgCaption)
                         ' Leaving here returns False. Nothing is written and no audit entry is
@@ -736,6 +736,9 @@ ErrorHandler:
                 End If
 
                 Update = True
+                ' The row now holds this save's stamp, so a later Update of this object is not
+                ' taken for another user's change.
+                mdatRecordRetrievedDate = SETTINGS.ServerDateTime
 
                 If bNewItem = True Then
                     mintProgrammeId = dstDBWelleRio.Tables(0).Rows(0).Item("prgProgrammeId")

@@ -926,6 +926,9 @@ PROC_ERR:
                     intRefNumber = mintProjectId
                 End If
                 Update = True
+                ' The row now holds this save's stamp, so a later Update of this object is not
+                ' taken for another user's change.
+                mdatRecordRetrievedDate = SETTINGS.ServerDateTime
 
             End If
         End If
